@@ -1,0 +1,4 @@
+Partial Public Class DocumentCreationProcessWizard
+    Inherits System.Windows.Forms.Form
+
+End Class
