@@ -8,6 +8,8 @@ export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
 
 # What ships, in build order; parts not yet listed do not compile yet (see README).
 projects=(
+  stubs/Office/Office.csproj
+  001_DocumentCreationUsingMSAccess/src/DocumentCreationUsingMSAccess.vbproj
   006_SetupCustomAction/src/SetupCustomAction.csproj
   examples/SetupHost/SetupHost.csproj
 )

@@ -433,7 +433,7 @@ Friend Class AccessHelper
         Dim [ctype] As Integer = ctl.GetType().InvokeMember("ControlType", BindingFlags.GetProperty, Nothing, ctl, Nothing)
         Dim acType As String = System.Enum.GetName(GetType(AccessControl.AccessControlType), [ctype])
         Select Case acType
-            Case AccessControl.AccessControlType.Label, AccessControl.AccessControlType.Page, AccessControl.AccessControlType.Toggle, AccessControl.AccessControlType.Command
+            Case AccessControl.AccessControlType.Label, AccessControl.AccessControlType.Page, AccessControl.AccessControlType.ToggleButton, AccessControl.AccessControlType.CommandButton
                 ret = ctl.GetType().InvokeMember("Caption", BindingFlags.GetProperty, Nothing, ctl, Nothing)
             Case Else
                 Dim controls As Object = ctl.GetType().InvokeMember("Controls", BindingFlags.GetProperty, Nothing, ctl, Nothing)
@@ -773,7 +773,7 @@ Friend Class AccessHelper
                                         ' Looks for an option button among the group's own
                                         ' controls. If supported is still False afterwards, the
                                         ' group is skipped by Continue For.
-                                        If [ctype] = AccessControl.AccessControlType.CheckBoxGroup Then
+                                        If [ctype] = AccessControl.AccessControlType.OptionGroup Then
                                             Try
                                                 cm = frm.GetType().InvokeMember("Controls", BindingFlags.GetProperty, Nothing, frm, Nothing)
                                                 If Not cm Is Nothing Then

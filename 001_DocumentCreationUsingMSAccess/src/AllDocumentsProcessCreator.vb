@@ -21,7 +21,7 @@ Class AllDocumentsProcessCreator
             UseProgress = ProgressCoder.UseProgressAllowed
         End If
         Try
-            Dim UsesHyperLink As Boolean = Me.DocumentCreationWizard.Elements.Where(Function(c) c.ControlType = AccessControl.AccessControlType.Hyperlink).Any()
+            Dim UsesHyperLink As Boolean = Me.DocumentCreationWizard.Elements.Where(Function(c) c.IsHyperLink()).Any()
             Dim code As List(Of String) = CommonCode()
 
             code.AddRange(Me.DestApp.CreateAppCodeLines(ProcedureName))

@@ -290,7 +290,7 @@ Class DestAppExcel
                 If Document IsNot Nothing Then
                     ' An existing file is being opened, so createFromTemplate is False. If the
                     ' add-in data cannot be set, Excel is closed.
-                    If Not SetAddinData(temporaryFile:=temporaryFile, xml:=xml, createFromTemplate:=False) Then
+                    If Not SetAddinData(temporaryFile:=temporaryFile, xml:=xml, createTemplate:=False) Then
                         Quit()
                         Return False
                     End If

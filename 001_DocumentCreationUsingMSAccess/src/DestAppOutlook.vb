@@ -129,7 +129,7 @@ Friend Class DestAppOutlook
             result.Add(New String(vbTab, indent) & "Case dcMailAction.Display")
             ' With All records, each mail opens normally. Otherwise the inspector is shown
             ' non-modal and minimized.
-            If creator.Records = DocumentProcessCreatorCore.RecordSelection.All Then
+            If creator.Records = DocumentProcessCreatorCore.ProcessRecord.All Then
                 result.Add(New String(vbTab, indent + 1) & DocumentVarName & ".Display")
             Else
                 hasInspector = True

@@ -80,7 +80,7 @@ Friend Class DocumentProcessCreatorCore
             Code.Add(New String(vbTab, 2) & "GoTo HandleExit")
             Code.Add(New String(vbTab, 1) & "End If")
             Code.Add(New String(vbTab, 1) & String.Format("Const cstrObjectName As String = ""{0}""", Me.DocumentCreationWizard.ObjectName))
-            If Me.DocumentCreationWizard.ObjectType = BoundTo.BoundToForm Then
+            If Me.DocumentCreationWizard.ObjectType = DocumentProcessCreatorCore.AccessObjectType.Form Then
                 Code.Add(New String(vbTab, 1) & "If CurrentProject.AllForms(cstrObjectName).IsLoaded = False Then")
                 If Not Me.DocumentCreationWizard.IsPreview Then
                     Code.Add(New String(vbTab, 2) & "MsgBox FormMustBeOpen, vbCritical")
@@ -284,7 +284,7 @@ End Function
         ' Form-module wiring is done only for selected-record creators started from a button on a
         ' form.
         If TypeOf Me Is SelectedDocumentsProcessCreator AndAlso Me.DocumentCreationWizard.StartFromButton AndAlso
-            Me.DocumentCreationWizard.ObjectType = BoundTo.BoundToForm Then
+            Me.DocumentCreationWizard.ObjectType = DocumentProcessCreatorCore.AccessObjectType.Form Then
             Try
                 Dim formLoadCode = <s>    'selRecords restores selected records if a (non-toolbar) control is clicked
     'Normally the record selection would get lost if the focus moves to

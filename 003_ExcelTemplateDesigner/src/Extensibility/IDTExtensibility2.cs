@@ -137,6 +137,17 @@ namespace Microsoft.Office.Core
         [param: System.Runtime.InteropServices.InAttribute()]
         [param: System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.IDispatch)]
         set; }
+
+        /// <summary>
+        /// Setting Connect loads (true) or unloads (false) the add-in in the host.
+        /// </summary>
+        [System.Runtime.InteropServices.DispIdAttribute(6)]
+        bool Connect { [System.Runtime.InteropServices.DispIdAttribute(6)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        get; [System.Runtime.InteropServices.DispIdAttribute(6)]
+        [System.Runtime.CompilerServices.MethodImplAttribute(System.Runtime.CompilerServices.MethodImplOptions.InternalCall)]
+        [param: System.Runtime.InteropServices.InAttribute()]
+        set; }
     }
         
     /// <summary>

@@ -1,0 +1,191 @@
+Imports System.IO
+Imports Microsoft.Office.Interop
+
+''' <summary>
+''' Page selection, the source object and its elements, the template hand-off to the designer
+''' and Finish.
+''' </summary>
+Partial Public Class DocumentCreationProcessWizard
+    Inherits System.Windows.Forms.Form
+
+    ''' <summary>
+    ''' The name of the form, table or query chosen on the Source page.
+    ''' </summary>
+    Friend Function ObjectName() As String
+        Return CStr(ListBoxObjects.SelectedItem)
+    End Function
+
+    Private Function ObjectTypeName() As String
+        Return CType(TabControlAccess.SelectedIndex, DocumentProcessCreatorCore.AccessObjectType).ToString()
+    End Function
+
+    ''' <summary>
+    ''' Shows the panel of the current page, records the page as visited and sets the buttons.
+    ''' </summary>
+    Private Sub SelectWizardPage()
+        Dim panels As Panel() = {PanelSource, PanelMailRecipients, PanelMailSubject, PanelTemplate, PanelMailOptions,
+                                 PanelMailAttachments, PanelSingleOrMultiple, PanelSingleRecord, PanelAllRecords,
+                                 PanelSelectedRecords, PanelSaveAsChoice, PanelSpecifyType, PanelSpecifyFolder,
+                                 PanelSpecifyFilename, PanelSaveAsNoAutomaticOverwriting, PanelAdditionalCloseBehaviour, PanelCode}
+        For i As Integer = 0 To panels.Length - 1
+            panels(i).Visible = (i = _currentWizardPageIndex)
+        Next
+        AddVisitedPage(_currentWizardPageIndex)
+        ButtonNext.Text = If(_currentWizardPageIndex = WizardPageIndex.Code, "Finish", "Next")
+        EnableNextPrevious()
+    End Sub
+
+    ''' <summary>
+    ''' Lists the forms, tables or queries of the chosen tab.
+    ''' </summary>
+    Friend Sub ProcessingAccess()
+        _selectedObjectType = {Access.AcObjectType.acForm, Access.AcObjectType.acTable, Access.AcObjectType.acQuery}(Math.Max(TabControlAccess.SelectedIndex, 0))
+        ListBoxObjects.Items.Clear()
+        _elements.Clear()
+        Dim names As List(Of String)
+        Select Case _selectedObjectType
+            Case Access.AcObjectType.acForm
+                names = AccessHelper.Forms()
+            Case Access.AcObjectType.acTable
+                names = AccessHelper.Tables()
+            Case Else
+                names = AccessHelper.Queries()
+        End Select
+        ListBoxObjects.Items.AddRange(names.ToArray())
+        EnableNextPrevious()
+    End Sub
+
+    ''' <summary>
+    ''' Reads the elements of the chosen object: a form's suitable controls, or the fields of a
+    ''' table or query.
+    ''' </summary>
+    Private Sub ListBoxObjects_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBoxObjects.SelectedIndexChanged
+        _elements.Clear()
+        _subFormControls.Clear()
+        If ListBoxObjects.SelectedItem IsNot Nothing Then
+            If _selectedObjectType = Access.AcObjectType.acForm Then
+                Dim close As Boolean = False
+                Dim accessForm As Object = AccessHelper.GetAccessForm(ObjectName(), close)
+                If accessForm IsNot Nothing Then AccessHelper.GetAccessFormSuitableControls(accessForm, _elements, _subFormControls)
+                If close Then AccessHelper.CloseForm(ObjectName())
+            Else
+                _elements.AddRange(AccessHelper.GetFields(ObjectName()))
+            End If
+        End If
+        EnableNextPrevious()
+    End Sub
+
+    ''' <summary>
+    ''' Starts the designer on a new template (or the default template when it exists).
+    ''' </summary>
+    Private Sub CreateTemplate()
+        Dim xml As XDocument = PrepareTemplateHandOff()
+        If _destApp.CreateTemplate(_templateFile, _defaultTemplateFile, _tempFile, ComboBoxBasedOn.Text.Trim(), xml) Then
+            FileDialogFilters = _destApp.FileDialogFilters
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Starts the designer on an existing template.
+    ''' </summary>
+    Private Sub OpenTemplate(templateFile As String)
+        Dim xml As XDocument = PrepareTemplateHandOff()
+        If _destApp.OpenTemplate(templateFile, _tempFile, xml) Then
+            FileDialogFilters = _destApp.FileDialogFilters
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Makes the result file the designer writes, notes the designer processes already running,
+    ''' hands on the preferences and licence state, and builds the field catalogue.
+    ''' </summary>
+    Private Function PrepareTemplateHandOff() As XDocument
+        SetTempFile(Path.Combine(Path.GetTempPath(), "_" & Guid.NewGuid().ToString() & ".tmp"))
+        If Not String.IsNullOrEmpty(_destApp.ProcessName) Then
+            _existingDestAppProcesses.AddRange(Process.GetProcessesByName(_destApp.ProcessName).Select(Function(p) p.Id))
+        End If
+        _destApp.Preferences = _prefs
+        _destApp.HasLicenseKey = LicenseManager.IsLicensed
+        Return XML2DestApp.CreateXDocument(ObjectName(), ObjectTypeName(), _elements)
+    End Function
+
+    ''' <summary>
+    ''' Reads the designer's result: line 1 the template, then a bookmark or a "Table,column,..."
+    ''' line per field. An empty file means nothing was saved. Runs on a pool thread.
+    ''' </summary>
+    Private Sub TempFileCreated(sender As Object, e As FileSystemEventArgs)
+        Dim lines As String() = Nothing
+        For attempt As Integer = 1 To 10
+            Try
+                lines = File.ReadAllLines(e.FullPath)
+                Exit For
+            Catch ex As IOException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        If lines Is Nothing OrElse lines.Length = 0 OrElse Not IsHandleCreated Then Return
+        BeginInvoke(New Action(Sub() ReadTemplateResult(lines)))
+    End Sub
+
+    Private Sub ReadTemplateResult(lines As String())
+        _templateFile = lines(0)
+        _selectedElements.Clear()
+        For Each line As String In lines.Skip(1).Where(Function(l) l.Trim().Length > 0)
+            Dim parts As String() = line.Split(","c)
+            Dim element As AccessControl = _elements.FirstOrDefault(Function(c) c.Bookmark = parts(0))
+            If element Is Nothing OrElse _selectedElements.Contains(element) Then Continue For
+            If parts.Length > 1 AndAlso element.Columns IsNot Nothing Then
+                element.Columns = parts.Skip(1).Select(Function(n) element.Columns.FirstOrDefault(Function(c) c.Name = n)).Where(Function(c) c IsNot Nothing).ToList()
+            End If
+            _selectedElements.Add(element)
+        Next
+        EnableNextPrevious()
+    End Sub
+
+    ''' <summary>
+    ''' Builds the process from the pages and writes its code into the database.
+    ''' </summary>
+    Private Sub Finish()
+        If TypeOf _destApp Is DestAppOutlook Then AddMailItem()
+        ShowVBE = CheckBoxOpenVBE.Checked
+        Dim wizard As New DocumentCreationWizard() With {
+            .DestinationApplication = _destApp,
+            .ProcedureNameSingleRecord = SingleRecordProcedureName,
+            .FriendlyNameSingleRecord = SingleRecordFriendlyName,
+            .CreateMacroSingleRecord = CheckBoxCreateMacroSingle.Checked,
+            .ProcedureNameAllRecords = AllRecordsProcedureName,
+            .FriendlyNameAllRecords = AllRecordsFriendlyName,
+            .CreateMacroAllRecords = CheckBoxCreateMacroAll.Checked,
+            .ProcedureNameSelectedRecords = SelectedRecordsProcedureName,
+            .FriendlyNameSelectedRecords = SelectedRecordsFriendlyName,
+            .CreateMacroSelectedRecords = CheckBoxCreateMacroSelected.Checked,
+            .TemplateFile = _templateFile,
+            .TempFile = _tempFile,
+            .ObjectType = CType(TabControlAccess.SelectedIndex, DocumentProcessCreatorCore.AccessObjectType),
+            .ObjectName = ObjectName(),
+            .Elements = If(_selectedElements.Count > 0, _selectedElements, _elements),
+            .AllElements = _elements,
+            .UseDatasheet = CheckBoxUseDatasheet.Checked,
+            .StartFromButton = CheckBoxStartFromButton.Checked,
+            .OpenVBE = CheckBoxOpenVBE.Checked,
+            .SaveCreatedDocument = CheckBoxSaveDocuments.Checked,
+            .UseSaveAsDialog = CheckBoxUseSaveAsDialog.Checked,
+            .OverwriteExistingFile = CheckBoxOverwriteExisting.Checked,
+            .AddSuffix = RadioButtonSuffixed.Checked,
+            .Suffix = TextBoxSuffix.Text.Trim(),
+            .AllowReplacingExistingFile = RadioButtonAllowReplacing.Checked,
+            .UseSaveAsDialogIfFileAlreadyExists = RadioButtonUseSavaAsDialog.Checked,
+            .Folder = If(CheckBoxSpecifyFolder.Checked, TextBoxCodeSpecifyFolder.Text.Trim(), Nothing),
+            .FileName = If(CheckBoxSpecifyFile.Checked, TextBoxCodeSpecifyFilename.Text.Trim(), Nothing),
+            .CloseDocumentAfterSaving = CheckBoxCloseDocuments.Checked,
+            .RecordDocuments = CheckBoxRecordDocuments.Checked,
+            .SaveAsType = If(CheckBoxSpecifyType.Checked, TryCast(ListBoxSaveAsType.SelectedItem, SaveAsType), Nothing),
+            .FilterIndex = _filterIndex,
+            .CloseIntermediate = CheckBoxCloseIntermediate.Checked,
+            .DeleteIntermediate = CheckBoxDeleteIntermediate.Checked,
+            .OpenExportedDocument = CheckBoxOpenExportedDocument.Checked,
+            .CurrentProjectPath = AccessHelper.Application.CurrentProject.Path
+        }
+        wizard.Execute()
+    End Sub
+End Class
