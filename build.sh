@@ -12,6 +12,7 @@ projects=(
   001_DocumentCreationUsingMSAccess/src/DocumentCreationUsingMSAccess.vbproj
   006_SetupCustomAction/src/SetupCustomAction.csproj
   examples/SetupHost/SetupHost.csproj
+  examples/AccessHost/AccessHost.vbproj
 )
 tests=(
   006_SetupCustomAction/tests/SetupCustomAction.Tests.csproj

@@ -50,8 +50,8 @@ Public Class Connect
      AddInInst As Object, ByRef custom As Array) Implements _
           IDTExtensibility2.OnConnection
 
-        ' SetProcessDPIAware exists only from Windows Vista (major version 6) on.
-        If Environment.OSVersion.Version.Major >= 6 Then
+        ' SetProcessDPIAware exists only from Windows Vista (major version 6) on, and not off Windows.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT AndAlso Environment.OSVersion.Version.Major >= 6 Then
             SetProcessDPIAware()
         End If
 

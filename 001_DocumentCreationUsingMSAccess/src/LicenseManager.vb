@@ -278,7 +278,8 @@ Class License
     Friend Shared Function EncodeDate(ByVal dt As DateTime) As String
         Dim strBase As String = Guid.NewGuid().ToString().Replace("-", "A").Substring(0, cintTrialDays).ToUpper()
         Dim numDate As Integer = Convert.ToInt32(dt.ToOADate) Xor &H3E8
-        Dim strNumDate As String = numDate.ToString()
+        ' Five digits always: the empty date of an expired key encodes to 1000.
+        Dim strNumDate As String = numDate.ToString("00000")
         Dim charsBase As Char() = strBase.ToCharArray()
 
         charsBase(3) = strNumDate(0)
