@@ -15,6 +15,7 @@ projects=(
   examples/AccessHost/AccessHost.vbproj
 )
 tests=(
+  001_DocumentCreationUsingMSAccess/tests/DocumentCreationUsingMSAccess.Tests.vbproj
   006_SetupCustomAction/tests/SetupCustomAction.Tests.csproj
 )
 
@@ -22,13 +23,15 @@ for p in "${projects[@]}" "${tests[@]}"; do
   dotnet build "$p" -nologo -v:q -clp:ErrorsOnly || { echo "build failed: $p"; exit 1; }
 done
 
+# The tests write preferences, licence and demo folders under a home of their own.
+test_home=$(mktemp -d)
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 if [ -z "${DISPLAY:-}" ]; then xvfb="xvfb-run -a"; else xvfb=""; fi
 passed=0; failed=0; status=0
 for t in "${tests[@]}"; do
   dir=$(dirname "$t")/bin/Debug
   dll="$dir/$(basename "$t" .csproj).dll"; [ -f "$dll" ] || dll="$dir/$(basename "$t" .vbproj).dll"
-  out=$(timeout 1200 $xvfb mono "$runner" "$dll" -noappdomain -parallel none 2>&1); rc=$?
+  out=$(HOME=$test_home timeout 1200 $xvfb mono "$runner" "$dll" -noappdomain -parallel none 2>&1); rc=$?
   echo "$out"
   line=$(echo "$out" | grep -E 'Total: [0-9]+, Errors: [0-9]+, Failed: [0-9]+' | tail -1)
   if [ -z "$line" ]; then status=1; failed=$((failed + 1)); continue; fi
@@ -39,6 +42,7 @@ for t in "${tests[@]}"; do
   passed=$((passed + total - fails - skips)); failed=$((failed + fails + errs))
   [ $rc -eq 0 ] || status=1
 done
+rm -rf "$test_home"
 echo "$passed passed, $failed failed"
 [ $failed -eq 0 ] || status=1
 exit $status

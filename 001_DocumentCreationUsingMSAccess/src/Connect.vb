@@ -71,6 +71,7 @@ Public Class Connect
         End Try
 
         AccessApplication = CType(Application, Microsoft.Office.Interop.Access.Application)
+        AccessHelper.Application = AccessApplication
 
         ' Access window handle
         _hwnd = New System.IntPtr(AccessApplication.hWndAccessApp)
