@@ -40,18 +40,7 @@ Friend Class DialogManageProcedures
     End Sub
 
     Private Sub DialogManageProcedures_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Try
-            For Each procedureName As String In Me.Procedures
-                If Not String.IsNullOrEmpty(procedureName) Then
-                    Dim friendlyName As String = AccessHelper.Application.Run("ProcedureNameToFriendlyName", procedureName)
-                    If Not Me.ListBoxProcedures.Items.Contains(friendlyName) Then
-                        Me.ListBoxProcedures.Items.Add(friendlyName)
-                    End If
-                End If
-            Next
-        Catch ex As Exception
-            Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
-        End Try
+        DialogSelectProcedure.AddFriendlyNames(Me.Procedures, Me.ListBoxProcedures)
     End Sub
 
     Private Sub ListBoxProcedures_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListBoxProcedures.SelectedIndexChanged

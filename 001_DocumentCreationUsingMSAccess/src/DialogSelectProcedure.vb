@@ -85,14 +85,21 @@ Friend Class DialogSelectProcedure
     End Sub
 
     Private Sub DialogSelectProcedure_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        AddFriendlyNames(Me.Procedures, Me.ListBoxProcedures)
+    End Sub
+
+    ''' <summary>
+    ''' Lists the friendly names of the procedures; DialogManageProcedures fills its list the same way.
+    ''' </summary>
+    Friend Shared Sub AddFriendlyNames(procedures As String(), listBoxProcedures As System.Windows.Forms.ListBox)
         Try
-            For Each procedureName As String In Me.Procedures
+            For Each procedureName As String In procedures
                 ' Empty or null names are skipped, and each friendly name is listed once even if
                 ' several procedures share it.
                 If Not String.IsNullOrEmpty(procedureName) Then
                     Dim friendlyName As String = AccessHelper.Application.Run("ProcedureNameToFriendlyName", procedureName)
-                    If Not Me.ListBoxProcedures.Items.Contains(friendlyName) Then
-                        Me.ListBoxProcedures.Items.Add(friendlyName)
+                    If Not listBoxProcedures.Items.Contains(friendlyName) Then
+                        listBoxProcedures.Items.Add(friendlyName)
                     End If
                 End If
             Next

@@ -11,14 +11,8 @@ Friend Class Job
     Private Const JOB_OBJECT_LIMIT_KILL_ON_JOB_CLOSE As UInteger = &H2000UI
     Private _handle As IntPtr = IntPtr.Zero
 
-    Private Shared ReadOnly Property IsWindows As Boolean
-        Get
-            Return Environment.OSVersion.Platform = PlatformID.Win32NT
-        End Get
-    End Property
-
     Friend Sub New()
-        If Not IsWindows Then Return
+        If Not Unmanaged.IsWindows Then Return
         _handle = CreateJobObject(IntPtr.Zero, Nothing)
         ' JOBOBJECT_EXTENDED_LIMIT_INFORMATION: LimitFlags sits at offset 16 of its basic part.
         Dim size As Integer = If(IntPtr.Size = 8, 144, 112)
@@ -35,7 +29,7 @@ Friend Class Job
     End Sub
 
     Friend Function AddProcess(processHandle As IntPtr) As Boolean
-        If Not IsWindows Then Return False
+        If Not Unmanaged.IsWindows Then Return False
         Return AssignProcessToJobObject(_handle, processHandle)
     End Function
 
@@ -44,7 +38,7 @@ Friend Class Job
     ''' this process.
     ''' </summary>
     Friend Shared Function GetWindowThreadProcessId(hWnd As IntPtr, ByRef processId As UInteger) As UInteger
-        If Not IsWindows Then
+        If Not Unmanaged.IsWindows Then
             processId = CUInt(Process.GetCurrentProcess().Id)
             Return 0
         End If

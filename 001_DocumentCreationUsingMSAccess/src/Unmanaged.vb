@@ -25,7 +25,7 @@ Friend Module Unmanaged
         Public rcNormalPosition As System.Drawing.Rectangle
     End Structure
 
-    Private ReadOnly Property IsWindows As Boolean
+    Friend ReadOnly Property IsWindows As Boolean
         Get
             Return Environment.OSVersion.Platform = PlatformID.Win32NT
         End Get
