@@ -24,13 +24,23 @@ Public Class LicenseTests
     End Sub
 
     <Fact>
-    Public Sub ActivateStoresTheKeyAndRefusesATooShortSetupLikeKey()
+    Public Sub LicenseDialogActivatesAKeyAndRefusesATooShortSetupLikeKey()
+        File.Delete(LicenseFile)
+        LicenseManager.Initialize()
         Dim key = License.EncodeDate(Today.AddDays(100))
-        Assert.True(LicenseManager.Activate(key))
-        Assert.Equal(key, File.ReadAllText(LicenseFile))
-        Assert.True(LicenseManager.IsLicensed)
-        Assert.False(LicenseManager.Activate("01"))
-        Assert.Equal(key, File.ReadAllText(LicenseFile))
+        Using dialog As New DialogLicense()
+            dialog.Show()
+            Dim expired = dialog.lblLicenseStatus.Text
+            dialog.txtLicense.Text = " " & key & " "
+            dialog.btnActivate.PerformClick()
+            Assert.Equal(key, File.ReadAllText(LicenseFile))
+            Assert.True(LicenseManager.IsLicensed)
+            Assert.NotEqual(expired, dialog.lblLicenseStatus.Text)
+            Assert.Equal(LicenseManager.License.StatusText, dialog.lblLicenseStatus.Text)
+            dialog.txtLicense.Text = "01"
+            dialog.btnActivate.PerformClick()
+            Assert.Equal(key, File.ReadAllText(LicenseFile))
+        End Using
     End Sub
 
     <Fact>
