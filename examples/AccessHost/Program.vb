@@ -47,6 +47,7 @@ Class HostWindow
         AddHandler _objects.SelectedIndexChanged, AddressOf ObjectChosen
         AddHandler _objects.DoubleClick, AddressOf ObjectOpened
         AddHandler _app.ObjectsChanged, Sub() BeginInvokeIfReady(AddressOf FillObjects)
+        AddHandler _app.VBE.Changed, Sub() BeginInvokeIfReady(AddressOf ShowEditor)
 
         Dim custom As Array = New Object() {}
         _addIn.OnConnection(_app, ext_ConnectMode.ext_cm_AfterStartup, Nothing, custom)
@@ -153,6 +154,31 @@ Class HostWindow
             Case Else
                 _app.DoCmd.OpenQuery(item.Object.Name)
         End Select
+    End Sub
+
+    Private _editor As Form
+    Private ReadOnly _code As New TextBox() With {.Dock = DockStyle.Fill, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Font = New Font(FontFamily.GenericMonospace, 9)}
+
+    ''' <summary>The VBA editor window: the code of the module whose pane was shown last.</summary>
+    Private Sub ShowEditor()
+        If Not _app.VBE.MainWindow.Visible Then
+            If _editor IsNot Nothing Then _editor.Hide()
+            Return
+        End If
+        If _editor Is Nothing OrElse _editor.IsDisposed Then
+            _editor = New Form() With {.Text = _app.VBE.MainWindow.Caption, .Size = New Size(800, 600)}
+            _editor.Controls.Add(_code)
+            AddHandler _editor.FormClosing, Sub(s, e)
+                                                e.Cancel = True
+                                                _app.VBE.MainWindow.Visible = False
+                                            End Sub
+        End If
+        Dim pane = _app.VBE.ActiveCodePane
+        If pane IsNot Nothing Then
+            _editor.Text = _app.VBE.MainWindow.Caption & " - " & pane.CodeModule.Name
+            _code.Text = pane.CodeModule.ToString()
+        End If
+        _editor.Show(Me)
     End Sub
 
     Private Class ObjectItem

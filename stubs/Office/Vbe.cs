@@ -26,16 +26,32 @@ namespace Microsoft.Vbe.Interop
 
     public class VBE
     {
+        CodePane _activeCodePane;
+        public VBE() => MainWindow = new Window(this);
         public VBProjects VBProjects { get; } = new VBProjects();
         public VBProject ActiveVBProject => VBProjects.Count > 0 ? VBProjects.Item(1) : null;
-        public Window MainWindow { get; } = new Window();
+        public Window MainWindow { get; }
         /// <summary>The code pane shown last (CodePane.Show sets it).</summary>
-        public CodePane ActiveCodePane { get; set; }
+        public CodePane ActiveCodePane
+        {
+            get => _activeCodePane;
+            set { _activeCodePane = value; Changed?.Invoke(this, EventArgs.Empty); }
+        }
+        /// <summary>Raised when the editor window is shown or hidden or another code pane is shown, so a host can show the editor.</summary>
+        public event EventHandler Changed;
+        internal void OnChanged() => Changed?.Invoke(this, EventArgs.Empty);
     }
 
     public class Window
     {
-        public bool Visible { get; set; }
+        readonly VBE _vbe;
+        bool _visible;
+        internal Window(VBE vbe) => _vbe = vbe;
+        public bool Visible
+        {
+            get => _visible;
+            set { _visible = value; _vbe.OnChanged(); }
+        }
         public string Caption { get; set; } = "Microsoft Visual Basic for Applications";
     }
 
