@@ -282,12 +282,12 @@ Friend Class DestApp
             ' found by InvokeMember method can not be used in With ... End With statement
             ' or late bound by VBA object because the # of required parameters does not match
             ' they has to be early bound
-            For i As Integer = 0 To fileDialog.Filters.Count - 1
+            For i As Integer = 1 To fileDialog.Filters.Count
                 fileDialogFilter = fileDialog.Filters(i)
-                ' Index is stored as i + 1, so the first listed filter gets 1. On an error, the
+                ' Office's filters are 1-based, and Index keeps that number. On an error, the
                 ' filters collected so far are still returned.
                 filters.Add(New SaveAsType With {.Description = fileDialogFilter.Description, .Extensions =
-                   fileDialogFilter.Extensions, .Index = i + 1})
+                   fileDialogFilter.Extensions, .Index = i})
             Next
         Catch e As Exception
             Helper.ReportError(e, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")

@@ -28,7 +28,7 @@ Class DestAppExcel
     ''' Field initializers run in declaration order, so the extension list above must be
     ''' declared before this filter uses it.
     ''' </summary>
-    Private ReadOnly _allAcceptableExcelFiles As String = CreateFilter(description:="All acceptable Word Documents",
+    Private ReadOnly _allAcceptableExcelFiles As String = CreateFilter(description:="All acceptable Excel Documents",
                                                                        extensions:=_allAcceptableExcelFilesExt)
     Private ReadOnly _excelWorkbooks As String = CreateFilter(description:="Excel Workbooks",
                                                               extensions:=ExtXlsx)
@@ -54,7 +54,6 @@ Class DestAppExcel
         Name = AppName
         ProcessName = AppName.ToUpper
         GUID = "{00020813-0000-0000-C000-000000000046}"
-        Document = "Workbook"
         DefaultTemplateExtension = "xltx"
         ' Entries are joined with "|", the separator that Windows Forms file dialog Filter
         ' strings use.
@@ -201,8 +200,8 @@ Class DestAppExcel
         SaveAsDocumentTypes.Add(New SaveAsType With {.Description = "CSV MS-DOS",
                                                      .Extensions = "*.csv",
                                                      .Type = "xlCSVMSDOS"})
-        SaveAsDocumentTypes.Add(New SaveAsType With {.Description = "DIV (Data Interchange format)",
-                                                     .Extensions = "*.div",
+        SaveAsDocumentTypes.Add(New SaveAsType With {.Description = "DIF (Data Interchange format)",
+                                                     .Extensions = "*.dif",
                                                      .Type = "xlDIF"})
         SaveAsDocumentTypes.Add(New SaveAsType With {.Description = "SYLK (Symbolic Link format)",
                                                      .Extensions = "*.slk",
@@ -238,10 +237,9 @@ Class DestAppExcel
                                            Optional caller As Integer = 0) As Boolean
         Dim progId As String = "Excel.Application"
         Try
-            ' When the ProgID is not registered, GetTypeFromProgID returns Nothing and
-            ' CreateInstance throws, which lands in the Catch below.
-            Dim excelType As Type = Type.GetTypeFromProgID(progId)
-            Application = Activator.CreateInstance(excelType)
+            ' When the ProgID is not registered, CreateObject throws, which lands in the Catch
+            ' below.
+            Application = CreateObject(progId)
             If Application IsNot Nothing Then
                 GetCOMAddIn(Application)
                 ' Without the designer add-in, Excel is quit at once and the user is told the
@@ -342,8 +340,7 @@ Class DestAppExcel
         Dim createFromTemplate As Boolean
         Dim progId As String = "Excel.Application"
         Try
-            Dim excelType As Type = Type.GetTypeFromProgID(progId)
-            Application = Activator.CreateInstance(excelType)
+            Application = CreateObject(progId)
             If Application IsNot Nothing Then
                 GetCOMAddIn(Application)
                 If Addin IsNot Nothing Then
@@ -396,7 +393,7 @@ Class DestAppExcel
                         ' templateFile is reassigned so BringToFront below gets the path of
                         ' the newly saved template.
                         templateFile = defaultTemplateFileName
-                        Dim args(12) As Object
+                        Dim args(11) As Object
                         args(0) = templateFile
                         ' The slots follow the positional parameter order of Workbook.SaveAs.
                         ' Index 8 is AddToMru.
@@ -411,7 +408,6 @@ Class DestAppExcel
                         args(9) = AccessHelper.MissingValue
                         args(10) = AccessHelper.MissingValue
                         args(11) = AccessHelper.MissingValue
-                        args(12) = AccessHelper.MissingValue
 
                         Document.GetType.InvokeMember(Name:="SaveAs",
                                                       invokeAttr:=BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.InvokeMethod,

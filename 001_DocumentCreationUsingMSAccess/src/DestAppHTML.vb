@@ -109,7 +109,6 @@ Class DestAppHTML
             ' Hidden mode passes "1" as the window state and hides the editor window.
             If Not visible Then
                 winState = "1"
-                basedOnFile = Chr(34) & basedOnFile & Chr(34)
                 proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             End If
             ' A new template with no base file starts from EmailBody.html or WebPage.html in

@@ -206,8 +206,7 @@ Friend Class DestAppOutlook
             End Try
 
             If outApp Is Nothing Then
-                Dim outTypeOLD As Object = Type.GetTypeFromProgID("Outlook.Application")
-                outApp = Activator.CreateInstance(outTypeOLD)
+                outApp = CreateObject("Outlook.Application")
                 ' This marks that the instance was started here, so only this instance gets Quit
                 ' and the user's own Outlook stays open.
                 managedOutApp = True
@@ -249,7 +248,7 @@ Friend Class DestAppOutlook
         Catch
         Finally
             ' This runs even when reading the contacts fails, so the reference is always released.
-            If Not outApp Is Nothing Then Marshal.ReleaseComObject(outApp)
+            If Not outApp Is Nothing Then Helper.MarshalReleaseComObject(outApp)
         End Try
 
         ' Duplicates across contacts are kept. Sorting uses the default string comparer.
@@ -294,9 +293,9 @@ Friend Class DestAppOutlook
                     rep = cont.GetType().InvokeMember("Item", BindingFlags.InvokeMethod, Nothing, cont, Params)
                     ' Items that are not contacts are released at once. Contact items are returned
                     ' unreleased, so the caller owns them.
-                    If (TypeName(rep).Contains("ContactItem")) Then contacts.Add(rep) Else Marshal.ReleaseComObject(rep)
+                    If (TypeName(rep).Contains("ContactItem")) Then contacts.Add(rep) Else Helper.MarshalReleaseComObject(rep)
                 Next
-                Marshal.ReleaseComObject(cont)
+                Helper.MarshalReleaseComObject(cont)
                 ' This is cleared so the Finally block does not release the same object twice.
                 cont = Nothing
             End If
@@ -316,7 +315,7 @@ Friend Class DestAppOutlook
                 For index As Integer = 1 To itemCount Step 1
                     Params = {index}
                     rep = cont.GetType().InvokeMember("Item", BindingFlags.InvokeMethod, Nothing, cont, Params)
-                    If (TypeName(rep).Contains("ContactItem")) Then contacts.Add(rep) Else Marshal.ReleaseComObject(rep)
+                    If (TypeName(rep).Contains("ContactItem")) Then contacts.Add(rep) Else Helper.MarshalReleaseComObject(rep)
                 Next
             End If
 
@@ -325,10 +324,10 @@ Friend Class DestAppOutlook
             MessageBox.Show(ex.Message)
         Finally
 
-            If Not IsNothing(cont) Then Marshal.ReleaseComObject(cont)
-            If Not IsNothing(firstFolder) Then Marshal.ReleaseComObject(firstFolder)
-            If Not IsNothing(theSecoFolder) Then Marshal.ReleaseComObject(theSecoFolder)
-            If Not IsNothing(ns) Then Marshal.ReleaseComObject(ns)
+            If Not IsNothing(cont) Then Helper.MarshalReleaseComObject(cont)
+            If Not IsNothing(firstFolder) Then Helper.MarshalReleaseComObject(firstFolder)
+            If Not IsNothing(theSecoFolder) Then Helper.MarshalReleaseComObject(theSecoFolder)
+            If Not IsNothing(ns) Then Helper.MarshalReleaseComObject(ns)
 
         End Try
 
@@ -344,23 +343,19 @@ Friend Class DestAppOutlook
             _isOutlookSupported = False ' DEFAULT TO BEING PESSIMISTIC
             Dim outApp As Object = Nothing
             Dim managedOutApp As Boolean = False
-            Dim outType As Object
             Try
                 outApp = Marshal.GetActiveObject(ProgId)
             Catch
             End Try
 
             If outApp Is Nothing Then
-                outType = Type.GetTypeFromProgID(ProgId)
-                ' GetTypeFromProgID returns Nothing when the ProgId is not registered, meaning
-                ' there is no desktop Outlook.
-                If outType IsNot Nothing Then
-                    Try
-                        outApp = Activator.CreateInstance(outType)
-                        managedOutApp = True
-                    Catch
-                    End Try
-                End If
+                ' CreateObject throws when the ProgId is not registered, meaning there is no
+                ' desktop Outlook.
+                Try
+                    outApp = CreateObject(ProgId)
+                    managedOutApp = True
+                Catch
+                End Try
             End If
             If outApp IsNot Nothing Then
                 _isOutlookSupported = True
@@ -368,7 +363,7 @@ Friend Class DestAppOutlook
                     ' Only an instance started here is closed, and the user's running Outlook is
                     ' left alone.
                     outApp.GetType().InvokeMember("Quit", BindingFlags.Public Or BindingFlags.InvokeMethod Or BindingFlags.Instance, Nothing, outApp, Nothing)
-                    Marshal.ReleaseComObject(outApp)
+                    Helper.MarshalReleaseComObject(outApp)
                 End If
             End If
         End If

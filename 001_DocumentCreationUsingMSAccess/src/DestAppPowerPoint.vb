@@ -45,7 +45,6 @@ Friend Class DestAppPowerPoint
         Name = AppName
         GUID = "{91493440-5A91-11CF-8700-00AA0060263B}"
         ProcessName = "POWERPNT"
-        Document = "Presentation"
         DefaultTemplateExtension = "potx"
         ' "|" is the separator FileDialog.Filter uses between parts. The first entry, all
         ' acceptable files, is the one a dialog shows first by default.
@@ -240,10 +239,9 @@ Friend Class DestAppPowerPoint
             Optional caller As Integer = 0) As Boolean
         Try
             ' Start the hosting application, open the documnent
-            Dim appType As Type = Type.GetTypeFromProgID("PowerPoint.Application")
-            ' An unregistered ProgID gives Nothing for appType, and CreateInstance then throws.
-            ' That case ends in the Catch below, not in the Nothing check.
-            Application = Activator.CreateInstance(appType)
+            ' An unregistered ProgID makes CreateObject throw. That case ends in the Catch below,
+            ' not in the Nothing check.
+            Application = CreateObject("PowerPoint.Application")
             If Application Is Nothing Then
                 Return False
             End If
@@ -321,9 +319,7 @@ Friend Class DestAppPowerPoint
             As Boolean
         Try
             ' Start the hosting application, open the document
-            Dim appType As Type
-            appType = Type.GetTypeFromProgID("PowerPoint.Application")
-            Application = Activator.CreateInstance(appType)
+            Application = CreateObject("PowerPoint.Application")
             If Application Is Nothing Then
                 Throw New DocumentCreationException("")
             End If
@@ -445,9 +441,9 @@ Friend Class DestAppPowerPoint
 
 
     Friend Overrides Sub Quit(Optional appIsHidden As Boolean = False)
-        ' The add-in is disconnected while PowerPoint is still running, before Quit ends the
-        ' process. appIsHidden is not read.
-        Addin.Connect = False
+        ' The add-in, when there is one, is disconnected while PowerPoint is still running, before
+        ' Quit ends the process. appIsHidden is not read.
+        If Addin IsNot Nothing Then Addin.Connect = False
         Application.GetType.InvokeMember("Quit", System.Reflection.BindingFlags.Instance Or
             System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.InvokeMethod, Nothing,
                  Application, Nothing)

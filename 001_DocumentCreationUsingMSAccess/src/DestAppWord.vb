@@ -65,7 +65,6 @@ Friend Class DestAppWord
 		Name = AppName
 		ProcessName = "WINWORD"
 		GUID = "{00020905-0000-0000-C000-000000000046}" 'GuidAttribute
-		Document = "Document"
 		DefaultTemplateExtension = "dotx"
 		' Filters are joined with "|", the separator a Windows Forms dialog filter string uses.
 		TemplateBasedOnFilter = String.Join("|", _basedOnFilters)
@@ -271,8 +270,7 @@ Friend Class DestAppWord
 	''' </summary>
 	Friend Overrides Function OpenTemplate(ByVal templateFile As String, ByVal temporaryFile As String, ByVal xml As System.Xml.Linq.XDocument, Optional ByVal visible As Boolean = True, Optional ByVal caller As Int32 = 0) As Boolean
 		Try
-			Dim t As Type = Type.GetTypeFromProgID("Word.Application")
-			Application = Activator.CreateInstance(t)
+			Application = CreateObject("Word.Application")
 			If Application IsNot Nothing Then
 				GetCOMAddIn(Application)
 				If Addin IsNot Nothing Then
@@ -326,8 +324,7 @@ Friend Class DestAppWord
 		Dim objTemplateIsBasedOnValue As Boolean
 
 		Try
-			Dim t As Type = Type.GetTypeFromProgID("Word.Application")
-			Application = Activator.CreateInstance(t)
+			Application = CreateObject("Word.Application")
 			If Application IsNot Nothing Then
 				' Filters are read from Word once and kept for later calls.
 				If FileDialogFilters Is Nothing Then

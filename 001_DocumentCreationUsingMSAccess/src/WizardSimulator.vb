@@ -86,8 +86,8 @@ Friend Class WizardSimulator
         Dim addIn As Object = Nothing
         Dim addInObject As Object = Nothing
         Try
-            appType = Type.GetTypeFromProgID("Word.Application")
-            app = Activator.CreateInstance(appType)
+            app = CreateObject("Word.Application")
+            appType = app.GetType()
             ' If no instance is created, the whole block is skipped and the ButtonNext check below
             ' decides whether to go on.
             If app IsNot Nothing Then

@@ -64,6 +64,4 @@ namespace Microsoft.Office.Core
         public FileDialogFilters Filters { get; } = new FileDialogFilters();
         public FileDialog(MsoFileDialogType type) => DialogType = type;
     }
-
-    public class CustomTaskPane { }
 }

@@ -1,0 +1,116 @@
+Imports System.Runtime.InteropServices
+Imports Extensibility
+Imports Microsoft.Office.Core
+
+''' <summary>
+''' The DestApp side of the template-designer hand-off, against the Office stand-ins.
+''' </summary>
+Public Class DestAppTests
+
+    <Theory>
+    <InlineData("Word", "dotx")>
+    <InlineData("Excel", "xltx")>
+    Public Sub CreateThenOpenTemplateSavesItAndHandsTheDesignerItsParameters(appName As String, extension As String)
+        Using host As New AccessTestHost()
+            Dim template = Path.Combine(host.Folder, "Letter." & extension)
+            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
+            ' The wizard makes its DestApp the current one; bookmark names follow its rules.
+            DestApp.Current = DestApp.GetAppByName(appName)
+            Dim xml = XML2DestApp.CreateXDocument("Customers", "Table", AccessHelper.GetFields("Customers"))
+            DesignerDouble.Calls.Clear()
+            Dim created As Boolean
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() created = DestApp.Current.CreateTemplate(Nothing, template, resultFile, "", xml, visible:=False)))
+            Assert.True(created)
+            Assert.True(File.Exists(template))
+            Assert.Equal({appName & "TemplateDesigner.Connect connected", "TempFile=" & resultFile, "NewTemplate=1", "XML=" & xml.ToString(), "HasLicenseKey=0", "ShowTaskPane"}, DesignerDouble.Calls)
+
+            DesignerDouble.Calls.Clear()
+            Dim opened As Boolean
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() opened = DestApp.GetAppByName(appName).OpenTemplate(template, resultFile, xml, visible:=False)))
+            Assert.True(opened)
+            Assert.DoesNotContain("NewTemplate=1", DesignerDouble.Calls)
+            Assert.Contains("ShowTaskPane", DesignerDouble.Calls)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MissingDesignerIsReportedWithItsMessage()
+        Using host As New AccessTestHost()
+            Dim created As Boolean = True
+            Dim messages = AccessTestHost.MessagesOf(Sub() created = New DestAppPowerPoint().CreateTemplate(Nothing, Path.Combine(host.Folder, "Slides.potx"), Path.Combine(host.Folder, "r.tmp"), "", New XDocument(New XElement("Table")), visible:=False))
+            Assert.False(created)
+            Assert.Contains("PowerPoint Template Designer is not installed!", messages.Single())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FiltersKeepTheirOneBasedIndex()
+        Using host As New AccessTestHost()
+            Dim filters = DestApp.GetFilters(CreateObject("Word.Application"))
+            Assert.Equal(1, filters(0).Index)
+            Assert.Equal("Word Document", filters(0).Description)
+            Assert.Equal(filters.Count, filters.Last().Index)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OutlookIsSupportedAndFillsTheContactsFromItsContacts()
+        Using host As New AccessTestHost()
+            Dim contacts = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Outlook", "contacts.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(contacts))
+            File.WriteAllText(contacts, "<contacts><contact email1=""zoe@example.com"" email2=""anna@example.com"" /><contact folder=""30"" email1=""bob@example.com"" /></contacts>")
+            Try
+                Assert.Empty(AccessTestHost.MessagesOf(Sub() Assert.True(DestAppOutlook.IsOutlookSupported())))
+                Dim outlook As New DestAppOutlook()
+                Dim until = DateTime.Now.AddSeconds(10)
+                While outlook.Emails.Count = 0 AndAlso DateTime.Now < until
+                    Application.DoEvents()
+                End While
+                Assert.Equal({"anna@example.com", "bob@example.com", "zoe@example.com"}, outlook.Emails)
+            Finally
+                File.Delete(contacts)
+            End Try
+        End Using
+    End Sub
+End Class
+
+''' <summary>
+''' Plays a template designer add-in for the Word and Excel stand-ins and records what 001 hands it.
+''' </summary>
+Public MustInherit Class DesignerDouble
+    Implements IDTExtensibility2
+
+    Friend Shared ReadOnly Calls As New List(Of String)
+
+    Public Sub OnConnection(Application As Object, ConnectMode As ext_ConnectMode, AddInInst As Object, ByRef custom As Array) Implements IDTExtensibility2.OnConnection
+        CType(AddInInst, COMAddIn).Object = Me
+        Calls.Add(CType(AddInInst, AddIn).ProgId & " connected")
+    End Sub
+
+    Public Sub AddParameter(name As String, value As String)
+        Calls.Add(name & "=" & value)
+    End Sub
+
+    Public Sub ShowTaskPane()
+        Calls.Add("ShowTaskPane")
+    End Sub
+
+    Public Sub OnDisconnection(RemoveMode As ext_DisconnectMode, ByRef custom As Array) Implements IDTExtensibility2.OnDisconnection
+    End Sub
+    Public Sub OnAddInsUpdate(ByRef custom As Array) Implements IDTExtensibility2.OnAddInsUpdate
+    End Sub
+    Public Sub OnStartupComplete(ByRef custom As Array) Implements IDTExtensibility2.OnStartupComplete
+    End Sub
+    Public Sub OnBeginShutdown(ByRef custom As Array) Implements IDTExtensibility2.OnBeginShutdown
+    End Sub
+End Class
+
+<ProgId("WordTemplateDesigner.Connect")>
+Public Class WordDesignerDouble
+    Inherits DesignerDouble
+End Class
+
+<ProgId("ExcelTemplateDesigner.Connect")>
+Public Class ExcelDesignerDouble
+    Inherits DesignerDouble
+End Class
