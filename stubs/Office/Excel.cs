@@ -46,16 +46,9 @@ namespace Microsoft.Office.Interop.Excel
         public void Quit() => QuitHost();
     }
 
-    public class Workbooks : IEnumerable
+    public class Workbooks : HostDocuments<Workbook>
     {
-        readonly Application _app;
-        readonly List<Workbook> _items = new List<Workbook>();
-        int _added;
-        internal Workbooks(Application app) => _app = app;
-        internal IEnumerable<Workbook> Items => _items.Where(d => !d.IsClosed);
-
-        public int Count => Items.Count();
-        public IEnumerator GetEnumerator() => Items.ToList().GetEnumerator();
+        internal Workbooks(Application app) : base(app) { }
 
         public Workbook Open(object Filename, object UpdateLinks = null, object ReadOnly = null, object Format = null, object Password = null,
             object WriteResPassword = null, object IgnoreReadOnlyRecommended = null, object Origin = null, object Delimiter = null,
@@ -63,21 +56,14 @@ namespace Microsoft.Office.Interop.Excel
             object CorruptLoad = null)
         {
             string file = System.IO.Path.GetFullPath(Convert.ToString(Filename));
-            return Add(new Workbook(_app, file, HostDocument.Read(file)));
+            return AddDocument(new Workbook((Application)App, file, HostDocument.Read(file)));
         }
 
         /// <summary>A new workbook, with the content of the template when one is given.</summary>
         public Workbook Add(object Template = null)
         {
             string template = Template as string;
-            return Add(new Workbook(_app, "Book" + ++_added, template == null ? null : HostDocument.Read(template)) { IsSaved = false });
-        }
-
-        Workbook Add(Workbook workbook)
-        {
-            _items.Add(workbook);
-            _app.Refresh();
-            return workbook;
+            return AddDocument(new Workbook((Application)App, NextName("Book"), template == null ? null : HostDocument.Read(template)) { IsSaved = false });
         }
     }
 
@@ -97,8 +83,6 @@ namespace Microsoft.Office.Interop.Excel
             object ReadOnlyRecommended = null, object CreateBackup = null, object AccessMode = null, object ConflictResolution = null,
             object AddToMru = null, object TextCodepage = null, object TextVisualLayout = null, object Local = null)
             => Write(Convert.ToString(Filename ?? FullName));
-
-        public void Save() => Write(FullName);
 
         public void Close(object SaveChanges = null, object Filename = null, object RouteWorkbook = null)
         {

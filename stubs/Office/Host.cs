@@ -112,6 +112,8 @@ namespace Microsoft.Office.Core
             catch (System.Xml.XmlException) { return null; }
         }
 
+        public void Save() => Write(FullName);
+
         internal void Write(string file)
         {
             Directory.CreateDirectory(System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(file)));
@@ -139,6 +141,29 @@ namespace Microsoft.Office.Core
         {
             IsClosed = true;
             HostApp.Refresh();
+        }
+    }
+
+    /// <summary>An application's open documents (closed ones drop out), 1-based as in Office.</summary>
+    public abstract class HostDocuments<T> : IEnumerable where T : HostDocument
+    {
+        readonly List<T> _items = new List<T>();
+        int _added;
+        protected HostDocuments(HostApplication app) => App = app;
+        protected HostApplication App { get; }
+        internal IEnumerable<T> Items => _items.Where(d => !d.IsClosed);
+
+        public int Count => Items.Count();
+        public IEnumerator GetEnumerator() => Items.ToList().GetEnumerator();
+
+        /// <summary>The name of a new, unsaved document: Document1, Book2...</summary>
+        protected string NextName(string prefix) => prefix + ++_added;
+
+        protected T AddDocument(T document)
+        {
+            _items.Add(document);
+            App.Refresh();
+            return document;
         }
     }
 

@@ -47,33 +47,19 @@ namespace Microsoft.Office.Interop.PowerPoint
         public void Quit() => QuitHost();
     }
 
-    public class Presentations : IEnumerable
+    public class Presentations : HostDocuments<Presentation>
     {
-        readonly Application _app;
-        readonly List<Presentation> _items = new List<Presentation>();
-        int _added;
-        internal Presentations(Application app) => _app = app;
-        internal IEnumerable<Presentation> Items => _items.Where(d => !d.IsClosed);
-
-        public int Count => Items.Count();
-        public IEnumerator GetEnumerator() => Items.ToList().GetEnumerator();
+        internal Presentations(Application app) : base(app) { }
 
         public Presentation Open(string FileName, MsoTriState ReadOnly = MsoTriState.msoFalse, MsoTriState Untitled = MsoTriState.msoFalse, MsoTriState WithWindow = MsoTriState.msoTrue)
         {
             string file = System.IO.Path.GetFullPath(FileName);
             var content = HostDocument.Read(file);
-            return Add(new Presentation(_app, Untitled == MsoTriState.msoTrue ? "Presentation" + ++_added : file, content));
+            return AddDocument(new Presentation((Application)App, Untitled == MsoTriState.msoTrue ? NextName("Presentation") : file, content));
         }
 
         public Presentation Add(MsoTriState WithWindow = MsoTriState.msoTrue)
-            => Add(new Presentation(_app, "Presentation" + ++_added, null) { IsSaved = false });
-
-        Presentation Add(Presentation presentation)
-        {
-            _items.Add(presentation);
-            _app.Refresh();
-            return presentation;
-        }
+            => AddDocument(new Presentation((Application)App, NextName("Presentation"), null) { IsSaved = false });
     }
 
     public class Presentation : HostDocument
@@ -89,8 +75,6 @@ namespace Microsoft.Office.Interop.PowerPoint
         }
 
         public void SaveAs(string FileName, object FileFormat = null, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed) => Write(FileName);
-
-        public void Save() => Write(FullName);
 
         public void Close() => CloseDocument();
     }

@@ -48,17 +48,10 @@ namespace Microsoft.Office.Interop.Word
         public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) => QuitHost();
     }
 
-    public class Documents : IEnumerable
+    public class Documents : HostDocuments<Document>
     {
-        readonly Application _app;
-        readonly List<Document> _items = new List<Document>();
-        int _added;
-        internal Documents(Application app) => _app = app;
-        internal IEnumerable<Document> Items => _items.Where(d => !d.IsClosed);
-
-        public int Count => Items.Count();
+        internal Documents(Application app) : base(app) { }
         public Document Item(object Index) => Index is string s ? Items.First(d => d.FullName == s || d.Name == s) : Items.ElementAt(Convert.ToInt32(Index) - 1);
-        public IEnumerator GetEnumerator() => Items.ToList().GetEnumerator();
 
         public Document Open(object FileName, object ConfirmConversions = null, object ReadOnly = null, object AddToRecentFiles = null,
             object PasswordDocument = null, object PasswordTemplate = null, object Revert = null, object WritePasswordDocument = null,
@@ -66,21 +59,14 @@ namespace Microsoft.Office.Interop.Word
             object OpenAndRepair = null, object DocumentDirection = null, object NoEncodingDialog = null, object XMLTransform = null)
         {
             string file = System.IO.Path.GetFullPath(Convert.ToString(FileName));
-            return Add(new Document(_app, file, HostDocument.Read(file)));
+            return AddDocument(new Document((Application)App, file, HostDocument.Read(file)));
         }
 
         /// <summary>A new document, with the content of the template when one is given.</summary>
         public Document Add(object Template = null, object NewTemplate = null, object DocumentType = null, object Visible = null)
         {
             string template = Template as string;
-            return Add(new Document(_app, "Document" + ++_added, template == null ? null : HostDocument.Read(template)) { IsSaved = false });
-        }
-
-        Document Add(Document document)
-        {
-            _items.Add(document);
-            _app.Refresh();
-            return document;
+            return AddDocument(new Document((Application)App, NextName("Document"), template == null ? null : HostDocument.Read(template)) { IsSaved = false });
         }
     }
 
@@ -101,8 +87,6 @@ namespace Microsoft.Office.Interop.Word
             object SaveNativePictureFormat = null, object SaveFormsData = null, object SaveAsAOCELetter = null, object Encoding = null,
             object InsertLineBreaks = null, object AllowSubstitutions = null, object LineEnding = null, object AddBiDiMarks = null)
             => Write(Convert.ToString(FileName ?? FullName));
-
-        public void Save() => Write(FullName);
 
         public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
         {
