@@ -1,3 +1,4 @@
+Imports System.IO.MemoryMappedFiles
 Imports System.Runtime.InteropServices
 Imports Extensibility
 Imports Microsoft.Office.Core
@@ -72,6 +73,56 @@ Public Class DestAppTests
             End Try
         End Using
     End Sub
+    <Fact>
+    Public Sub HiddenHtmlDesignerGetsEightFieldsEachPathQuotedOnceAndTheCatalogueInAMemoryMap()
+        Using host As New AccessTestHost()
+            Dim html As New DestAppHTML() With {.Preferences = New Preferences()}
+            Dim basedOn = Path.Combine(host.Folder, "my page.html")
+            File.WriteAllText(basedOn, "<html></html>")
+            Dim newTemplate = Path.Combine(host.Folder, "New page.html")
+            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
+            Dim xml As New XDocument(New XElement("Table", New XAttribute("n", "Customers")))
+            Dim fields = DesignerArguments(host, html, Function() html.CreateTemplate(Nothing, newTemplate, resultFile, basedOn, xml, visible:=False))
+            Assert.Equal({"", newTemplate, resultFile, basedOn}, fields.Take(4))
+            Assert.Equal({"1", "0"}, fields.Skip(6))
+            Using map = MemoryMappedFile.OpenExisting(fields(4)), reader As New StreamReader(map.CreateViewStream(0, CLng(fields(5))), System.Text.Encoding.UTF8)
+                Assert.Equal(xml.ToString(), reader.ReadToEnd().Trim())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub OutlookDesignerStartsANewMailFromEmailBodyInTheTemplateFolder()
+        Using host As New AccessTestHost()
+            Dim prefs As New Preferences()
+            prefs.TemplateFolder = host.Folder
+            Dim outlook As New DestAppOutlook() With {.Preferences = prefs}
+            Dim newTemplate = Path.Combine(host.Folder, "Mail.html")
+            Dim fields = DesignerArguments(host, outlook.DestAppHTML, Function() outlook.CreateTemplate(Nothing, newTemplate, Path.Combine(host.Folder, "r.tmp"), "", New XDocument(New XElement("Form"))))
+            Assert.Equal(Path.Combine(host.Folder, "EmailBody.html"), fields(3))
+            Assert.Equal({"", "1"}, fields.Skip(6))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Starts the designer through the action, with a script in place of the designer program that
+    ''' writes each argument it gets on a line; returns the ";" fields of its single argument.
+    ''' </summary>
+    Private Shared Function DesignerArguments(host As AccessTestHost, html As DestAppHTML, start As Func(Of Boolean)) As String()
+        Dim argumentsFile = Path.Combine(host.Folder, "arguments.txt")
+        html.HTMLEditor = Path.Combine(host.Folder, "designer.sh")
+        File.WriteAllText(html.HTMLEditor, "#!/bin/sh" & vbLf & "printf '%s\n' ""$@"" > """ & argumentsFile & """" & vbLf)
+        Process.Start("chmod", "+x """ & html.HTMLEditor & """").WaitForExit()
+        Dim started As Boolean
+        Assert.Empty(AccessTestHost.MessagesOf(Sub() started = start()))
+        Assert.True(started)
+        Dim until = DateTime.Now.AddSeconds(10)
+        While Not File.Exists(argumentsFile) AndAlso DateTime.Now < until
+            Threading.Thread.Sleep(50)
+        End While
+        Threading.Thread.Sleep(100)
+        Return File.ReadAllLines(argumentsFile).Single().Split(";"c)
+    End Function
 End Class
 
 ''' <summary>
