@@ -334,6 +334,7 @@ namespace Microsoft.Office.Core
             Controls.Add(_panes);
             Controls.Add(buttons);
             Controls.Add(_document);
+            RefreshView();
         }
 
         public int Hwnd => Handle.ToInt32();
@@ -359,6 +360,7 @@ namespace Microsoft.Office.Core
         {
             var doc = _app.ActiveHostDocument;
             _document.Text = doc == null ? "" : doc.FullName + (doc.IsSaved ? "" : " *");
+            Text = doc == null ? _app.Name : doc.Name + " - " + _app.Name;
             _panes.Controls.Clear();
             var visible = _app.TaskPanes.Where(p => p.Visible).ToList();
             _panes.Width = visible.Sum(p => p.Width);
