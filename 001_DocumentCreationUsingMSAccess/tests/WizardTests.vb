@@ -1,0 +1,39 @@
+Imports Microsoft.Vbe.Interop
+
+''' <summary>
+''' The document-creation process: DocumentCreationWizard.Execute writes the VBA procedure and its
+''' attributes line into the database, as Finish hands it on.
+''' </summary>
+Public Class WizardTests
+
+    Private Shared Function SavedModule(host As AccessTestHost, name As String) As String
+        Return File.ReadAllText(Path.ChangeExtension(host.Database, ".modules") & "/" & name & ".bas")
+    End Function
+
+    <Theory>
+    <InlineData("Word", "Customers", 1)>
+    Public Sub ExecuteWritesTheProcessAndItsAttributes(appName As String, objectName As String, objectType As Integer)
+        Using host As New AccessTestHost()
+            Dim app = DestApp.GetAppByName(appName)
+            DestApp.Current = app
+            Dim elements = AccessHelper.GetFields(objectName)
+            Dim wizard As New DocumentCreationWizard() With {
+                .DestinationApplication = app,
+                .ProcedureNameSingleRecord = "CreateLetter_Current", .FriendlyNameSingleRecord = "Letter (current record)",
+                .ProcedureNameAllRecords = "CreateLetter_All", .FriendlyNameAllRecords = "Letter (all records)",
+                .TemplateFile = Path.Combine(host.Folder, "Letter.dotx"),
+                .ObjectType = CType(objectType, DocumentProcessCreatorCore.AccessObjectType), .ObjectName = objectName, .UseDatasheet = True,
+                .Elements = elements, .AllElements = elements,
+                .SaveCreatedDocument = True, .CloseDocumentAfterSaving = True,
+                .SaveAsType = app.SaveAsDocumentTypes(0),
+                .CurrentProjectPath = host.Folder}
+            Dim messages = AccessTestHost.MessagesOf(Sub() Assert.True(wizard.Execute()))
+            Assert.Empty(messages)
+            Dim code = SavedModule(host, "DocumentCreation" & appName)
+            Assert.Contains("Public Function CreateLetter_Current(", code)
+            Assert.Contains("Public Function CreateLetter_All(", code)
+            Dim attributes = host.App.VBE.ActiveVBProject.VBComponents.Item("DocumentCreationAttributes").CodeModule.ToString()
+            Assert.Contains("ite(1) = ""CreateLetter_All"": ite(2) = ""Letter (all records)"": ite(3) = acTable", attributes)
+        End Using
+    End Sub
+End Class
