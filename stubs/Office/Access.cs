@@ -220,9 +220,13 @@ namespace Microsoft.Office.Interop.Access
         internal Application App;
         public void OpenTable(string TableName, AcView View = AcView.acViewNormal, AcOpenDataMode DataMode = AcOpenDataMode.acEdit) => App.Open(AcObjectType.acTable, TableName, View == AcView.acViewDesign ? AcCurrentView.acCurViewDesign : AcCurrentView.acCurViewDatasheet);
         public void OpenQuery(string QueryName, AcView View = AcView.acViewNormal, AcOpenDataMode DataMode = AcOpenDataMode.acEdit) => App.Open(AcObjectType.acQuery, QueryName, AcCurrentView.acCurViewDatasheet);
-        public void OpenForm(string FormName, AcFormView View = AcFormView.acNormal, object FilterName = null, object WhereCondition = null, object DataMode = null, object WindowMode = null, object OpenArgs = null)
-            => App.Open(AcObjectType.acForm, FormName, View == AcFormView.acDesign ? AcCurrentView.acCurViewDesign : View == AcFormView.acFormDS ? AcCurrentView.acCurViewDatasheet : AcCurrentView.acCurViewFormBrowse);
-        public void Close(AcObjectType ObjectType = AcObjectType.acDefault, string ObjectName = "", object Save = null) => App.CloseObject(ObjectType, ObjectName);
+        /// <summary>Late-bound callers pass the view as any number, as to Access's Variant.</summary>
+        public void OpenForm(string FormName, object View = null, object FilterName = null, object WhereCondition = null, object DataMode = null, object WindowMode = null, object OpenArgs = null)
+        {
+            var view = (AcFormView)Convert.ToInt32(View ?? 0);
+            App.Open(AcObjectType.acForm, FormName, view == AcFormView.acDesign ? AcCurrentView.acCurViewDesign : view == AcFormView.acFormDS ? AcCurrentView.acCurViewDatasheet : AcCurrentView.acCurViewFormBrowse);
+        }
+        public void Close(object ObjectType = null, string ObjectName = "", object Save = null) => App.CloseObject((AcObjectType)Convert.ToInt32(ObjectType ?? -1), ObjectName);
         /// <summary>Saving a module writes its text beside the database file.</summary>
         public void Save(AcObjectType ObjectType = AcObjectType.acDefault, string ObjectName = "") => App.SaveObject(ObjectType, ObjectName);
     }
