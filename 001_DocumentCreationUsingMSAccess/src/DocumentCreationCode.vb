@@ -297,7 +297,7 @@ Public Class TestGenerator
             lines.Add(New String(vbTab, 3) & ".DestinationApplication = " & DestinationApplication & ",")
             lines.Add(New String(vbTab, 3) & ".ObjectName = """ & .ObjectName & """,")
             lines.Add(New String(vbTab, 3) & ".ObjectType = DocumentProcessCreatorCore.AccessObjectType." & .ObjectType.ToString & ",")
-            lines.Add(New String(vbTab, 3) & ".TepmplateFile = """ & .TemplateFile & """,")
+            lines.Add(New String(vbTab, 3) & ".TemplateFile = """ & .TemplateFile & """,")
             ' Only the name pair matching ProcedureName is written. If none matches, neither
             ' pair is.
             If ProcedureName = Wizard.ProcedureNameSingleRecord Then

@@ -301,9 +301,9 @@ Partial Public Class DocumentCreationProcessWizard
       End If
     End Using
     If filenames IsNot Nothing Then
-      If Not ListBoxAttachments.Items.Contains(filenames) Then
-        ListBoxAttachments.Items.AddRange(filenames)
-      End If
+      For Each filename As String In filenames
+        If Not ListBoxAttachments.Items.Contains(filename) Then ListBoxAttachments.Items.Add(filename)
+      Next
     End If
   End Sub
 

@@ -31,6 +31,15 @@ Partial Public Class DocumentCreationProcessWizard
             panels(i).Visible = (i = _currentWizardPageIndex)
         Next
         AddVisitedPage(_currentWizardPageIndex)
+        ' The name pages start with the default names of the processes.
+        If _currentWizardPageIndex >= WizardPageIndex.SingleRecord AndAlso _currentWizardPageIndex <= WizardPageIndex.SelectedRecords Then
+            SetProcedureName()
+            Dim i As Integer = _currentWizardPageIndex - WizardPageIndex.SingleRecord
+            Dim nameBox As TextBox = {TextBoxProcedureNameSingleRecord, TextBoxProcedureNameAllRecords, TextBoxProcedureNameSelectedRecords}(i)
+            Dim friendlyBox As TextBox = {TextBoxFriendlyNameSingleRecord, TextBoxFriendlyNameAllRecords, TextboxFriendlyNameSelectedRecords}(i)
+            If nameBox.Text.Trim().Length = 0 Then nameBox.Text = _procedureName(i)
+            If friendlyBox.Text.Trim().Length = 0 Then friendlyBox.Text = _friendlyName(i)
+        End If
         ButtonNext.Text = If(_currentWizardPageIndex = WizardPageIndex.Code, "Finish", "Next")
         EnableNextPrevious()
     End Sub
@@ -143,12 +152,100 @@ Partial Public Class DocumentCreationProcessWizard
     End Sub
 
     ''' <summary>
+    ''' Fills the lists and defaults: existing procedures and processes, recent templates, the
+    ''' template folder and save defaults from the preferences, the save-as types, the objects.
+    ''' </summary>
+    Private Sub DocumentCreationProcessWizard_Load(sender As Object, e As EventArgs) Handles Me.Load
+        Try
+            For Each moduleName As String In AccessHelper.StandardModules()
+                _existingProcedures.AddRange(AccessHelper.ModuleProcedures(moduleName, False))
+            Next
+            If AccessHelper.ProcedureExists("ProcedureAttributes") Then
+                _procedures = AccessHelper.Run("ProcedureAttributes")
+                _proceduresCount = CInt(_procedures.GetType().InvokeMember("Count", Reflection.BindingFlags.InvokeMethod, Nothing, _procedures, Nothing))
+                For i = 1 To _proceduresCount
+                    ListBoxProcedures.Items.Add(_procedures.GetType().InvokeMember("Item", Reflection.BindingFlags.InvokeMethod, Nothing, _procedures, New Object() {i})(ProcedureAttributes.Attribute.FriendlyName))
+                Next
+            End If
+        Catch ex As DocumentCreationException
+            ' No process has been recorded yet.
+        Catch ex As Exception
+            Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
+        End Try
+        If File.Exists(_lastUsedTemplatesFile) Then
+            _templates.AddRange(File.ReadAllLines(_lastUsedTemplatesFile).Where(Function(t) File.Exists(t)))
+            ComboBoxBasedOn.Items.AddRange(_templates.ToArray())
+        End If
+        TextBoxTemplateFolder.Text = _prefs.TemplateFolder
+        TextBoxSuffix.Text = _prefs.Suffix
+        TextBoxCodeSpecifyFolder.Text = _prefs.DocumentFolder
+        CheckBoxSaveDocuments.Checked = _prefs.SaveDocuments
+        CheckBoxOverwriteExisting.Checked = _prefs.Overwrite
+        CheckBoxRecordDocuments.Checked = _prefs.RecordDocument
+        CheckBoxCreateMacroSingle.Checked = _prefs.CreateMacro
+        CheckBoxCreateMacroAll.Checked = _prefs.CreateMacro
+        CheckBoxCreateMacroSelected.Checked = _prefs.CreateMacro
+        ListBoxSaveAsType.Items.Clear()
+        ListBoxSaveAsType.Items.AddRange(_destApp.SaveAsDocumentTypes.ToArray())
+        ProcessingAccess()
+        SelectWizardPage()
+        If AppSettings.UseWizardSimulator() Then
+            Dim simulator As New WizardSimulator()
+            simulator.Run(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Runs the process as a preview: its code goes into module Temp4TOPS, which Close removes.
+    ''' </summary>
+    Private Sub ButtonPreview_Click(sender As Object, e As EventArgs) Handles ButtonPreview.Click
+        SetProcedureName()
+        Dim preview As DocumentCreationWizard = CreateProcess()
+        preview.IsPreview = True
+        preview.OpenVBE = False
+        preview.ProcedureNameSingleRecord = Nothing
+        preview.ProcedureNameAllRecords = Nothing
+        preview.ProcedureNameSelectedRecords = Nothing
+        Dim procedureName As String = _procedureName(If(CheckBoxUseDatasheet.Checked, DocumentProcessCreatorCore.ProcessRecord.Current, DocumentProcessCreatorCore.ProcessRecord.All))
+        If CheckBoxUseDatasheet.Checked Then preview.ProcedureNameSingleRecord = procedureName Else preview.ProcedureNameAllRecords = procedureName
+        If preview.Execute() Then AccessHelper.Application.Run(Helper.NormalizeVBAName(procedureName, 255, "_"))
+    End Sub
+
+    Private Sub ListBoxProcedures_DoubleClick(sender As Object, e As EventArgs) Handles ListBoxProcedures.DoubleClick
+        ButtonAddDocumentToAttachment_Click(sender, e)
+    End Sub
+
+    Private Sub PanelMailRecipients_VisibleChanged(sender As Object, e As EventArgs) Handles PanelMailRecipients.VisibleChanged
+        FillFieldLists()
+    End Sub
+
+    Private Sub PanelSpecifyFilename_VisibleChanged(sender As Object, e As EventArgs) Handles PanelSpecifyFilename.VisibleChanged
+        FillFieldLists()
+    End Sub
+
+    ''' <summary>
+    ''' The fields of the chosen object, by full name, for the recipient, subject, folder and file
+    ''' name expressions.
+    ''' </summary>
+    Private Sub FillFieldLists()
+        Dim names As Object() = _elements.Select(Function(c) CObj(c.FullName)).ToArray()
+        For Each list As ListBox In {ListBoxRecipientsSource, ListBoxSubjectData, ListBoxDataToFolder, ListBoxDataToFilename}
+            list.Items.Clear()
+            list.Items.AddRange(names)
+        Next
+    End Sub
+
+    ''' <summary>
     ''' Builds the process from the pages and writes its code into the database.
     ''' </summary>
     Private Sub Finish()
         If TypeOf _destApp Is DestAppOutlook Then AddMailItem()
         ShowVBE = CheckBoxOpenVBE.Checked
-        Dim wizard As New DocumentCreationWizard() With {
+        CreateProcess().Execute()
+    End Sub
+
+    Private Function CreateProcess() As DocumentCreationWizard
+        Return New DocumentCreationWizard() With {
             .DestinationApplication = _destApp,
             .ProcedureNameSingleRecord = SingleRecordProcedureName,
             .FriendlyNameSingleRecord = SingleRecordFriendlyName,
@@ -179,13 +276,12 @@ Partial Public Class DocumentCreationProcessWizard
             .FileName = If(CheckBoxSpecifyFile.Checked, TextBoxCodeSpecifyFilename.Text.Trim(), Nothing),
             .CloseDocumentAfterSaving = CheckBoxCloseDocuments.Checked,
             .RecordDocuments = CheckBoxRecordDocuments.Checked,
-            .SaveAsType = If(CheckBoxSpecifyType.Checked, TryCast(ListBoxSaveAsType.SelectedItem, SaveAsType), Nothing),
+            .SaveAsType = If(TryCast(ListBoxSaveAsType.SelectedItem, SaveAsType), _destApp.SaveAsDocumentTypes.FirstOrDefault()),
             .FilterIndex = _filterIndex,
             .CloseIntermediate = CheckBoxCloseIntermediate.Checked,
             .DeleteIntermediate = CheckBoxDeleteIntermediate.Checked,
             .OpenExportedDocument = CheckBoxOpenExportedDocument.Checked,
             .CurrentProjectPath = AccessHelper.Application.CurrentProject.Path
         }
-        wizard.Execute()
-    End Sub
+    End Function
 End Class

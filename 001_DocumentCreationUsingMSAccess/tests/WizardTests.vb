@@ -48,4 +48,62 @@ Public Class WizardTests
             Assert.Contains("ite(1) = ""CreateLetter_All"": ite(2) = ""Letter (all records)"": ite(3) = ac" & CType(objectType, DocumentProcessCreatorCore.AccessObjectType).ToString() & ": ite(4) = """ & objectName & """", attributes)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub WizardWalksItsPagesTakesTheDesignerResultAndFinishWritesTheProcess()
+        Using host As New AccessTestHost()
+            Using wizard As New DocumentCreationProcessWizard(New DestAppWord())
+            wizard.Show()
+            wizard.TabControlAccess.SelectedIndex = 1
+            wizard.ListBoxObjects.SelectedItem = "Customers"
+            wizard.CheckBoxUseDatasheet.Checked = True
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelTemplate.Visible, "template page")
+            Assert.False(wizard.ButtonNext.Enabled)
+
+            ' The designer's result: the template, then the chosen fields.
+            Dim template = Path.Combine(host.Folder, "Letter.dotx")
+            File.WriteAllText(template, "<document />")
+            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
+            wizard.SetTempFile(resultFile)
+            File.WriteAllLines(resultFile, {template, "FirstName", "LastName"})
+            Dim until = DateTime.Now.AddSeconds(10)
+            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
+                Application.DoEvents()
+            End While
+            Assert.True(wizard.ButtonNext.Enabled, "designer result read")
+
+            wizard.CheckBoxSingle.Checked = True
+            wizard.ButtonNext.PerformClick()
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSingleRecord.Visible, "single record page")
+            Assert.Equal("CreateCustomers_Current", wizard.TextBoxProcedureNameSingleRecord.Text)
+            wizard.ButtonPrevious.PerformClick()
+            Assert.True(wizard.PanelSingleOrMultiple.Visible, "previous page")
+            wizard.ButtonNext.PerformClick()
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSaveAsChoice.Visible, "save as page")
+            wizard.CheckBoxSaveDocuments.Checked = True
+            wizard.CheckBoxOverwriteExisting.Checked = False
+            wizard.CheckBoxUseSaveAsDialog.Checked = False
+            wizard.CheckBoxSpecifyType.Checked = False
+            wizard.CheckBoxSpecifyFolder.Checked = False
+            wizard.CheckBoxSpecifyFile.Checked = False
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSaveAsNoAutomaticOverwriting.Visible, "overwriting page")
+            wizard.RadioButtonSuffixed.Checked = True
+            wizard.TextBoxSuffix.Text = "_copy"
+            Assert.Contains("Having a # for the number Is required.", AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()).Single())
+            wizard.TextBoxSuffix.Text = "_#"
+            wizard.ButtonNext.PerformClick()
+            Assert.Equal("Finish", wizard.ButtonNext.Text)
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()))
+
+            Dim code = SavedModule(host, "DocumentCreationWord")
+            Assert.Contains("Public Function CreateCustomers_Current(", code)
+            Assert.Contains("Bookmark:=""FirstName""", code)
+            Assert.DoesNotContain("Bookmark:=""Email""", code)
+            End Using
+        End Using
+    End Sub
 End Class
