@@ -48,10 +48,16 @@ Friend Class AccessTestHost
     ''' Runs the action and closes each message box it shows with the given answer; returns their
     ''' texts.
     ''' </summary>
-    Friend Shared Function MessagesOf(action As Action, Optional answer As DialogResult = DialogResult.OK) As List(Of String)
+    Friend Shared Function MessagesOf(action As Action, Optional answer As DialogResult = DialogResult.OK, Optional dialog As Action(Of Form) = Nothing) As List(Of String)
         Dim texts As New List(Of String)
+        Dim answered As New List(Of Form)
         Using timer As New Timer() With {.Interval = 50}
             AddHandler timer.Tick, Sub()
+                                       ' A dialog of the add-in is answered once, by the caller's action.
+                                       For Each shown As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal AndAlso f.GetType().Name <> "MessageBoxForm" AndAlso Not answered.Contains(f)).ToList()
+                                           answered.Add(shown)
+                                           If dialog IsNot Nothing Then dialog(shown)
+                                       Next
                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
                                            Dim fields = box.GetType().GetFields(BindingFlags.Instance Or BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(String))
                                            texts.Add(String.Join(" | ", fields.Select(Function(f) CStr(f.GetValue(box)))))
