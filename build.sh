@@ -10,12 +10,14 @@ export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
 projects=(
   stubs/Office/Office.csproj
   001_DocumentCreationUsingMSAccess/src/DocumentCreationUsingMSAccess.vbproj
+  003_ExcelTemplateDesigner/src/ExcelTemplateDesigner.csproj
   006_SetupCustomAction/src/SetupCustomAction.csproj
   examples/SetupHost/SetupHost.csproj
   examples/AccessHost/AccessHost.vbproj
 )
 tests=(
   001_DocumentCreationUsingMSAccess/tests/DocumentCreationUsingMSAccess.Tests.vbproj
+  003_ExcelTemplateDesigner/tests/ExcelTemplateDesigner.Tests.csproj
   006_SetupCustomAction/tests/SetupCustomAction.Tests.csproj
 )
 

@@ -385,7 +385,7 @@ namespace ExcelTemplateDesigner
 
 		}
 
-		void ExcelExitEditMode()
+		internal void ExcelExitEditMode()
 		{
 			if (!isExcelInteractive())
 			{
@@ -433,6 +433,35 @@ namespace ExcelTemplateDesigner
 			CustomTaskPaneCollection = new SharedCustomTaskPaneCollection(inst);
 			CreateTaskPane();
 		}
+
+		/// <summary>
+		/// Called by 001 after AddParameter: reads the licence and new-template flags, notes the
+		/// source workbook, hooks the save and close events once, and shows the pane with the
+		/// catalogue's fields.
+		/// </summary>
+		public void ShowTaskPane()
+		{
+			HasLicenseKey = Arguments[Arguments.CommandLineArgument.HasLicenseKey] == "1";
+			_isNewTemplate = Arguments[Arguments.CommandLineArgument.NewTemplate] == "1";
+			Application excel = office.GetExcel();
+			_sourceDocumentFile = excel.ActiveWorkbook == null ? null : excel.ActiveWorkbook.FullName;
+			if (!_eventsHooked)
+			{
+				excel.WorkbookBeforeSave += WorkbookBeforeSave;
+				excel.WorkbookBeforeClose += WorkbookBeforeClose;
+				_eventsHooked = true;
+			}
+			CreateTaskPane();
+			RootBookmarks.Clear();
+			TableBookmarks.Clear();
+			ColumnBookmarks.Clear();
+			ColumnControls.Clear();
+			_myControl.Connect = this;
+			_myControl.LoadXML(Arguments[Arguments.CommandLineArgument.XML]);
+			_myPane.Visible = true;
+		}
+
+		private bool _eventsHooked;
 
 		private void InvokeShowTaskPane()
 		{

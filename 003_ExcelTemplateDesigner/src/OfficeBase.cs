@@ -47,7 +47,7 @@ namespace ExcelTemplateDesigner
 				{
 					// Name is read by late binding so any host object can be passed; if that
 					// fails, appName stays empty and excel stays null.
-					appName = application.GetType().InvokeMember("Name", BindingFlags.GetProperty | BindingFlags.Public, null, application, null).ToString();
+					appName = application.GetType().InvokeMember("Name", BindingFlags.GetProperty | BindingFlags.Public | BindingFlags.Instance, null, application, null).ToString();
 				}
 				catch { }
 

@@ -64,10 +64,14 @@ namespace Microsoft.Office.Core
 
         internal void Refresh() => _window?.RefreshView();
 
-        /// <summary>Closes the documents without saving, disconnects the add-ins and closes the window.</summary>
+        /// <summary>Closes the documents without saving (each after its BeforeClose event), disconnects the add-ins and closes the window.</summary>
         internal void QuitHost()
         {
-            foreach (var d in OpenDocuments.ToList()) d.CloseDocument();
+            foreach (var d in OpenDocuments.ToList())
+            {
+                BeforeClose(d);
+                d.CloseDocument();
+            }
             ((AddInList)COMAddIns).DisconnectAll(ext_DisconnectMode.ext_dm_HostShutdown);
             var window = _window;
             _window = null;
@@ -79,6 +83,9 @@ namespace Microsoft.Office.Core
         {
             if (_window == window) QuitHost();
         }
+
+        /// <summary>The control that shows the active document in the host window, if the application has one.</summary>
+        internal virtual Control CreateView() => null;
 
         /// <summary>Runs the application's BeforeSave event; false when a handler cancelled.</summary>
         internal abstract bool BeforeSave(HostDocument document, bool saveAsUI);
@@ -112,7 +119,13 @@ namespace Microsoft.Office.Core
             catch (System.Xml.XmlException) { return null; }
         }
 
-        public void Save() => Write(FullName);
+        /// <summary>Saving runs the application's BeforeSave event first; a cancel stops it.</summary>
+        public void Save() => SaveTo(FullName);
+
+        protected void SaveTo(string file)
+        {
+            if (HostApp.BeforeSave(this, false)) Write(file);
+        }
 
         internal void Write(string file)
         {
@@ -121,12 +134,6 @@ namespace Microsoft.Office.Core
             FullName = System.IO.Path.GetFullPath(file);
             IsSaved = true;
             HostApp.Refresh();
-        }
-
-        /// <summary>Save from the host window: BeforeSave, then write.</summary>
-        internal void SaveFromHost()
-        {
-            if (HostApp.BeforeSave(this, false)) Write(FullName);
         }
 
         /// <summary>Close from the host window: BeforeClose, then close.</summary>
@@ -328,19 +335,25 @@ namespace Microsoft.Office.Core
             var close = new Button { Text = "Close" };
             var save = new Button { Text = "Save" };
             close.Click += (s, e) => Close();
-            save.Click += (s, e) => _app.ActiveHostDocument?.SaveFromHost();
+            save.Click += (s, e) => _app.ActiveHostDocument?.Save();
             buttons.Controls.AddRange(new Control[] { close, save });
             Controls.Add(_body);
             Controls.Add(_panes);
             Controls.Add(buttons);
             Controls.Add(_document);
+            View = app.CreateView();
+            if (View != null)
+            {
+                View.Dock = DockStyle.Fill;
+                _body.Controls.Add(View);
+            }
             RefreshView();
         }
 
         public int Hwnd => Handle.ToInt32();
 
-        /// <summary>The area where an application shows its document.</summary>
-        internal Panel Body => _body;
+        /// <summary>The application's view of the active document.</summary>
+        internal Control View { get; }
 
         /// <summary>Closing closes each document (BeforeClose may cancel), then quits the application.</summary>
         protected override void OnFormClosing(FormClosingEventArgs e)
@@ -361,6 +374,7 @@ namespace Microsoft.Office.Core
             var doc = _app.ActiveHostDocument;
             _document.Text = doc == null ? "" : doc.FullName + (doc.IsSaved ? "" : " *");
             Text = doc == null ? _app.Name : doc.Name + " - " + _app.Name;
+            View?.Refresh();
             _panes.Controls.Clear();
             var visible = _app.TaskPanes.Where(p => p.Visible).ToList();
             _panes.Width = visible.Sum(p => p.Width);

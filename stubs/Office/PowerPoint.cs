@@ -74,7 +74,7 @@ namespace Microsoft.Office.Interop.PowerPoint
             set => IsSaved = value != MsoTriState.msoFalse;
         }
 
-        public void SaveAs(string FileName, object FileFormat = null, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed) => Write(FileName);
+        public void SaveAs(string FileName, object FileFormat = null, MsoTriState EmbedTrueTypeFonts = MsoTriState.msoTriStateMixed) => SaveTo(FileName);
 
         public void Close() => CloseDocument();
     }

@@ -86,7 +86,7 @@ namespace Microsoft.Office.Interop.Word
             object AddToRecentFiles = null, object WritePassword = null, object ReadOnlyRecommended = null, object EmbedTrueTypeFonts = null,
             object SaveNativePictureFormat = null, object SaveFormsData = null, object SaveAsAOCELetter = null, object Encoding = null,
             object InsertLineBreaks = null, object AllowSubstitutions = null, object LineEnding = null, object AddBiDiMarks = null)
-            => Write(Convert.ToString(FileName ?? FullName));
+            => SaveTo(Convert.ToString(FileName ?? FullName));
 
         public void Close(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null)
         {

@@ -1,0 +1,85 @@
+using System;
+using System.Drawing;
+using System.Windows.Forms;
+using System.Xml.Linq;
+using exc = Microsoft.Office.Interop.Excel;
+
+namespace ExcelTemplateDesigner
+{
+	/// <summary>
+	/// The task pane's content: the fields of the catalogue as a tree. A field dragged from the
+	/// tree and released over the workbook is dropped at the cell under the pointer, or else at
+	/// the active cell.
+	/// </summary>
+	public class UserControlObjectTree : UserControl
+	{
+		/// <summary>
+		/// Icon keys of the catalogue (the Icon attribute) and the Table/Form fallbacks.
+		/// </summary>
+		static readonly string[] IconKeys = {
+			"control-check-box", "control-bulleted-list", "control-plain-list", "format-date", "format-text",
+			"format-number", "format-currency-dollar", "control-hyperlink", "type-image-web", "type-image",
+			"type-image-local", "document-text", "document-spreadsheet-chart", "OptionGroup", "Table", "Form", "empty" };
+
+		internal TreeView Tree = new TreeView { Dock = DockStyle.Fill, HideSelection = false };
+		internal Connect Connect;
+		readonly ImageList _images = new ImageList();
+
+		public UserControlObjectTree()
+		{
+			foreach (string key in IconKeys)
+			{
+				// Placeholder images: a blank square per key.
+				_images.Images.Add(key, new Bitmap(16, 16));
+			}
+			Tree.ImageList = _images;
+			Tree.ItemDrag += (sender, e) => Tree.DoDragDrop(e.Item, DragDropEffects.Copy);
+			Tree.QueryContinueDrag += Tree_QueryContinueDrag;
+			Controls.Add(Tree);
+		}
+
+		/// <summary>
+		/// Shows the catalogue's fields; the bookmark lists are cleared by the caller first.
+		/// </summary>
+		internal void LoadXML(string xml)
+		{
+			Tree.Nodes.Clear();
+			if (string.IsNullOrEmpty(xml)) return;
+			var loader = new Xml2TreeView { Images = _images.Images };
+			loader.PerformXmlElement(Tree.Nodes, XElement.Parse(xml));
+			Tree.ExpandAll();
+		}
+
+		/// <summary>
+		/// The workbook is not a drop target, so the drop happens when the button is released
+		/// outside the pane.
+		/// </summary>
+		void Tree_QueryContinueDrag(object sender, QueryContinueDragEventArgs e)
+		{
+			if ((e.KeyState & 1) != 0 || e.EscapePressed) return;
+			e.Action = DragAction.Cancel;
+			Point pointer = Cursor.Position;
+			if (!RectangleToScreen(ClientRectangle).Contains(pointer) && Tree.SelectedNode != null)
+			{
+				BeginInvoke(new Action(() => DropNode(Tree.SelectedNode, pointer)));
+			}
+		}
+
+		/// <summary>
+		/// Drops the node at the cell under the screen point, or at the active cell.
+		/// </summary>
+		internal void DropNode(TreeNode node, Point screenPoint)
+		{
+			exc.Application excel = Connect.office.GetExcel();
+			exc.Range cell = null;
+			try
+			{
+				cell = excel.ActiveWindow.RangeFromPoint(screenPoint.X, screenPoint.Y) as exc.Range;
+			}
+			catch { }
+			Connect.ExcelExitEditMode();
+			Connect.ExcelHelper = cell != null ? new ExcelHelper(cell) : new ExcelHelper(excel.ActiveWorkbook);
+			new NodeDropper().NodeDrop(node, excel.ActiveWorkbook);
+		}
+	}
+}
