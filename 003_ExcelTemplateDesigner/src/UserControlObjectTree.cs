@@ -24,6 +24,7 @@ namespace ExcelTemplateDesigner
 		internal TreeView Tree = new TreeView { Dock = DockStyle.Fill, HideSelection = false };
 		internal Connect Connect;
 		readonly ImageList _images = new ImageList();
+		TreeNode _dragged;
 
 		public UserControlObjectTree()
 		{
@@ -33,8 +34,10 @@ namespace ExcelTemplateDesigner
 				_images.Images.Add(key, new Bitmap(16, 16));
 			}
 			Tree.ImageList = _images;
-			Tree.ItemDrag += (sender, e) => Tree.DoDragDrop(e.Item, DragDropEffects.Copy);
-			Tree.QueryContinueDrag += Tree_QueryContinueDrag;
+			// The tree keeps the mouse while the button is down, so the release over the workbook
+			// comes back to it; the workbook is not a drop target.
+			Tree.ItemDrag += (sender, e) => _dragged = (TreeNode)e.Item;
+			Tree.MouseUp += Tree_MouseUp;
 			Controls.Add(Tree);
 		}
 
@@ -51,17 +54,16 @@ namespace ExcelTemplateDesigner
 		}
 
 		/// <summary>
-		/// The workbook is not a drop target, so the drop happens when the button is released
-		/// outside the pane.
+		/// A node dragged out of the pane is dropped where the button is released.
 		/// </summary>
-		void Tree_QueryContinueDrag(object sender, QueryContinueDragEventArgs e)
+		void Tree_MouseUp(object sender, MouseEventArgs e)
 		{
-			if ((e.KeyState & 1) != 0 || e.EscapePressed) return;
-			e.Action = DragAction.Cancel;
+			TreeNode node = _dragged;
+			_dragged = null;
 			Point pointer = Cursor.Position;
-			if (!RectangleToScreen(ClientRectangle).Contains(pointer) && Tree.SelectedNode != null)
+			if (node != null && !RectangleToScreen(ClientRectangle).Contains(pointer))
 			{
-				BeginInvoke(new Action(() => DropNode(Tree.SelectedNode, pointer)));
+				DropNode(node, pointer);
 			}
 		}
 
