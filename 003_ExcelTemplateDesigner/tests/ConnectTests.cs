@@ -142,5 +142,13 @@ namespace ExcelTemplateDesigner.Tests
 			_excel.Quit();
 			Assert.Equal(new[] { template, "sfrOrders,OrderDate,Amount", "FirstName" }, File.ReadAllLines(_resultFile));
 		}
+
+		[Fact]
+		public void ClosingANewTemplateWithoutSavingWritesAnEmptyResultFile()
+		{
+			Drop("FirstName", 1, 1);
+			_excel.Quit();
+			Assert.Equal(0, new FileInfo(_resultFile).Length);
+		}
 	}
 }
