@@ -118,6 +118,9 @@ namespace ExcelTemplateDesigner
 			ThisAddIn_Register();
 
 			office.SetApplication(Application);
+			// Each connection starts with no parameters: 001 hands them on afresh, and AddParameter
+			// refuses a name it already holds.
+			Arguments = new Arguments();
 			COMAddIn aCOMAddinInstance = AddInInst as COMAddIn;
 			// Exposes this instance through COMAddIn.Object so automation clients can call members
 			// such as AddParameter.

@@ -38,7 +38,6 @@ namespace ExcelTemplateDesigner.Tests
 			COMAddIn addIn = _excel.COMAddIns.Item(ref progId);
 			addIn.Connect = true;
 			_addIn = (Connect)addIn.Object;
-			Connect.Arguments = new Arguments();
 			_addIn.AddParameter("TempFile", _resultFile);
 			_addIn.AddParameter("NewTemplate", "1");
 			_addIn.AddParameter("XML", Catalogue);
@@ -149,6 +148,30 @@ namespace ExcelTemplateDesigner.Tests
 			Drop("FirstName", 1, 1);
 			_excel.Quit();
 			Assert.Equal(0, new FileInfo(_resultFile).Length);
+		}
+
+		[Fact]
+		public void EditingTheSavedTemplateInANewExcelReportsItsFieldsOnClose()
+		{
+			Drop("FirstName", 1, 1);
+			string template = Path.Combine(_folder, "Letter.xltx");
+			Book.SaveAs(template);
+			_excel.Quit();
+
+			var excel = new Excel.Application();
+			excel.Workbooks.Open(template);
+			object progId = "ExcelTemplateDesigner.Connect";
+			COMAddIn addIn = excel.COMAddIns.Item(ref progId);
+			addIn.Connect = true;
+			var designer = (Connect)addIn.Object;
+			string resultFile = Path.Combine(_folder, "edit.tmp");
+			designer.AddParameter("TempFile", resultFile);
+			designer.AddParameter("XML", Catalogue);
+			designer.AddParameter("HasLicenseKey", "1");
+			designer.ShowTaskPane();
+			excel.ActiveWorkbook.Saved = true;
+			excel.Quit();
+			Assert.Equal(new[] { template, "FirstName" }, File.ReadAllLines(resultFile));
 		}
 	}
 }

@@ -75,6 +75,8 @@ namespace WordTemplateDesigner
 		public void OnConnection(object Application, ext_ConnectMode ConnectMode, object AddInInst, ref Array custom)
 		{
 			office.SetApplication(Application);
+			// Each connection starts with no parameters, so no earlier NewTemplate is left over.
+			Arguments = new Arguments();
 			// Exposes this instance through COMAddIn.Object so 001 can call AddParameter,
 			// ShowTaskPane and FillOutput.
 			((COMAddIn)AddInInst).Object = this;

@@ -39,7 +39,6 @@ namespace WordTemplateDesigner.Tests
 			COMAddIn addIn = _word.COMAddIns.Item(ref progId);
 			addIn.Connect = true;
 			_addIn = (Connect)addIn.Object;
-			Connect.Arguments = new Arguments();
 			_addIn.AddParameter("TempFile", _resultFile);
 			_addIn.AddParameter("NewTemplate", "1");
 			_addIn.AddParameter("XML", Catalogue);
