@@ -11,6 +11,7 @@ projects=(
   stubs/Office/Office.csproj
   001_DocumentCreationUsingMSAccess/src/DocumentCreationUsingMSAccess.vbproj
   003_ExcelTemplateDesigner/src/ExcelTemplateDesigner.csproj
+  005_PowerPointTemplateDesigner/src/PowerPointTemplateDesigner.csproj
   007_WordTemplateDesigner/src/WordTemplateDesigner.csproj
   006_SetupCustomAction/src/SetupCustomAction.csproj
   examples/SetupHost/SetupHost.csproj
@@ -19,6 +20,7 @@ projects=(
 tests=(
   001_DocumentCreationUsingMSAccess/tests/DocumentCreationUsingMSAccess.Tests.vbproj
   003_ExcelTemplateDesigner/tests/ExcelTemplateDesigner.Tests.csproj
+  005_PowerPointTemplateDesigner/tests/PowerPointTemplateDesigner.Tests.csproj
   006_SetupCustomAction/tests/SetupCustomAction.Tests.csproj
   007_WordTemplateDesigner/tests/WordTemplateDesigner.Tests.csproj
 )

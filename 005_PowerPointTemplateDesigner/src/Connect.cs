@@ -102,6 +102,8 @@ namespace PowerPointTemplateDesigner
             ThisAddIn_Register();
 
             office.SetApplication(Application);
+            // Each connection starts with no parameters, so no earlier NewTemplate is left over.
+            Arguments = new Arguments();
 
             (AddInInst as COMAddIn).Object = this;
         }
@@ -237,6 +239,32 @@ namespace PowerPointTemplateDesigner
         /// Runs ShowTaskPane on the thread that created the control. Invoke blocks until it has
         /// finished.
         /// </summary>
+        /// <summary>
+        /// Called by 001 after AddParameter: reads the licence and new-template flags, notes the
+        /// source presentation, hooks the save and close events once, and shows the pane with the
+        /// catalogue's fields.
+        /// </summary>
+        public void ShowTaskPane()
+        {
+            HasLicenseKey = Arguments[Arguments.CommandLineArgument.HasLicenseKey] == "1";
+            _isNewTemplate = Arguments[Arguments.CommandLineArgument.NewTemplate] == "1";
+            var powerPoint = office.GetPowerPoint();
+            _sourceDocumentFile = powerPoint.ActivePresentation == null ? null : powerPoint.ActivePresentation.FullName;
+            if (!_eventsHooked)
+            {
+                powerPoint.PresentationBeforeSave += PresentationBeforeSave;
+                powerPoint.PresentationBeforeClose += PresentationBeforeClose;
+                _eventsHooked = true;
+            }
+            CreateTaskPane();
+            RootBookmarks.Clear();
+            TableBookmarks.Clear();
+            _myControl.LoadXML(Arguments[Arguments.CommandLineArgument.XML]);
+            _myPane.Visible = true;
+        }
+
+        private bool _eventsHooked;
+
         private void InvokeShowTaskPane()
         {
             MyControlDelegate d = new MyControlDelegate(ShowTaskPane);
@@ -304,7 +332,7 @@ namespace PowerPointTemplateDesigner
                 try
                 {
                     appname = application.GetType().InvokeMember("Name",
-                        BindingFlags.Public | BindingFlags.GetProperty,
+                        BindingFlags.Public | BindingFlags.Instance | BindingFlags.GetProperty,
                         null,
                         application,
                         null).ToString();

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
-using PowerPointTemplateDesigner.Properties;
 using Microsoft.Office.Core;
 using Microsoft.Office.Interop.PowerPoint;
 
