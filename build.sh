@@ -6,13 +6,14 @@ cd "$(dirname "$0")"
 export MONO_IOMAP=all
 export DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
 
-# What ships, in build order; parts not yet listed do not compile yet (see README).
+# What ships, in build order (002 stays out, see README).
 projects=(
   stubs/Office/Office.csproj
   001_DocumentCreationUsingMSAccess/src/DocumentCreationUsingMSAccess.vbproj
   003_ExcelTemplateDesigner/src/ExcelTemplateDesigner.csproj
   005_PowerPointTemplateDesigner/src/PowerPointTemplateDesigner.csproj
   007_WordTemplateDesigner/src/WordTemplateDesigner.csproj
+  004_OutlookTemplateDesigner/src/OutlookTemplateDesigner.csproj
   006_SetupCustomAction/src/SetupCustomAction.csproj
   examples/SetupHost/SetupHost.csproj
   examples/AccessHost/AccessHost.vbproj
@@ -20,6 +21,7 @@ projects=(
 tests=(
   001_DocumentCreationUsingMSAccess/tests/DocumentCreationUsingMSAccess.Tests.vbproj
   003_ExcelTemplateDesigner/tests/ExcelTemplateDesigner.Tests.csproj
+  004_OutlookTemplateDesigner/tests/OutlookTemplateDesigner.Tests.csproj
   005_PowerPointTemplateDesigner/tests/PowerPointTemplateDesigner.Tests.csproj
   006_SetupCustomAction/tests/SetupCustomAction.Tests.csproj
   007_WordTemplateDesigner/tests/WordTemplateDesigner.Tests.csproj

@@ -7,3 +7,10 @@ namespace OutlookTemplateDesigner
 
     public delegate void HtmlExceptionEventHandler(object sender, HtmlExceptionEventArgs e);
 }
+
+namespace OutlookTemplateDesigner
+{
+    public class HtmlNavigationEventArgs : System.EventArgs { }
+
+    public class HtmlExceptionEventArgs : System.EventArgs { }
+}

@@ -203,6 +203,8 @@ namespace OutlookTemplateDesigner
             }
 
             Output = new Output();
+            // Set first, so that closing after a missing template or mapping still writes it.
+            Output.FileName = argList[(int)Argument.TemporaryFile];
             // Opens the shared memory and fills the field tree. A non-numeric size makes
             // long.Parse throw, which is reported and rethrown below.
             LoadXML(argList[(int)Argument.MemoryFileName], long.Parse(argList[(int)Argument.MemoryFileNameSize]));
@@ -239,7 +241,6 @@ namespace OutlookTemplateDesigner
             }
 
             ObjectTree.HtmlEditorControl = HtmlEditor;
-            Output.FileName = argList[(int)Argument.TemporaryFile];
             // Takes the file name as it is now; a later rename in the editor does not change this
             // string.
             Output.DocumentFileName = HtmlEditor.FileName;
@@ -411,7 +412,7 @@ namespace OutlookTemplateDesigner
     }
 
     /// <summary>
-    /// GetTempPath ends with a backslash and GetDirectoryName does not, so the slash is trimmed
+    /// GetTempPath ends with a separator and GetDirectoryName does not, so the separator is trimmed
     /// before a case-insensitive compare. IsTempFile decides whether the file is deleted on close.
     /// </summary>
     private void FileNameChanged(object sender, EventArgs e)
@@ -420,7 +421,7 @@ namespace OutlookTemplateDesigner
       {
         Text = _title;
       }
-      else if (Path.GetDirectoryName(HtmlEditor.FileName).ToLower() == Path.GetTempPath().TrimEnd('\\').ToLower())
+      else if (Path.GetDirectoryName(HtmlEditor.FileName).ToLower() == Path.GetTempPath().TrimEnd(Path.DirectorySeparatorChar).ToLower())
       {
         Text = _title + " - " + Path.GetFileNameWithoutExtension(HtmlEditor.FileName);
         IsTempFile = true;
@@ -701,6 +702,8 @@ namespace OutlookTemplateDesigner
     internal static float GetScalingFactor()
     {
       var g = Graphics.FromHwnd(IntPtr.Zero);
+      // Without gdi32 the factor is the screen's DPI over 96, as LOGPIXELSY gives it below.
+      if (!Win32.IsWindows) return g.DpiY / 96.0F;
       IntPtr desktop = g.GetHdc();
 
       int LogicalScreenHeight = GetDeviceCaps(desktop, Convert.ToInt32(DeviceCap.VERTRES));

@@ -84,8 +84,8 @@ namespace OutlookTemplateDesigner
         [STAThread]
         static void Main(string[] args)
         {
-            // Enable support for 4K resolution
-            if (Environment.OSVersion.Version.Major >= 6)
+            // Enable support for 4K resolution (user32 exists only on Windows)
+            if (Environment.OSVersion.Version.Major >= 6 && Win32.IsWindows)
                 SetProcessDPIAware();
 
 
