@@ -117,6 +117,7 @@ namespace OutlookTemplateDesigner
       document = new HTMLDocument();
       document.write(html);
       document.close();
+      document.onselectionchange += Changed;
       Changed();
     }
 

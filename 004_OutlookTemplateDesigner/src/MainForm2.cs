@@ -786,7 +786,8 @@ namespace OutlookTemplateDesigner
         textBoxHTML.SelectionLength = 0;
         textBoxHTML.SelectionStart = 0;
 
-        textBoxHTML.TextChanging += TextBoxHTML_TextChanging;
+        // After the change, so the buttons show the new undo state.
+        textBoxHTML.TextChanged += TextBoxHTML_TextChanging;
         toolStripButtonUndo.Enabled = false;
         toolStripButtonRedo.Enabled = false;
         textBoxHTML.Focus();
@@ -800,14 +801,14 @@ namespace OutlookTemplateDesigner
         }
 
         HtmlEditor.SetSourceHTMLDocument(textBoxHTML.Text);
-        textBoxHTML.TextChanging -= TextBoxHTML_TextChanging;
+        textBoxHTML.TextChanged -= TextBoxHTML_TextChanging;
       }
       // Runs in both directions, so undo in the source view never reaches text from before a mode
       // switch.
       textBoxHTML.ClearUndo();
     }
 
-    private void TextBoxHTML_TextChanging(object sender, TextChangingEventArgs e)
+    private void TextBoxHTML_TextChanging(object sender, EventArgs e)
     {
       toolStripButtonUndo.Enabled = textBoxHTML.UndoEnabled;
       toolStripButtonRedo.Enabled = textBoxHTML.RedoEnabled;

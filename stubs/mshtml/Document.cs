@@ -214,6 +214,13 @@ namespace mshtml
 
 		public HTMLDocument() { write(""); }
 
+		/// <summary>
+		/// Raised when a range becomes the selection.
+		/// </summary>
+		public event Action onselectionchange;
+
+		internal void SelectionChanged() => onselectionchange?.Invoke();
+
 		internal HtmlNode Body => Html.DocumentNode.Descendants("body").First();
 
 		/// <summary>

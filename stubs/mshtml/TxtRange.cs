@@ -227,7 +227,12 @@ namespace mshtml
 			_end = _start;
 		}
 
-		public void select() { Check(); _doc.Range = Clone(); }
+		public void select()
+		{
+			Check();
+			_doc.Range = Clone();
+			_doc.SelectionChanged();
+		}
 
 		public void collapse(bool Start = true)
 		{
@@ -278,7 +283,7 @@ namespace mshtml
 				case "selectall":
 					_start = new Point(Body, 0);
 					_end = new Point(Body, Body.ChildNodes.Count);
-					_doc.Range = Clone();
+					select();
 					return true;
 				case "copy":
 				case "cut":
@@ -441,6 +446,7 @@ namespace mshtml
 
 		bool Format(string tag)
 		{
+			var formatted = new List<HtmlNode>();
 			foreach (var block in Paragraphs())
 			{
 				if (block.Name == "li" || block.Name == "td" || block.Name == "th")
@@ -448,9 +454,11 @@ namespace mshtml
 					var inner = _doc.Html.CreateElement(tag);
 					foreach (var child in block.ChildNodes.ToList()) { child.Remove(); inner.AppendChild(child); }
 					block.AppendChild(inner);
+					formatted.Add(inner);
 				}
-				else Rename(block, tag);
+				else formatted.Add(Rename(block, tag));
 			}
+			Around(formatted);
 			return true;
 		}
 
@@ -506,6 +514,7 @@ namespace mshtml
 			}
 			if (blocks.All(b => b.Name == "li" && b.ParentNode.Name == tag))
 			{
+				var paragraphs = new List<HtmlNode>();
 				foreach (var item in blocks)
 				{
 					var list = item.ParentNode;
@@ -513,7 +522,9 @@ namespace mshtml
 					p.Remove();
 					list.ParentNode.InsertBefore(p, list);
 					if (!list.HasChildNodes) list.Remove();
+					paragraphs.Add(p);
 				}
+				Around(paragraphs);
 				return true;
 			}
 			var first = blocks[0];
