@@ -138,8 +138,17 @@ Public MustInherit Class DesignerDouble
         Calls.Add(CType(AddInInst, AddIn).ProgId & " connected")
     End Sub
 
+    Private _tempFile As String
+    Private _output As String() = {}
+
     Public Sub AddParameter(name As String, value As String)
         Calls.Add(name & "=" & value)
+        If name = "TempFile" Then _tempFile = value
+    End Sub
+
+    ''' <summary>As the designers do: the document's path, then its fields (none here).</summary>
+    Public Sub FillOutput(document As Object)
+        _output = {CStr(document.FullName)}
     End Sub
 
     Public Sub ShowTaskPane()
@@ -147,6 +156,7 @@ Public MustInherit Class DesignerDouble
     End Sub
 
     Public Sub OnDisconnection(RemoveMode As ext_DisconnectMode, ByRef custom As Array) Implements IDTExtensibility2.OnDisconnection
+        If _tempFile IsNot Nothing Then File.WriteAllLines(_tempFile, _output)
     End Sub
     Public Sub OnAddInsUpdate(ByRef custom As Array) Implements IDTExtensibility2.OnAddInsUpdate
     End Sub

@@ -106,4 +106,33 @@ Public Class WizardTests
             End Using
         End Using
     End Sub
+    <Fact>
+    Public Sub SimulatorDrivesTheWizardFromUnitTestXmlAndTheTestGeneratorWritesItsTest()
+        Dim settings = New XElement("wizard",
+            {"TabControlAccess=TabPageTable", "ListBoxObjects=Customers", "CheckBoxUseDatasheet=False", "ComboBoxBasedOn=AUTOMATIC",
+             "CheckBoxSingle=True", "CheckBoxAll=False", "CheckBoxSelected=False", "TextBoxProcedureNameSingleRecord=AUTOMATIC", "TextBoxFriendlyNameSingleRecord=Customer letter",
+             "CheckBoxSaveDocuments=True", "ListBoxSaveAsType=AUTOMATIC", "TextBoxCodeSpecifyFolder=AUTOMATIC",
+             "TextBoxCodeSpecifyFilename=AUTOMATIC", "RadioButtonSuffixed=True"}.Select(Function(v) New XElement("control", New XAttribute("name", v.Split("="c)(0)), New XAttribute("value", v.Split("="c)(1)))))
+        Directory.CreateDirectory(AppSettings.AppDataFolder())
+        settings.Save(AppSettings.UnitTestXMLFile())
+        Try
+            Using host As New AccessTestHost()
+                Directory.CreateDirectory(Path.Combine(host.Folder, "Templates"))
+                File.WriteAllText(Path.Combine(host.Folder, "Templates", "Customers.dotx"), "<document />")
+                Using wizard As New DocumentCreationProcessWizard(New DestAppWord())
+                    Dim shown = AccessTestHost.MessagesOf(Sub() wizard.Show())
+                    Assert.Empty(shown)
+                    Assert.Equal("Finish", wizard.ButtonNext.Text)
+                    Assert.Matches("^TRSCustSNG\d+$", wizard.TextBoxProcedureNameSingleRecord.Text)
+                    Assert.Equal("ReplaceIllegalCharacters(Nz(![CustomerID]), ""_"")", wizard.TextBoxCodeSpecifyFilename.Text)
+                    Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()))
+                    Assert.Contains("Public Function " & wizard.TextBoxProcedureNameSingleRecord.Text & "(", SavedModule(host, "DocumentCreationWord"))
+                    Assert.Contains(wizard.TextBoxProcedureNameSingleRecord.Text, String.Join("", Directory.GetFiles(AppSettings.UnitTestFolder()).Select(Function(f) File.ReadAllText(f))))
+                End Using
+            End Using
+        Finally
+            File.Delete(AppSettings.UnitTestXMLFile())
+            Directory.Delete(AppSettings.UnitTestFolder(), True)
+        End Try
+    End Sub
 End Class

@@ -65,7 +65,7 @@ namespace Microsoft.Office.Interop.Excel
             return !cancel;
         }
 
-        public void Quit() => QuitHost();
+        public void Quit() => QuitHost(true);
     }
 
     public class Workbooks : HostDocuments<Workbook>

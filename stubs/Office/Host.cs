@@ -65,7 +65,12 @@ namespace Microsoft.Office.Core
         internal void Refresh() => _window?.RefreshView();
 
         /// <summary>Closes the documents without saving (each after its BeforeClose event), disconnects the add-ins and closes the window.</summary>
-        internal void QuitHost()
+        /// <summary>
+        /// Closes the documents, disconnects the add-ins and the window. Called by a program's
+        /// Quit, the caller then waits, pumping its messages, while the host process would end
+        /// (as a call into another process does), so what the add-ins wrote on the way out is seen.
+        /// </summary>
+        internal void QuitHost(bool called = false)
         {
             foreach (var d in OpenDocuments.ToList())
             {
@@ -76,6 +81,10 @@ namespace Microsoft.Office.Core
             var window = _window;
             _window = null;
             if (window != null && !window.IsDisposed) window.Close();
+            for (var until = DateTime.Now.AddMilliseconds(300); called && DateTime.Now < until; System.Threading.Thread.Sleep(10))
+            {
+                Application.DoEvents();
+            }
         }
 
         /// <summary>The user closed the window: the application quits.</summary>

@@ -48,7 +48,7 @@ namespace Microsoft.Office.Interop.PowerPoint
             return !cancel;
         }
 
-        public void Quit() => QuitHost();
+        public void Quit() => QuitHost(true);
     }
 
     public class Presentations : HostDocuments<Presentation>

@@ -22,7 +22,8 @@ namespace Microsoft.Office.Interop.Word
         public Document ActiveDocument => (Document)ActiveHostDocument;
         /// <summary>The insertion point or selection of the active document (the end of its text at first).</summary>
         public Selection Selection => ActiveDocument == null ? null : new Selection(ActiveDocument);
-        public bool DisplayAlerts { get; set; } = true;
+        /// <summary>WdAlertLevel: -1 all, 0 none; kept only, the stand-in shows no alerts.</summary>
+        public int DisplayAlerts { get; set; } = -1;
         internal override System.Windows.Forms.Control CreateView() => new TextView(this);
         internal override IEnumerable<HostDocument> OpenDocuments => Documents.Items;
         protected override string[][] SaveAsFilters => new[]
@@ -50,7 +51,7 @@ namespace Microsoft.Office.Interop.Word
             return !cancel;
         }
 
-        public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) => QuitHost();
+        public void Quit(object SaveChanges = null, object OriginalFormat = null, object RouteDocument = null) => QuitHost(true);
     }
 
     public class Documents : HostDocuments<Document>
