@@ -148,6 +148,8 @@ Partial Public Class DocumentCreationProcessWizard
             End If
             _selectedElements.Add(element)
         Next
+        ' With the template there, the process can be previewed.
+        ButtonPreview.Enabled = File.Exists(_templateFile)
         EnableNextPrevious()
     End Sub
 
@@ -219,7 +221,7 @@ Partial Public Class DocumentCreationProcessWizard
         FillFieldLists()
     End Sub
 
-    Private Sub PanelSpecifyFilename_VisibleChanged(sender As Object, e As EventArgs) Handles PanelSpecifyFilename.VisibleChanged
+    Private Sub PanelSpecifyFilename_VisibleChanged(sender As Object, e As EventArgs) Handles PanelSpecifyFilename.VisibleChanged, PanelSpecifyFolder.VisibleChanged
         FillFieldLists()
     End Sub
 
@@ -265,7 +267,7 @@ Partial Public Class DocumentCreationProcessWizard
             .UseDatasheet = CheckBoxUseDatasheet.Checked,
             .StartFromButton = CheckBoxStartFromButton.Checked,
             .OpenVBE = CheckBoxOpenVBE.Checked,
-            .SaveCreatedDocument = CheckBoxSaveDocuments.Checked,
+            .SaveCreatedDocument = CheckBoxSaveDocuments.Checked AndAlso _visitedPages.Contains(WizardPageIndex.SaveAsChoice),
             .UseSaveAsDialog = CheckBoxUseSaveAsDialog.Checked,
             .OverwriteExistingFile = CheckBoxOverwriteExisting.Checked,
             .AddSuffix = RadioButtonSuffixed.Checked,

@@ -135,4 +135,147 @@ Public Class WizardTests
             Directory.Delete(AppSettings.UnitTestFolder(), True)
         End Try
     End Sub
+    <Fact>
+    Public Sub OutlookWizardTakesRecipientsSubjectAndAttachmentsIntoTheMailCode()
+        Using host As New AccessTestHost()
+            Using wizard As New DocumentCreationProcessWizard(New DestAppOutlook())
+            wizard.Show()
+            wizard.TabControlAccess.SelectedIndex = 1
+            wizard.ListBoxObjects.SelectedItem = "Customers"
+            wizard.CheckBoxUseDatasheet.Checked = False
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelMailRecipients.Visible, "recipients page")
+            Assert.False(wizard.ButtonNext.Enabled)
+            wizard.ListBoxRecipientsSource.SelectedItem = "[Email]"
+            wizard.ButtonTo.PerformClick()
+            wizard.ButtonTo.PerformClick()
+            Assert.Equal("Nz(![Email]) & ""; "" & Nz(![Email])", wizard.TextBoxTo.Text)
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelMailSubject.Visible, "subject page")
+            wizard.TextBoxSubject.Text = """Your order"""
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelTemplate.Visible, "template page")
+
+            Dim template = Path.Combine(host.Folder, "Mail.html")
+            File.WriteAllText(template, "<html><body>[FirstName]</body></html>")
+            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
+            wizard.SetTempFile(resultFile)
+            File.WriteAllLines(resultFile, {template, "FirstName"})
+            Dim until = DateTime.Now.AddSeconds(10)
+            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
+                Application.DoEvents()
+            End While
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelMailAttachments.Visible, "attachments page")
+            wizard.ListBoxAttachments.Items.Add(template)
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelAllRecords.Visible, "all records page")
+            wizard.ButtonNext.PerformClick()
+            Assert.Equal("Finish", wizard.ButtonNext.Text)
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()))
+
+            Dim code = SavedModule(host, "DocumentCreationOutlook")
+            Assert.Contains(".To = Nz(![Email]) & ""; "" & Nz(![Email])", code)
+            Assert.Contains(".Subject = ""Your order""", code)
+            Assert.Contains(".Attachments.Add """ & template & """", code)
+            End Using
+        End Using
+    End Sub
+    <Fact>
+    Public Sub TakenProcedureNameIsRefusedAndPreviewWritesTemp4TOPSWhichCloseRemoves()
+        Using host As New AccessTestHost()
+            Dim existing = host.App.VBE.ActiveVBProject.VBComponents.Add(vbext_ComponentType.vbext_ct_StdModule)
+            existing.Name = "Module1"
+            existing.CodeModule.AddFromString("Public Sub CreateCustomers_All()" & vbCrLf & "End Sub")
+            Dim wizard As New DocumentCreationProcessWizard(New DestAppWord())
+            wizard.Show()
+            wizard.TabControlAccess.SelectedIndex = 1
+            wizard.ListBoxObjects.SelectedItem = "Customers"
+            wizard.CheckBoxUseDatasheet.Checked = False
+            wizard.ButtonNext.PerformClick()
+            Dim template = Path.Combine(host.Folder, "Letter.dotx")
+            File.WriteAllText(template, "<document />")
+            wizard.SetTempFile(Path.Combine(host.Folder, "result.tmp"))
+            File.WriteAllLines(Path.Combine(host.Folder, "result.tmp"), {template, "FirstName"})
+            Dim until = DateTime.Now.AddSeconds(10)
+            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
+                Application.DoEvents()
+            End While
+            Assert.True(wizard.ButtonPreview.Enabled)
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonPreview.PerformClick()))
+            Dim components = host.App.VBE.ActiveVBProject.VBComponents
+            Assert.Contains("Temp4TOPS", components.Cast(Of VBComponent)().Select(Function(c) c.Name))
+            Assert.Contains(host.App.RunCalls, Function(c) CStr(c(0)) = "CreateCustomers_All_1")
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelAllRecords.Visible, "all records page")
+            Assert.Equal("CreateCustomers_All_1", wizard.TextBoxProcedureNameAllRecords.Text)
+            wizard.TextBoxProcedureNameAllRecords.Text = "createcustomers_all"
+            Assert.Contains("The procedure name Is already in use!", AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()).Single())
+            wizard.TextBoxProcedureNameAllRecords.Text = ""
+            Assert.False(wizard.ButtonNext.Enabled)
+
+            wizard.Close()
+            Assert.DoesNotContain("Temp4TOPS", components.Cast(Of VBComponent)().Select(Function(c) c.Name))
+        End Using
+    End Sub
+    <Fact>
+    Public Sub SavePagesBuildTheFolderFileNameAndTypeIntoTheCode()
+        Using host As New AccessTestHost()
+            Using wizard As New DocumentCreationProcessWizard(New DestAppWord())
+            wizard.Show()
+            wizard.TabControlAccess.SelectedIndex = 1
+            wizard.ListBoxObjects.SelectedItem = "Customers"
+            wizard.CheckBoxUseDatasheet.Checked = False
+            wizard.ButtonNext.PerformClick()
+            Dim template = Path.Combine(host.Folder, "Letter.dotx")
+            File.WriteAllText(template, "<document />")
+            wizard.SetTempFile(Path.Combine(host.Folder, "result.tmp"))
+            File.WriteAllLines(Path.Combine(host.Folder, "result.tmp"), {template, "FirstName"})
+            Dim until = DateTime.Now.AddSeconds(10)
+            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
+                Application.DoEvents()
+            End While
+            wizard.ButtonNext.PerformClick()
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSaveAsChoice.Visible, "save as page")
+            wizard.CheckBoxSaveDocuments.Checked = True
+            wizard.CheckBoxUseSaveAsDialog.Checked = False
+            wizard.CheckBoxSpecifyType.Checked = True
+            wizard.CheckBoxSpecifyFolder.Checked = True
+            wizard.CheckBoxSpecifyFile.Checked = True
+            wizard.CheckBoxOverwriteExisting.Checked = False
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSpecifyType.Visible, "type page")
+            wizard.ListBoxSaveAsType.SelectedItem = wizard.ListBoxSaveAsType.Items.Cast(Of SaveAsType)().First(Function(t) t.NonNativeType)
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSpecifyFolder.Visible, "folder page")
+            wizard.TextBoxCodeSpecifyFolder.Text = ""
+            wizard.TextBoxCodeSpecifyFolder.Text = "D:\Letters"
+            wizard.ListBoxDataToFolder.SelectedItem = "[City]"
+            wizard.ButtonAppendDataToFolder.PerformClick()
+            Assert.Equal("""D:\Letters"" & ""\"" & _" & Environment.NewLine & "ReplaceIllegalCharacters(Nz(![City]), ""_"")", wizard.TextBoxCodeSpecifyFolder.Text)
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSpecifyFilename.Visible, "file name page")
+            wizard.ListBoxDataToFilename.SelectedItem = "[LastName]"
+            wizard.ButtonAppendDataToFilename.PerformClick()
+            wizard.ListBoxDataToFilename.SelectedItem = "[FirstName]"
+            wizard.ButtonAppendDataToFilename.PerformClick()
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelSaveAsNoAutomaticOverwriting.Visible, "overwriting page")
+            wizard.RadioButtonSuffixed.Checked = True
+            wizard.TextBoxSuffix.Text = "_#"
+            wizard.ButtonNext.PerformClick()
+            Assert.True(wizard.PanelAdditionalCloseBehaviour.Visible, "intermediate page")
+            wizard.CheckBoxDeleteIntermediate.Checked = True
+            wizard.ButtonNext.PerformClick()
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonNext.PerformClick()))
+            Dim code = SavedModule(host, "DocumentCreationWord")
+            Assert.Contains("strFileName = ReplaceIllegalCharacters(Nz(![LastName]), ""_"") & _" & vbCrLf & "ReplaceIllegalCharacters(Nz(![FirstName]), ""_"")", code)
+            Assert.Contains("strFolder = ""D:\Letters"" & ""\"" & _" & vbCrLf & "ReplaceIllegalCharacters(Nz(![City]), ""_"")" & vbCrLf & vbTab & vbTab & vbTab & "CreateFolder strFolder", code)
+            Assert.Contains("Const cstrExtension As String = "".pdf""", code)
+            Assert.Contains("strFullFileName = MakeFileNameWithSuffix(strFullFileName)", code)
+            Assert.Contains("doc.ExportAsFixedFormat OutputFileName:=strFullFileName, ExportFormat:=wdExportFormatPDF", code)
+            End Using
+        End Using
+    End Sub
 End Class
