@@ -10,6 +10,32 @@ Public Class WizardTests
         Return File.ReadAllText(Path.ChangeExtension(host.Database, ".modules") & "/" & name & ".bas")
     End Function
 
+    ''' <summary>
+    ''' Plays the designer: writes the template and the result file the wizard watches, and waits
+    ''' until the wizard has read it.
+    ''' </summary>
+    Private Shared Function TakeDesignerResult(host As AccessTestHost, wizard As DocumentCreationProcessWizard, templateName As String, content As String, ParamArray fields As String()) As String
+        Dim template = Path.Combine(host.Folder, templateName)
+        File.WriteAllText(template, content)
+        Dim resultFile = Path.Combine(host.Folder, "result.tmp")
+        wizard.SetTempFile(resultFile)
+        File.WriteAllLines(resultFile, {template}.Concat(fields))
+        Dim until = DateTime.Now.AddSeconds(10)
+        While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
+            Application.DoEvents()
+        End While
+        Assert.True(wizard.ButtonNext.Enabled, "designer result read")
+        Return template
+    End Function
+
+    Private Shared Sub ChooseCustomersTable(wizard As DocumentCreationProcessWizard, useDatasheet As Boolean)
+        wizard.Show()
+        wizard.TabControlAccess.SelectedIndex = 1
+        wizard.ListBoxObjects.SelectedItem = "Customers"
+        wizard.CheckBoxUseDatasheet.Checked = useDatasheet
+        wizard.ButtonNext.PerformClick()
+    End Sub
+
     <Theory>
     <InlineData("Word", "Customers", 1)>
     <InlineData("Excel", "qryActiveCustomers", 2)>
@@ -53,25 +79,10 @@ Public Class WizardTests
     Public Sub WizardWalksItsPagesTakesTheDesignerResultAndFinishWritesTheProcess()
         Using host As New AccessTestHost()
             Using wizard As New DocumentCreationProcessWizard(New DestAppWord())
-            wizard.Show()
-            wizard.TabControlAccess.SelectedIndex = 1
-            wizard.ListBoxObjects.SelectedItem = "Customers"
-            wizard.CheckBoxUseDatasheet.Checked = True
-            wizard.ButtonNext.PerformClick()
+            ChooseCustomersTable(wizard, True)
             Assert.True(wizard.PanelTemplate.Visible, "template page")
             Assert.False(wizard.ButtonNext.Enabled)
-
-            ' The designer's result: the template, then the chosen fields.
-            Dim template = Path.Combine(host.Folder, "Letter.dotx")
-            File.WriteAllText(template, "<document />")
-            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
-            wizard.SetTempFile(resultFile)
-            File.WriteAllLines(resultFile, {template, "FirstName", "LastName"})
-            Dim until = DateTime.Now.AddSeconds(10)
-            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
-                Application.DoEvents()
-            End While
-            Assert.True(wizard.ButtonNext.Enabled, "designer result read")
+            TakeDesignerResult(host, wizard, "Letter.dotx", "<document />", "FirstName", "LastName")
 
             wizard.CheckBoxSingle.Checked = True
             wizard.ButtonNext.PerformClick()
@@ -139,11 +150,7 @@ Public Class WizardTests
     Public Sub OutlookWizardTakesRecipientsSubjectAndAttachmentsIntoTheMailCode()
         Using host As New AccessTestHost()
             Using wizard As New DocumentCreationProcessWizard(New DestAppOutlook())
-            wizard.Show()
-            wizard.TabControlAccess.SelectedIndex = 1
-            wizard.ListBoxObjects.SelectedItem = "Customers"
-            wizard.CheckBoxUseDatasheet.Checked = False
-            wizard.ButtonNext.PerformClick()
+            ChooseCustomersTable(wizard, False)
             Assert.True(wizard.PanelMailRecipients.Visible, "recipients page")
             Assert.False(wizard.ButtonNext.Enabled)
             wizard.ListBoxRecipientsSource.SelectedItem = "[Email]"
@@ -156,15 +163,7 @@ Public Class WizardTests
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelTemplate.Visible, "template page")
 
-            Dim template = Path.Combine(host.Folder, "Mail.html")
-            File.WriteAllText(template, "<html><body>[FirstName]</body></html>")
-            Dim resultFile = Path.Combine(host.Folder, "result.tmp")
-            wizard.SetTempFile(resultFile)
-            File.WriteAllLines(resultFile, {template, "FirstName"})
-            Dim until = DateTime.Now.AddSeconds(10)
-            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
-                Application.DoEvents()
-            End While
+            Dim template = TakeDesignerResult(host, wizard, "Mail.html", "<html><body>[FirstName]</body></html>", "FirstName")
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelMailAttachments.Visible, "attachments page")
             wizard.ListBoxAttachments.Items.Add(template)
@@ -188,19 +187,8 @@ Public Class WizardTests
             existing.Name = "Module1"
             existing.CodeModule.AddFromString("Public Sub CreateCustomers_All()" & vbCrLf & "End Sub")
             Dim wizard As New DocumentCreationProcessWizard(New DestAppWord())
-            wizard.Show()
-            wizard.TabControlAccess.SelectedIndex = 1
-            wizard.ListBoxObjects.SelectedItem = "Customers"
-            wizard.CheckBoxUseDatasheet.Checked = False
-            wizard.ButtonNext.PerformClick()
-            Dim template = Path.Combine(host.Folder, "Letter.dotx")
-            File.WriteAllText(template, "<document />")
-            wizard.SetTempFile(Path.Combine(host.Folder, "result.tmp"))
-            File.WriteAllLines(Path.Combine(host.Folder, "result.tmp"), {template, "FirstName"})
-            Dim until = DateTime.Now.AddSeconds(10)
-            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
-                Application.DoEvents()
-            End While
+            ChooseCustomersTable(wizard, False)
+            TakeDesignerResult(host, wizard, "Letter.dotx", "<document />", "FirstName")
             Assert.True(wizard.ButtonPreview.Enabled)
             Assert.Empty(AccessTestHost.MessagesOf(Sub() wizard.ButtonPreview.PerformClick()))
             Dim components = host.App.VBE.ActiveVBProject.VBComponents
@@ -222,19 +210,8 @@ Public Class WizardTests
     Public Sub SavePagesBuildTheFolderFileNameAndTypeIntoTheCode()
         Using host As New AccessTestHost()
             Using wizard As New DocumentCreationProcessWizard(New DestAppWord())
-            wizard.Show()
-            wizard.TabControlAccess.SelectedIndex = 1
-            wizard.ListBoxObjects.SelectedItem = "Customers"
-            wizard.CheckBoxUseDatasheet.Checked = False
-            wizard.ButtonNext.PerformClick()
-            Dim template = Path.Combine(host.Folder, "Letter.dotx")
-            File.WriteAllText(template, "<document />")
-            wizard.SetTempFile(Path.Combine(host.Folder, "result.tmp"))
-            File.WriteAllLines(Path.Combine(host.Folder, "result.tmp"), {template, "FirstName"})
-            Dim until = DateTime.Now.AddSeconds(10)
-            While Not wizard.ButtonNext.Enabled AndAlso DateTime.Now < until
-                Application.DoEvents()
-            End While
+            ChooseCustomersTable(wizard, False)
+            TakeDesignerResult(host, wizard, "Letter.dotx", "<document />", "FirstName")
             wizard.ButtonNext.PerformClick()
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelSaveAsChoice.Visible, "save as page")
