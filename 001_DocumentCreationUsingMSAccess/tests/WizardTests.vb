@@ -149,6 +149,9 @@ Public Class WizardTests
     <Fact>
     Public Sub OutlookWizardTakesRecipientsSubjectAndAttachmentsIntoTheMailCode()
         Using host As New AccessTestHost()
+            Dim contacts = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Outlook", "contacts.xml")
+            Directory.CreateDirectory(Path.GetDirectoryName(contacts))
+            File.WriteAllText(contacts, "<contacts><contact email1=""zoe@example.com"" /></contacts>")
             Using wizard As New DocumentCreationProcessWizard(New DestAppOutlook())
             ChooseCustomersTable(wizard, False)
             Assert.True(wizard.PanelMailRecipients.Visible, "recipients page")
@@ -157,6 +160,14 @@ Public Class WizardTests
             wizard.ButtonTo.PerformClick()
             wizard.ButtonTo.PerformClick()
             Assert.Equal("Nz(![Email]) & ""; "" & Nz(![Email])", wizard.TextBoxTo.Text)
+            Dim until = DateTime.Now.AddSeconds(10)
+            While wizard.ListBoxContacts.Items.Count = 0 AndAlso DateTime.Now < until
+                Application.DoEvents()
+            End While
+            wizard.TabControlRecipientsSource.SelectedTab = wizard.TabPageContacts
+            wizard.ListBoxContacts.SelectedItem = "zoe@example.com"
+            wizard.ButtonCC.PerformClick()
+            File.Delete(contacts)
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelMailSubject.Visible, "subject page")
             wizard.TextBoxSubject.Text = """Your order"""
@@ -175,6 +186,7 @@ Public Class WizardTests
 
             Dim code = SavedModule(host, "DocumentCreationOutlook")
             Assert.Contains(".To = Nz(![Email]) & ""; "" & Nz(![Email])", code)
+            Assert.Contains(".CC = ""zoe@example.com""", code)
             Assert.Contains(".Subject = ""Your order""", code)
             Assert.Contains(".Attachments.Add """ & template & """", code)
             End Using
