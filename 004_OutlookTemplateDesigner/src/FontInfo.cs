@@ -14,7 +14,7 @@ namespace OutlookTemplateDesigner
 
     public FontInfo()
     {
-      FontNameSelector.Items.AddRange(FontFamily.Families.Select(f => (object)f.Name).ToArray());
+      FontNameSelector.Items.AddRange(FontFamily.Families.Select(f => f.Name).Distinct().Cast<object>().ToArray());
       // HTML sizes 1 to 7, shown as their points.
       FontSizeSelector.Items.AddRange(new object[] { "8", "10", "12", "14", "18", "24", "36" });
       FontSizeSelector.Left = FontNameSelector.Right + 3;
@@ -22,10 +22,17 @@ namespace OutlookTemplateDesigner
       Controls.Add(FontSizeSelector);
     }
 
+    /// <summary>
+    /// A name that is not installed here is added to the list, so it is still the choice shown.
+    /// </summary>
     public string FontName
     {
       get { return FontNameSelector.Text; }
-      set { FontNameSelector.Text = value; }
+      set
+      {
+        if (value != null && !FontNameSelector.Items.Contains(value)) FontNameSelector.Items.Add(value);
+        FontNameSelector.SelectedItem = value;
+      }
     }
 
     /// <summary>

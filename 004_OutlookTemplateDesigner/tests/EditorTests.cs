@@ -85,6 +85,11 @@ namespace OutlookTemplateDesigner.Tests
 		{
 			var fontInfo = Field<FontInfo>("controlFontInfo");
 			Select("world");
+			// The style previews take the page's font, also one not installed here.
+			var style = Field<ToolStripDropDownButton>("toolStripDropDownButtonStyle");
+			style.ShowDropDown();
+			Assert.Equal(24F, Field<ToolStripMenuItem>("toolStripMenuItemH1").Font.Size);
+			style.HideDropDown();
 			string font = fontInfo.FontNameSelector.Items.Cast<string>().First();
 			fontInfo.FontNameSelector.SelectedItem = font;
 			fontInfo.FontSizeSelector.SelectedIndex = 4;
