@@ -117,7 +117,7 @@ namespace OutlookTemplateDesigner
       document = new HTMLDocument();
       document.write(html);
       document.close();
-      document.onselectionchange += Changed;
+      document.onselectionchange += ReportState;
       Changed();
     }
 
@@ -271,7 +271,6 @@ namespace OutlookTemplateDesigner
       var range = Selection;
       range.moveToElementText(element);
       range.select();
-      Changed();
     }
 
     /// <summary>
@@ -355,11 +354,19 @@ namespace OutlookTemplateDesigner
     }
 
     /// <summary>
-    /// Shows the page and tells the main form the state of the selection.
+    /// Shows the changed page and tells the main form the state of the selection.
     /// </summary>
     void Changed()
     {
       if (_browser.Visible) _browser.DocumentText = DocumentHtml();
+      ReportState();
+    }
+
+    /// <summary>
+    /// Tells the main form the state of the selection; runs on each selection change too.
+    /// </summary>
+    void ReportState()
+    {
       if (MainForm == null) return;
       MainForm.UndoEnabled(document.queryCommandEnabled("Undo"));
       MainForm.RedoEnabled(document.queryCommandEnabled("Redo"));
@@ -387,7 +394,6 @@ namespace OutlookTemplateDesigner
       range.collapse(false);
       if (!range.findText(findText, int.MaxValue, (matchWhole ? 2 : 0) | (matchCase ? 4 : 0))) return false;
       range.select();
-      Changed();
       return true;
     }
 
@@ -401,6 +407,7 @@ namespace OutlookTemplateDesigner
       {
         range.text = replaceText;
         range.select();
+        Changed();
       }
       return FindNext(findText, matchWhole, matchCase);
     }

@@ -12,10 +12,10 @@ namespace mshtml
 	public interface IHTMLElement
 	{
 		string tagName { get; }
-		string id { get; set; }
+		string id { get; }
 		string innerText { get; set; }
 		string innerHTML { get; set; }
-		string outerHTML { get; set; }
+		string outerHTML { get; }
 		IHTMLElement parentElement { get; }
 		void insertAdjacentHTML(string where, string html);
 		object getAttribute(string strAttributeName, int lFlags = 0);
@@ -65,9 +65,7 @@ namespace mshtml
 
 	public interface IHTMLSelectionObject
 	{
-		string type { get; }
 		object createRange();
-		void empty();
 	}
 
 	public interface IHTMLTxtRange
@@ -108,7 +106,7 @@ namespace mshtml
 		}
 
 		public string tagName => Node.Name.ToUpperInvariant();
-		public string id { get => Node.GetAttributeValue("id", null); set => Node.SetAttributeValue("id", value); }
+		public string id => Node.GetAttributeValue("id", null);
 
 		/// <summary>
 		/// Null when the element holds no text, as MSHTML answers.
@@ -125,15 +123,7 @@ namespace mshtml
 
 		public string innerHTML { get => Node.InnerHtml; set => Node.InnerHtml = value ?? ""; }
 
-		public string outerHTML
-		{
-			get => Node.OuterHtml;
-			set
-			{
-				foreach (var n in HTMLDocument.Parse(Node, value)) Node.ParentNode.InsertBefore(n, Node);
-				Node.Remove();
-			}
-		}
+		public string outerHTML => Node.OuterHtml;
 
 		public IHTMLElement parentElement => Wrap(Node.ParentNode);
 
@@ -306,13 +296,9 @@ namespace mshtml
 
 		internal HTMLSelectionObject(HTMLDocument document) { _document = document; }
 
-		public string type => _document.Range.IsCollapsed ? "None" : "Text";
-
 		/// <summary>
 		/// A copy of the selection; select() makes a range the selection again.
 		/// </summary>
 		public object createRange() => _document.Range.Clone();
-
-		public void empty() => _document.Range.collapse(false);
 	}
 }

@@ -66,7 +66,7 @@ namespace mshtml
 
 		HtmlNode Body => _doc.Body;
 
-		internal bool IsCollapsed { get { Check(); return _start.Node == _end.Node && _start.Offset == _end.Offset; } }
+		bool IsCollapsed { get { Check(); return _start.Node == _end.Node && _start.Offset == _end.Offset; } }
 
 		/// <summary>
 		/// A range whose nodes left the body (the body was rewritten) goes to the end of the body.
@@ -321,8 +321,8 @@ namespace mshtml
 				case "removeformat": return Unwrap(Formats);
 				case "fontname": return Wrap("font", "face", value);
 				case "fontsize": return Wrap("font", "size", value);
-				case "forecolor": return Wrap("font", "color", Html(value));
-				case "backcolor": return Wrap("font", "style", "background-color: " + Html(value));
+				case "forecolor": return Wrap("font", "color", value);
+				case "backcolor": return Wrap("font", "style", "background-color: " + value);
 				case "createlink": return IsCollapsed ? Paste("<a href=\"" + value + "\">" + value + "</a>") : Wrap("a", "href", value);
 				case "createbookmark": return IsCollapsed ? Paste("<a name=\"" + value + "\"></a>") : Wrap("a", "name", value);
 				case "unlink": return Unwrap("a");
@@ -339,8 +339,6 @@ namespace mshtml
 			_doc._undo.Pop();
 			return false;
 		}
-
-		static string Html(object color) => color is int win32 ? ColorTranslator.ToHtml(ColorTranslator.FromWin32(win32)) : Convert.ToString(color);
 
 		bool Paste(string html)
 		{
@@ -561,8 +559,6 @@ namespace mshtml
 				case "strikethrough": return Within("strike", "s");
 				case "subscript": return Within("sub");
 				case "superscript": return Within("sup");
-				case "insertunorderedlist": return Within("ul");
-				case "insertorderedlist": return Within("ol");
 				default: return false;
 			}
 		}
