@@ -41,6 +41,8 @@ Public Class ConnectTests
             Finally
                 Connect.RibbonManager.IsRunTimeAccess = False
             End Try
+            host.App.CloseCurrentDatabase()
+            Assert.Empty(AccessTestHost.MessagesOf(Sub() Assert.False(host.Visible("grpUse"))))
         End Using
     End Sub
 

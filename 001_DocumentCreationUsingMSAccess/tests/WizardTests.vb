@@ -70,6 +70,9 @@ Public Class WizardTests
             Assert.Contains("Public Function CreateLetter_Current(", code)
             Assert.Contains("Public Function CreateLetter_All(", code)
             If TypeOf app Is DestAppOutlook Then Assert.Contains(".To = ControlValue(Control:=![Email])", code)
+            ' Saving the process module saved the project's changed modules: the line is there after reopening.
+            host.App.CloseCurrentDatabase()
+            host.App.OpenCurrentDatabase(host.Database)
             Dim attributes = host.App.VBE.ActiveVBProject.VBComponents.Item("DocumentCreationAttributes").CodeModule.ToString()
             Assert.Contains("ite(1) = ""CreateLetter_All"": ite(2) = ""Letter (all records)"": ite(3) = ac" & CType(objectType, DocumentProcessCreatorCore.AccessObjectType).ToString() & ": ite(4) = """ & objectName & """", attributes)
         End Using

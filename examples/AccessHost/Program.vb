@@ -13,7 +13,6 @@ Module Program
         Application.EnableVisualStyles()
         Dim app As New Access.Application()
         Dim window As New HostWindow(app)
-        app.HostWindow = window
         If args.Length > 0 Then app.OpenCurrentDatabase(args(0))
         Application.Run(window)
     End Sub
@@ -33,6 +32,7 @@ Class HostWindow
 
     Friend Sub New(app As Access.Application)
         _app = app
+        _app.HostWindow = Me
         Text = "Access"
         Size = New Size(900, 600)
         Controls.Add(_objects)
@@ -113,7 +113,7 @@ Class HostWindow
     Private Sub OpenDatabase(sender As Object, e As EventArgs)
         Using dialog As New OpenFileDialog() With {.Filter = "Database (*.xml)|*.xml"}
             If dialog.ShowDialog(Me) = DialogResult.OK Then
-                If _app.CurrentProject.FullName IsNot Nothing Then _app.CloseCurrentDatabase()
+                If _app.VBE.ActiveVBProject IsNot Nothing Then _app.CloseCurrentDatabase()
                 _app.OpenCurrentDatabase(dialog.FileName)
             End If
         End Using
@@ -122,7 +122,7 @@ Class HostWindow
     Private Sub FillObjects()
         Dim current = _objects.SelectedItem
         _objects.Items.Clear()
-        If _app.CurrentProject.FullName IsNot Nothing Then
+        If _app.VBE.ActiveVBProject IsNot Nothing Then
             Text = "Access - " & _app.CurrentProject.Name
             For Each type As Access.AcObjectType In {Access.AcObjectType.acTable, Access.AcObjectType.acQuery, Access.AcObjectType.acForm}
                 Dim all = If(type = Access.AcObjectType.acForm, _app.CurrentProject.AllForms, If(type = Access.AcObjectType.acTable, _app.CurrentData.AllTables, _app.CurrentData.AllQueries))

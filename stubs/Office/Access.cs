@@ -72,9 +72,10 @@ namespace Microsoft.Office.Interop.Access
     public class CurrentProject
     {
         internal Application App;
-        public string Name => System.IO.Path.GetFileName(App.DatabaseFile);
-        public string Path => System.IO.Path.GetDirectoryName(App.DatabaseFile);
-        public string FullName => App.DatabaseFile;
+        public string Name => System.IO.Path.GetFileName(FullName);
+        public string Path => System.IO.Path.GetDirectoryName(FullName);
+        /// <summary>Raises when no database is open, as Access does.</summary>
+        public string FullName => App.DatabaseFile ?? throw App.NoDatabase;
         public bool IsTrusted => App.Trusted;
         public AccessCollection<AccessObject> AllForms => App.Objects(AcObjectType.acForm);
         public AccessCollection<AccessObject> AllReports => App.Objects(AcObjectType.acReport);
@@ -302,13 +303,14 @@ namespace Microsoft.Office.Interop.Access
             var project = new VBProject(VBE, Path.GetFileNameWithoutExtension(DatabaseFile));
             if (Directory.Exists(ModulesFolder))
                 foreach (string file in Directory.GetFiles(ModulesFolder).OrderBy(f => f))
-                    project.VBComponents.Import(file);
+                    project.VBComponents.Import(file).Saved = true;
             VBE.VBProjects.Add(project);
             ObjectsChanged?.Invoke(this, EventArgs.Empty);
         }
 
         public void CloseCurrentDatabase()
         {
+            if (DatabaseFile != null) SaveModules(false);
             if (VBE.ActiveVBProject != null) VBE.VBProjects.Remove(VBE.ActiveVBProject);
             _db = null;
             DatabaseFile = null;
@@ -323,7 +325,8 @@ namespace Microsoft.Office.Interop.Access
 
         string ModulesFolder => Path.ChangeExtension(DatabaseFile, ".modules");
 
-        XElement Root => _db?.Root ?? throw new COMException("No database is open.", unchecked((int)0x800A09D5));
+        XElement Root => _db?.Root ?? throw NoDatabase;
+        internal COMException NoDatabase => new COMException("No database is open.", unchecked((int)0x800A09D5));
 
         static string Tag(AcObjectType type) => type == AcObjectType.acTable ? "table" : type == AcObjectType.acQuery ? "query" : type == AcObjectType.acForm ? "form" : type == AcObjectType.acReport ? "report" : "macro";
 
@@ -370,11 +373,25 @@ namespace Microsoft.Office.Interop.Access
         internal void SaveObject(AcObjectType type, string name)
         {
             if (type != AcObjectType.acModule) return;
-            var component = VBE.ActiveVBProject.VBComponents.Item(name);
+            VBE.ActiveVBProject.VBComponents.Item(name).Saved = false;
+            SaveModules(true);
+        }
+
+        /// <summary>Access keeps the VBA project as one unit: saving a module writes every changed module; the
+        /// files of removed modules go then and when the database is closed. Form modules are not kept.</summary>
+        void SaveModules(bool write)
+        {
+            var components = VBE.ActiveVBProject.VBComponents.Cast<VBComponent>().Where(c => c.Type != vbext_ComponentType.vbext_ct_Document).ToList();
+            if (!Directory.Exists(ModulesFolder) && !write) return;
             Directory.CreateDirectory(ModulesFolder);
-            string ext = component.Type == vbext_ComponentType.vbext_ct_ClassModule ? ".cls" : ".bas";
-            File.WriteAllText(Path.Combine(ModulesFolder, name + ext), "Attribute VB_Name = \"" + name + "\"\r\n" + component.CodeModule);
-            component.Saved = true;
+            foreach (string file in Directory.GetFiles(ModulesFolder))
+                if (!components.Any(c => string.Equals(c.Name, Path.GetFileNameWithoutExtension(file), StringComparison.OrdinalIgnoreCase))) File.Delete(file);
+            foreach (var component in components.Where(c => write && !c.Saved))
+            {
+                string ext = component.Type == vbext_ComponentType.vbext_ct_ClassModule ? ".cls" : component.Type == vbext_ComponentType.vbext_ct_MSForm ? ".frm" : ".bas";
+                File.WriteAllText(Path.Combine(ModulesFolder, component.Name + ext), "Attribute VB_Name = \"" + component.Name + "\"\r\n" + component.CodeModule);
+                component.Saved = true;
+            }
         }
 
         /// <summary>The open forms (late bound as "Forms").</summary>

@@ -283,10 +283,15 @@ namespace Microsoft.Vbe.Interop
         public void InsertLines(int Line, string String)
         {
             var add = String.Replace("\r\n", "\n").Split('\n');
+            Parent.Saved = false;
             _lines.InsertRange(Math.Min(Math.Max(Line - 1, 0), _lines.Count), add);
         }
 
-        public void DeleteLines(int StartLine, int Count = 1) => _lines.RemoveRange(StartLine - 1, Count);
+        public void DeleteLines(int StartLine, int Count = 1)
+        {
+            _lines.RemoveRange(StartLine - 1, Count);
+            Parent.Saved = false;
+        }
 
         public void ReplaceLine(int Line, string Code)
         {
