@@ -647,7 +647,6 @@ Friend Class AccessHelper
         Dim frms As Object = Nothing
         Dim frm As Object = Nothing
         Dim rs As Object = Nothing
-        Dim isMultiSelect As Boolean = False
         Try
             Dim tmpElements As New List(Of AccessControl)
             If accessForm IsNot Nothing Then
@@ -664,6 +663,7 @@ Friend Class AccessHelper
                         frm = frms.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, frms, objparams)
                         If frm IsNot Nothing Then
                             Dim columns As New List(Of AccessControl)
+                            Dim isMultiSelect As Boolean = False
                             Dim nameProperty As Object = frm.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, frm, Nothing)
                             If Not nameProperty Is Nothing Then
                                 Dim widthPoints As Integer = 0

@@ -317,8 +317,8 @@ Public Class TestGenerator
             lines.Add(New String(vbTab, 3) & ".UseSaveAsDialog = " & .UseSaveAsDialog.ToString() & ",")
             lines.Add(New String(vbTab, 3) & ".OverwriteExistingFile = " & .OverwriteExistingFile.ToString() & ",")
             lines.Add(New String(vbTab, 3) & ".AllowReplacingExistingFile = " & .AllowReplacingExistingFile.ToString() & ",")
-            lines.Add(New String(vbTab, 3) & ".Folder = """ & .Folder & """,")
-            lines.Add(New String(vbTab, 3) & ".FileName = """ & .FileName & """,")
+            lines.Add(New String(vbTab, 3) & ".Folder = """ & Replace(.Folder, """", """""") & """,")
+            lines.Add(New String(vbTab, 3) & ".FileName = """ & Replace(.FileName, """", """""") & """,")
             lines.Add(New String(vbTab, 3) & ".CloseDocumentAfterSaving = " & .CloseDocumentAfterSaving.ToString() & ",")
             lines.Add(New String(vbTab, 3) & ".AddSuffix = " & .AddSuffix.ToString() & ",")
             ' This must stay the last initializer line, since it carries the closing brace
@@ -345,7 +345,7 @@ Public Class TestGenerator
                     For Each column In element.Columns
                         lines.Add(New String(vbTab, 3) & "element.Columns.Add(New AccessControl With {.Name = """ & column.Name _
                                   & """, .Caption = """ & column.Caption _
-                                  & """, .Bookmark =""" & column.Bookmark & """}")
+                                  & """, .Bookmark =""" & column.Bookmark & """})")
                     Next
                 End If
                 lines.Add(New String(vbTab, 3) & ".AllElements.Add(element)")

@@ -55,6 +55,17 @@ Public Class DestAppTests
     End Sub
 
     <Fact>
+    Public Sub FormCatalogueMarksOnlyTheMultiSelectListBoxAsAList()
+        Using host As New AccessTestHost()
+            ' frmCustomers has the multi-select list box Interests before the datasheet subform sfrOrders.
+            Dim elements As New List(Of AccessControl), formControls As New List(Of AccessControl)
+            AccessHelper.GetAccessFormSuitableControls(AccessHelper.GetAccessForm("frmCustomers"), elements, formControls)
+            Dim catalogue = XML2DestApp.CreateXDocument("frmCustomers", "Form", elements)
+            Assert.Equal({"Interests"}, catalogue.Root.Elements("Control").Where(Function(c) c.Attribute("MultiSelect") IsNot Nothing).Select(Function(c) CStr(c.Attribute("n"))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OutlookIsSupportedAndFillsTheContactsFromItsContacts()
         Using host As New AccessTestHost()
             Dim contacts = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Outlook", "contacts.xml")

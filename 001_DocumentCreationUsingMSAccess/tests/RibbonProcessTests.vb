@@ -55,15 +55,20 @@ Public Class RibbonProcessTests
             host.App.DoCmd.OpenTable("Orders")
             host.App.DoCmd.OpenForm("frmCustomers")
             Dim listed As String() = Nothing
-            Dim messages = AccessTestHost.MessagesOf(Sub() host.Click("CreateDocuments"), dialog:=Sub(shown)
-                                                                                                       Dim selection = CType(shown, DialogSelectProcedure)
-                                                                                                       listed = selection.ListBoxProcedures.Items.Cast(Of String)().ToArray()
-                                                                                                       selection.ListBoxProcedures.SelectedIndex = 0
-                                                                                                       selection.cmdOK.PerformClick()
-                                                                                                   End Sub)
-            Assert.Empty(messages)
+            Dim runChosen = Function() AccessTestHost.MessagesOf(Sub() host.Click("CreateDocuments"), dialog:=Sub(shown)
+                                                                                                                  Dim selection = CType(shown, DialogSelectProcedure)
+                                                                                                                  listed = selection.ListBoxProcedures.Items.Cast(Of String)().ToArray()
+                                                                                                                  selection.ListBoxProcedures.SelectedIndex = 0
+                                                                                                                  selection.cmdOK.PerformClick()
+                                                                                                              End Sub)
+            ' A process that records no documents: the imported modules still answer for the table.
+            host.App.RunAnswers.Remove("GetDocumentsTableName")
+            Assert.Empty(runChosen())
             Assert.Equal({"Letter"}, listed)
             Assert.Contains(host.App.RunCalls, Function(c) c.Length = 1 AndAlso CStr(c(0)) = "CreateCustomers_Current")
+            Assert.Equal(0, host.App.Screen.ActiveDatasheet.RequeryCount)
+            host.App.RunAnswers("GetDocumentsTableName") = Function(args) "Orders"
+            Assert.Empty(runChosen())
             Assert.Equal(1, host.App.Screen.ActiveDatasheet.RequeryCount)
         End Using
     End Sub
@@ -95,8 +100,6 @@ Public Class RibbonProcessTests
     <Fact>
     Public Sub OpenDocumentsOpensTheDocumentsTableWhenItHasRows()
         Using host = HostWithProcess()
-            ' The documents table module comes with processes that record their documents.
-            host.App.VBE.ActiveVBProject.VBComponents.Import(Path.Combine(AppSettings.AppPath(), "DocumentsTable.bas"))
             Assert.Empty(AccessTestHost.MessagesOf(Sub() host.Click("OpenDocuments")))
             Assert.True(host.App.CurrentData.AllTables("Orders").IsLoaded)
             host.App.RunAnswers("GetDocumentsTableName") = Function(args) "tblDocumentCreationDocuments"

@@ -150,6 +150,26 @@ Public Class WizardTests
         End Try
     End Sub
     <Fact>
+    Public Sub TestGeneratorDoublesTheExpressionsQuotesAndClosesTheColumnInitializers()
+        DestApp.Current = New DestAppWord()
+        Dim orders As New AccessControl() With {.Name = "sfrOrders", .ControlType = 112}
+        orders.Columns.Add(New AccessControl() With {.Name = "Amount", .Caption = "Amount", .Bookmark = "2"})
+        Dim wizard As New DocumentCreationWizard() With {.DestinationApplication = DestApp.Current, .CurrentProjectPath = "C:\Db",
+            .Folder = """C:\Letters"" & ""\"" & ![City]", .FileName = "ReplaceIllegalCharacters(Nz(![LastName]), ""_"")",
+            .AllElements = New List(Of AccessControl) From {orders}}
+        Try
+            Dim generator As New TestGenerator(wizard, "Public Function P()", "P")
+            ' Each written line is valid VB: the quotes of the expressions doubled, the column initializer closed.
+            Dim lines = File.ReadAllLines(Path.Combine(AppSettings.UnitTestFolder(), "P_test.txt")).Select(Function(l) l.Trim())
+            Assert.Contains(".Folder = """"""C:\Letters"""" & """"\"""" & ![City]"",", lines)
+            Assert.Contains(".FileName = ""ReplaceIllegalCharacters(Nz(![LastName]), """"_"""")"",", lines)
+            Assert.Contains("element.Columns.Add(New AccessControl With {.Name = ""Amount"", .Caption = ""Amount"", .Bookmark =""2""})", lines)
+        Finally
+            Directory.Delete(AppSettings.UnitTestFolder(), True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OutlookWizardTakesRecipientsSubjectAndAttachmentsIntoTheMailCode()
         Using host As New AccessTestHost()
             Dim contacts = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Outlook", "contacts.xml")

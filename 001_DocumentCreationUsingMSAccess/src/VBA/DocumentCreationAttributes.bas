@@ -13,12 +13,12 @@ Public Function ProcedureAttributes(Optional ByVal Check As Boolean = False) As 
     Set ProcedureAttributes = col
 End Function
 
-' The procedure names of the processes of an object, as a zero-based array.
+' The procedure names of the processes of an object, as a zero-based array; empty when it has none.
 Public Function DocumentCreationMacros(ByVal ObjectName As String, ByVal ObjectType As Long) As String()
     Dim result() As String
     Dim item As Variant
     Dim n As Long
-    ReDim result(0 To 0)
+    result = Split(vbNullString)
     For Each item In ProcedureAttributes()
         If item(4) = ObjectName And item(3) = ObjectType Then
             ReDim Preserve result(0 To n)
@@ -42,7 +42,6 @@ End Function
 
 Public Function FriendlyNameToProcedureName(ByVal FriendlyName As String, ByVal ObjectName As String, ByVal ObjectType As Long) As String
     Dim item As Variant
-    FriendlyNameToProcedureName = FriendlyName
     For Each item In ProcedureAttributes()
         If (item(2) = FriendlyName Or item(1) = FriendlyName) And item(4) = ObjectName And item(3) = ObjectType Then
             FriendlyNameToProcedureName = item(1)

@@ -4,6 +4,17 @@ Option Explicit
 
 ' Helpers of the generated Document Creation procedures.
 
+' The table in which the generated procedures record the documents they create (module DocumentsTable).
+Public Const DocumentsTableName As String = "tblDocumentCreationDocuments"
+
+' The add-in asks after every process run: the table's name once a process has made it, else "".
+Public Function GetDocumentsTableName() As String
+    Dim tbl As AccessObject
+    For Each tbl In CurrentData.AllTables
+        If tbl.Name = DocumentsTableName Then GetDocumentsTableName = DocumentsTableName
+    Next
+End Function
+
 Public Function FileExists(ByVal FileSpec As String) As Boolean
     On Error Resume Next
     FileExists = Len(FileSpec) > 0 And Len(Dir(FileSpec)) > 0

@@ -2,13 +2,7 @@ Attribute VB_Name = "DocumentsTable"
 Option Compare Database
 Option Explicit
 
-' The table in which the generated procedures record the documents they create.
-Private Const DocumentsTableName As String = "tblDocumentCreationDocuments"
-
-Public Function GetDocumentsTableName() As String
-    GetDocumentsTableName = DocumentsTableName
-End Function
-
+' Records the documents the generated procedures create, in DocumentCreationHelpers' DocumentsTableName.
 Public Sub RecordDocument(ByVal FullFileName As String, ByVal TemplateFile As String, ByVal ProcedureName As String)
     Dim db As DAO.Database
     Set db = CurrentDb
