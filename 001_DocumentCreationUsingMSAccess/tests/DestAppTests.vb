@@ -58,6 +58,7 @@ Public Class DestAppTests
     Public Sub FormCatalogueMarksOnlyTheMultiSelectListBoxAsAList()
         Using host As New AccessTestHost()
             ' frmCustomers has the multi-select list box Interests before the datasheet subform sfrOrders.
+            DestApp.Current = DestApp.GetAppByName("Excel")
             Dim elements As New List(Of AccessControl), formControls As New List(Of AccessControl)
             AccessHelper.GetAccessFormSuitableControls(AccessHelper.GetAccessForm("frmCustomers"), elements, formControls)
             Dim catalogue = XML2DestApp.CreateXDocument("frmCustomers", "Form", elements)

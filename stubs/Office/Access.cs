@@ -304,13 +304,13 @@ namespace Microsoft.Office.Interop.Access
             if (Directory.Exists(ModulesFolder))
                 foreach (string file in Directory.GetFiles(ModulesFolder).OrderBy(f => f))
                     project.VBComponents.Import(file).Saved = true;
+            project.VBComponents.Removed = () => SaveModules(false);
             VBE.VBProjects.Add(project);
             ObjectsChanged?.Invoke(this, EventArgs.Empty);
         }
 
         public void CloseCurrentDatabase()
         {
-            if (DatabaseFile != null) SaveModules(false);
             if (VBE.ActiveVBProject != null) VBE.VBProjects.Remove(VBE.ActiveVBProject);
             _db = null;
             DatabaseFile = null;
@@ -377,8 +377,8 @@ namespace Microsoft.Office.Interop.Access
             SaveModules(true);
         }
 
-        /// <summary>Access keeps the VBA project as one unit: saving a module writes every changed module; the
-        /// files of removed modules go then and when the database is closed. Form modules are not kept.</summary>
+        /// <summary>Access keeps the VBA project as one unit: saving a module writes every changed module; a
+        /// removed module's file goes when it is removed. Form modules are not kept.</summary>
         void SaveModules(bool write)
         {
             var components = VBE.ActiveVBProject.VBComponents.Cast<VBComponent>().Where(c => c.Type != vbext_ComponentType.vbext_ct_Document).ToList();

@@ -176,7 +176,13 @@ namespace Microsoft.Vbe.Interop
             return AddComponent(UniqueName(prefix, 1), ComponentType, "");
         }
 
-        public void Remove(VBComponent VBComponent) => _items.Remove(VBComponent);
+        public void Remove(VBComponent VBComponent)
+        {
+            _items.Remove(VBComponent);
+            Removed?.Invoke();
+        }
+        /// <summary>Set by the host that keeps the project's modules.</summary>
+        internal Action Removed;
 
         /// <summary>Reads a .bas, .cls or .frm file: its VB_Name names the component, its header and attribute lines are dropped.</summary>
         public VBComponent Import(string FileName)
