@@ -304,7 +304,7 @@ namespace Microsoft.Office.Interop.Access
             if (Directory.Exists(ModulesFolder))
                 foreach (string file in Directory.GetFiles(ModulesFolder).OrderBy(f => f))
                     project.VBComponents.Import(file).Saved = true;
-            project.VBComponents.Removed = () => SaveModules(false);
+            project.VBComponents.Removed = DropRemovedModules;
             VBE.VBProjects.Add(project);
             ObjectsChanged?.Invoke(this, EventArgs.Empty);
         }
@@ -370,29 +370,31 @@ namespace Microsoft.Office.Interop.Access
             ObjectsChanged?.Invoke(this, EventArgs.Empty);
         }
 
+        /// <summary>Access keeps the VBA project as one unit: saving a module writes every changed module.</summary>
         internal void SaveObject(AcObjectType type, string name)
         {
             if (type != AcObjectType.acModule) return;
             VBE.ActiveVBProject.VBComponents.Item(name).Saved = false;
-            SaveModules(true);
-        }
-
-        /// <summary>Access keeps the VBA project as one unit: saving a module writes every changed module; a
-        /// removed module's file goes when it is removed. Form modules are not kept.</summary>
-        void SaveModules(bool write)
-        {
-            var components = VBE.ActiveVBProject.VBComponents.Cast<VBComponent>().Where(c => c.Type != vbext_ComponentType.vbext_ct_Document).ToList();
-            if (!Directory.Exists(ModulesFolder) && !write) return;
             Directory.CreateDirectory(ModulesFolder);
-            foreach (string file in Directory.GetFiles(ModulesFolder))
-                if (!components.Any(c => string.Equals(c.Name, Path.GetFileNameWithoutExtension(file), StringComparison.OrdinalIgnoreCase))) File.Delete(file);
-            foreach (var component in components.Where(c => write && !c.Saved))
+            DropRemovedModules();
+            foreach (var component in KeptModules.Where(c => !c.Saved))
             {
                 string ext = component.Type == vbext_ComponentType.vbext_ct_ClassModule ? ".cls" : component.Type == vbext_ComponentType.vbext_ct_MSForm ? ".frm" : ".bas";
                 File.WriteAllText(Path.Combine(ModulesFolder, component.Name + ext), "Attribute VB_Name = \"" + component.Name + "\"\r\n" + component.CodeModule);
                 component.Saved = true;
             }
         }
+
+        /// <summary>A module that is no longer in the project loses its saved file.</summary>
+        void DropRemovedModules()
+        {
+            if (!Directory.Exists(ModulesFolder)) return;
+            foreach (string file in Directory.GetFiles(ModulesFolder))
+                if (!KeptModules.Any(c => string.Equals(c.Name, Path.GetFileNameWithoutExtension(file), StringComparison.OrdinalIgnoreCase))) File.Delete(file);
+        }
+
+        /// <summary>The modules kept beside the database; form modules are not kept.</summary>
+        IEnumerable<VBComponent> KeptModules => VBE.ActiveVBProject.VBComponents.Cast<VBComponent>().Where(c => c.Type != vbext_ComponentType.vbext_ct_Document);
 
         /// <summary>The open forms (late bound as "Forms").</summary>
         public AccessCollection<Form> Forms => new AccessCollection<Form>(
