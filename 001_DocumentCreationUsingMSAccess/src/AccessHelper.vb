@@ -238,6 +238,7 @@ Friend Class AccessHelper
                     End If
                     rs.GetType().InvokeMember("Close", BindingFlags.InvokeMethod, Nothing, rs, Nothing)
                 End If
+                Helper.MarshalReleaseComObject(db)
             End If
         End If
         Return col
@@ -431,8 +432,7 @@ Friend Class AccessHelper
         If ctl Is Nothing Then Return ret
         lbl = ctl.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, ctl, Nothing)
         Dim [ctype] As Integer = ctl.GetType().InvokeMember("ControlType", BindingFlags.GetProperty, Nothing, ctl, Nothing)
-        Dim acType As String = System.Enum.GetName(GetType(AccessControl.AccessControlType), [ctype])
-        Select Case acType
+        Select Case [ctype]
             Case AccessControl.AccessControlType.Label, AccessControl.AccessControlType.Page, AccessControl.AccessControlType.ToggleButton, AccessControl.AccessControlType.CommandButton
                 ret = ctl.GetType().InvokeMember("Caption", BindingFlags.GetProperty, Nothing, ctl, Nothing)
             Case Else
@@ -464,11 +464,13 @@ Friend Class AccessHelper
                     ' Matches the type names used for tables (prefix "T_") and queries, the same
                     ' patterns as in GetAccessObjectType.
                     Case "T_" & parnm, "_" & parnm, parnm
+                        Dim pdb As Object = Nothing
+                        Dim prs As Object = Nothing
                         Try
-                            Dim pdb As Object = Application.GetType().InvokeMember("CurrentDb", BindingFlags.GetProperty, Nothing, Application, Nothing)
+                            pdb = Application.GetType().InvokeMember("CurrentDb", BindingFlags.GetProperty, Nothing, Application, Nothing)
                             If Not pdb Is Nothing Then
                                 Dim objparamc As Object() = {parnm, MissingValue, MissingValue, MissingValue}
-                                Dim prs As Object = pdb.GetType().InvokeMember("OpenRecordset", BindingFlags.InvokeMethod, Nothing, pdb, objparamc)
+                                prs = pdb.GetType().InvokeMember("OpenRecordset", BindingFlags.InvokeMethod, Nothing, pdb, objparamc)
                                 If Not prs Is Nothing Then
                                     Dim fls As Object = prs.GetType().InvokeMember("Fields", BindingFlags.GetProperty, Nothing, prs, Nothing)
                                     If Not fls Is Nothing Then
@@ -491,10 +493,19 @@ Friend Class AccessHelper
                                             End If
                                         End If
                                     End If
-                                    prs.GetType().InvokeMember("Close", BindingFlags.InvokeMethod, Nothing, prs, Nothing)
                                 End If
                             End If
                         Catch
+                        Finally
+                            ' Also when the control's name is not a field of the recordset.
+                            If Not prs Is Nothing Then
+                                Try
+                                    prs.GetType().InvokeMember("Close", BindingFlags.InvokeMethod, Nothing, prs, Nothing)
+                                Catch
+                                End Try
+                            End If
+                            Helper.MarshalReleaseComObject(prs)
+                            Helper.MarshalReleaseComObject(pdb)
                         End Try
                 End Select
 
@@ -589,9 +600,9 @@ Friend Class AccessHelper
             Dim fobj As Access.AcObjectType = GetAccessObjectType(robjObject)
             Dim formName As String = robjObject.name
             If String.IsNullOrEmpty(formName) Then Exit Function
-            ' acSysCmdGetObjectState returns 4 for a new object that has never been saved. Only
-            ' that exact value counts as unsaved, and any error leaves the result False.
-            IsSavedObject = Not (CShort(Application.SysCmd(Access.AcSysCmdAction.acSysCmdGetObjectState, fobj, formName)) = 4)
+            ' acSysCmdGetObjectState is a bit mask: 1 open, 2 dirty, 4 new (never saved). An object
+            ' with the new bit counts as unsaved, and any error leaves the result False.
+            IsSavedObject = Not ((CShort(Application.SysCmd(Access.AcSysCmdAction.acSysCmdGetObjectState, fobj, formName)) And 4) = 4)
         Catch ex As Exception
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
         End Try
@@ -723,6 +734,7 @@ Friend Class AccessHelper
                                                                             Dim columnCaption As String = ControlCaption(prop)
                                                                             Dim bookmark As String = TableColumnBookmark(CStr(nameProperty), cname)
                                                                             Dim sDataType As Integer
+                                                                            columnAttributes = 0
                                                                             sDataType = GetFormControlDataType(prop, rsSub, columnAttributes)
                                                                             Dim newColumn As AccessControl
                                                                             newColumn = New AccessControl() With {.Name = cname, .Caption = columnCaption, .Bookmark = bookmark, .ColumnOrder = columnOrder, .DataType = sDataType, .FieldAttributes = columnAttributes}
@@ -741,6 +753,14 @@ Friend Class AccessHelper
                                                     Finally
                                                         If Not control Is Nothing Then Helper.MarshalReleaseComObject(control)
                                                         If Not prop Is Nothing Then Helper.MarshalReleaseComObject(prop)
+                                                        ' GetFormRecordset hands the recordset to its caller to close.
+                                                        If Not rsSub Is Nothing Then
+                                                            Try
+                                                                rsSub.close()
+                                                            Catch
+                                                            End Try
+                                                            Helper.MarshalReleaseComObject(rsSub)
+                                                        End If
                                                     End Try
                                                 Case Else
                                                     subFormCount += 1
@@ -774,6 +794,7 @@ Friend Class AccessHelper
                                         ' controls. If supported is still False afterwards, the
                                         ' group is skipped by Continue For.
                                         If [ctype] = AccessControl.AccessControlType.OptionGroup Then
+                                            supported = False
                                             Try
                                                 cm = frm.GetType().InvokeMember("Controls", BindingFlags.GetProperty, Nothing, frm, Nothing)
                                                 If Not cm Is Nothing Then
@@ -827,6 +848,7 @@ Friend Class AccessHelper
                                     End Try
                                     ' Uses the main form's recordset. A control whose source field
                                     ' cannot be found gets data type 0.
+                                    fieldAttributes = 0
                                     Dim dataType As Integer = GetFormControlDataType(frm, rs, fieldAttributes)
                                     ' The caption comes from the attached label named in
                                     ' LabelName. It is Nothing when the control has no attached
@@ -1361,7 +1383,7 @@ Friend Class AccessHelper
             dpi = gfx.DpiY
         End If
         ' Assigning to Integer rounds the result to whole points.
-        TwipsToPoints = twips / CInt(1440 / dpi) * 72 / gfx.DpiX
+        TwipsToPoints = twips / CInt(1440 / dpi) * 72 / dpi
         gfx.Dispose() : dummy.Dispose()
     End Function
 

@@ -45,9 +45,12 @@ Class AllDocumentsProcessCreator
             code.Add(StrDup(indent, vbTab) & "With rs")
             indent += 1
             ' MoveLast forces DAO to load every record, so RecordCount is complete before the
-            ' progress lines use it. MoveFirst then returns to the start of the loop.
-            code.Add(StrDup(indent, vbTab) & ".MoveLast")
-            code.Add(StrDup(indent, vbTab) & ".MoveFirst")
+            ' progress lines use it. MoveFirst then returns to the start of the loop. An empty
+            ' recordset has no record to move to, and the loop then makes no document.
+            code.Add(StrDup(indent, vbTab) & "If .RecordCount <> 0 Then")
+            code.Add(StrDup(indent + 1, vbTab) & ".MoveLast")
+            code.Add(StrDup(indent + 1, vbTab) & ".MoveFirst")
+            code.Add(StrDup(indent, vbTab) & "End If")
             If UseProgress Then
                 code.AddRange(ProgressCoder.InitLines(indent))
             End If

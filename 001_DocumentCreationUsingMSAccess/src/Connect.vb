@@ -120,6 +120,14 @@ Public Class Connect
     Public Sub OnDisconnection(RemoveMode As ext_DisconnectMode, ByRef custom As Array) _
               Implements IDTExtensibility2.OnDisconnection
 
+        ' The host keeps no reference to the project events sink of an unloaded add-in.
+        If _projectsEventsConnectionPoint IsNot Nothing Then
+            Try
+                _projectsEventsConnectionPoint.Unadvise(_projectsEventsCookie)
+            Catch
+            End Try
+            _projectsEventsConnectionPoint = Nothing
+        End If
         If AccessHelper.Application IsNot Nothing Then
             Helper.MarshalReleaseComObject(AccessHelper.Application)
             AccessHelper.Application = Nothing
@@ -242,7 +250,7 @@ Public Class Connect
                 If Not File.Exists(zipFolder) Then Throw New FileNotFoundException("File " & zipFolder & " not found")
                 Directory.CreateDirectory(demoFolder)
                 If Not ExtractFilesFromZip(zipFolder, demoFolder) Then
-                    Directory.Delete(demoFolder)
+                    Directory.Delete(demoFolder, True)
                 Else
                     Try
                         File.Delete(zipFolder)
@@ -274,7 +282,8 @@ Public Class Connect
                         ' If the entry is a directory, create it
                         Directory.CreateDirectory(Path.GetDirectoryName(destinationPath))
                     Else
-                        ' Extract the file
+                        ' Extract the file, into its folder also when the zip has no entry for it
+                        Directory.CreateDirectory(Path.GetDirectoryName(destinationPath))
                         entry.ExtractToFile(destinationPath, True)
                     End If
                 Next

@@ -465,7 +465,7 @@ Class DestAppExcel
                 End If
             End If
         Catch ex As Exception
-            ' Failures here return False without showing a report to the user.
+            Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
             Return False
         Finally
             ReleaseAppObjects()

@@ -149,6 +149,7 @@ Class DestAppHTML
                                        caller.ToString
             ' Start does not wait for the editor. True means only that it launched.
             proc.Start()
+            proc.Dispose()
         Catch ex As Exception
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
             Return False
@@ -167,6 +168,8 @@ Class DestAppHTML
         ' characters but 9 UTF-8 bytes. An empty document gives 0, which CreateNew rejects
         ' with an exception.
         Dim mapFileSize As Integer = Encoding.UTF8.GetByteCount(text)
+        ' The mapping of an earlier start has been read by its editor and is released.
+        If _mmFile IsNot Nothing Then _mmFile.Dispose()
         _mmFile = MemoryMappedFile.CreateNew(mapFileName, mapFileSize)
         Using writer As MemoryMappedViewStream = _mmFile.CreateViewStream()
             ' StreamWriter over a stream defaults to UTF-8 without a byte order mark, so the

@@ -81,6 +81,7 @@ Friend Class DestAppOutlook
         Dim result As New List(Of String)
         DocumentVarName = "mimEmail"
         Dim hasInspector As Boolean = False
+        Dim hasFileVariable As Boolean = False
         ' Only the first item is used, and only when it is an OutlookMail. Otherwise no mail code
         ' is produced.
         If Items.Count > 0 AndAlso TypeOf Items(0) Is OutlookMail Then
@@ -118,7 +119,9 @@ Friend Class DestAppOutlook
                         ' without any message.
                         Dim fileFullName As String = AccessHelper.Application.Run("FriendlyNameToProcedureName", filePath, creator.DocumentCreationWizard.ObjectName, objectType)
                         If Not String.IsNullOrEmpty(fileFullName) Then
-                            result.Add(New String(vbTab, indent) & "Dim strFile as String")
+                            ' strFile is declared once, for the first attachment that needs it.
+                            If Not hasFileVariable Then result.Add(New String(vbTab, indent) & "Dim strFile as String")
+                            hasFileVariable = True
                             result.Add(New String(vbTab, indent) & "strFile = " & fileFullName & "()")
                             result.Add(New String(vbTab, indent) & DocumentVarName & ".Attachments.Add strFile")
                         End If
@@ -237,6 +240,7 @@ Friend Class DestAppOutlook
                             If Not String.IsNullOrEmpty(emailattdress) Then result.Add(emailattdress)
                             Count += 1
                         Loop While Count <= 3
+                        Helper.MarshalReleaseComObject(contact)
 
                     Next
 

@@ -136,7 +136,8 @@ Friend Class SingleDocumentProcessCreator
             End If
             rows.Add(Me.DestApp.SetDocCodeLine(1))
             If Me.DocumentCreationWizard.Elements.Any(Function(c) c.Columns.Count > 0) Then
-                rows.Add(vbTab & "Dim rs As Recordset")
+                ' Without the datasheet rs is declared below, as the source's recordset.
+                If DocumentCreationWizard.UseDatasheet Then rows.Add(vbTab & "Dim rs As Recordset")
                 rows.Add(New String(vbTab, 1) & "Dim intRow As Integer")
             End If
             Dim filler As String = Me.DestApp.FillElementLine(Me.DocumentCreationWizard.UseDatasheet)
@@ -255,6 +256,7 @@ Public Class TestGenerator
     Friend Sub New(wizard As DocumentCreationWizard, proclines As List(Of String), procedureName As String)
         Me.Wizard = wizard
         Me.ProcedureCodeLines = proclines
+        Me.ProcedureCode = String.Join(Environment.NewLine, proclines)
         Me.ProcedureName = procedureName
         CreateUnitTest()
     End Sub
@@ -291,6 +293,10 @@ Public Class TestGenerator
                 DestinationApplication = String.Format(DestinationApplication, "DestAppExcel")
             ElseIf TypeOf (.DestinationApplication) Is DestAppPowerPoint Then
                 DestinationApplication = String.Format(DestinationApplication, "DestAppPowerPoint")
+            ElseIf TypeOf (.DestinationApplication) Is DestAppHTML Then
+                DestinationApplication = String.Format(DestinationApplication, "DestAppHTML")
+            ElseIf TypeOf (.DestinationApplication) Is DestAppOutlook Then
+                DestinationApplication = String.Format(DestinationApplication, "DestAppOutlook")
             End If
             lines.Add(New String(vbTab, 2) & "Dim documentCreation As New DocumentCreationWizard With {")
             lines.Add(New String(vbTab, 3) & ".CurrentProjectPath = """ & .CurrentProjectPath & """,")

@@ -387,7 +387,7 @@ Partial Public Class DocumentCreationProcessWizard
         End If
         Dim pos As Integer = TextBoxSubject.SelectionStart()
         Dim headText As String = TextBoxSubject.Text.Substring(0, TextBoxSubject.SelectionStart)
-        Dim trailText As String = TextBoxSubject.Text.Substring(TextBoxSubject.SelectionStart, TextBoxSubject.Text.Length - TextBoxSubject.SelectionStart - TextBoxSubject.SelectionLength)
+        Dim trailText As String = TextBoxSubject.Text.Substring(TextBoxSubject.SelectionStart + TextBoxSubject.SelectionLength, TextBoxSubject.Text.Length - TextBoxSubject.SelectionStart - TextBoxSubject.SelectionLength)
         Dim pat = "^\p{L}\w+\(.*?\)$"
         ' Rebuild the head and tail only when the whole text is not one function call and the
         ' caret is not inside an open parenthesis. Otherwise the field is inserted as raw text.

@@ -8,6 +8,7 @@ Friend Class DocumentSaveAs
     Friend Property CurrentIndent As Integer = 1
     Friend Property Extension As String = Nothing
     Private _creator As DocumentProcessCreatorCore = Nothing
+    Private _fileSaveAsDialogDeclared As Boolean
 
     Public Sub New()
 
@@ -45,13 +46,16 @@ Friend Class DocumentSaveAs
             ' exists, the loop tries "Letter1.docx", then "Letter2.docx", and so on.
             FileName = Path.GetFileNameWithoutExtension(DocumentCreationWizard.TemplateFile)
             Dim strFullFile As String = FileName & Extension
-            If Not String.IsNullOrEmpty(Folder) Then
-                ' The folder is a VBA string expression, so its outer quotes are stripped to get a
+            ' Only a folder written as one string literal is a path here; an expression such as
+            ' "D:\Letters" & "\" & ![City] is known only when the macro runs, and is not probed.
+            Dim probeFolder As Boolean = String.IsNullOrEmpty(Folder) OrElse (Folder Like """*""" AndAlso Not Folder.Trim(""""c).Contains(""""))
+            If Not String.IsNullOrEmpty(Folder) AndAlso probeFolder Then
+                ' The folder is a VBA string literal, so its outer quotes are stripped to get a
                 ' path for the existence check.
                 strFullFile = Path.Combine(Folder.TrimStart(""""c).TrimEnd(""""c), strFullFile)
             End If
             Dim inc As Integer = 0
-            Do While File.Exists(strFullFile)
+            Do While probeFolder AndAlso File.Exists(strFullFile)
                 inc += 1
                 strFullFile = Path.Combine(Path.GetDirectoryName(strFullFile), FileName & inc.ToString & Extension)
             Loop
@@ -70,7 +74,7 @@ Friend Class DocumentSaveAs
                         DocumentCreationWizard.FilterIndex = 0 AndAlso DocumentCreationWizard.OverwriteExistingFile Then
             creator.UseBuiltInSaveAsDialog = True
             ' Errors from the Save call are ignored. The Saved test below decides whether anything
-            ' was written.
+            ' was written; the procedure's error handler is on again after it.
             lstCode.Add(New String(ControlChars.Tab, CurrentIndent) & "On Error Resume Next")
             lstCode.Add(New String(ControlChars.Tab, CurrentIndent) & creator.DestApp.AppVarName & ".Visible = True")
             lstCode.Add(New String(ControlChars.Tab, CurrentIndent) & creator.DestApp.DocumentVarName & ".Save")
@@ -88,6 +92,7 @@ Friend Class DocumentSaveAs
                 lstCode.Add(New String(ControlChars.Tab, CurrentIndent + 1) & creator.DestApp.DocumentVarName & ".Close")
             End If
             lstCode.Add(New String(ControlChars.Tab, CurrentIndent) & "End If")
+            lstCode.Add(New String(ControlChars.Tab, CurrentIndent) & "On Error GoTo HandleError")
             Return lstCode
         End If
         ' This is declared before any dialog code, which appends cstrExtension to names typed
@@ -217,6 +222,7 @@ Friend Class DocumentSaveAs
     ''' <summary>
     ''' Emits a Save As FileDialog (type 2, msoFileDialogSaveAs) that starts at strFullFileName.
     ''' With an application variable the call is qualified by it; without one it is unqualified.
+    ''' The dialog variable is declared by the first dialog of the procedure only.
     ''' </summary>
     Private Function OpenFileDialog(app As String, currentIndent As Integer) As List(Of String)
 
@@ -225,7 +231,8 @@ Friend Class DocumentSaveAs
             app &= "."
         End If
         With lstCode
-            .Add(New String(ControlChars.Tab, currentIndent) & "Dim fileSaveAsDialog As Object")
+            If Not _fileSaveAsDialogDeclared Then .Add(New String(ControlChars.Tab, currentIndent) & "Dim fileSaveAsDialog As Object")
+            _fileSaveAsDialogDeclared = True
             .Add(New String(ControlChars.Tab, currentIndent) & String.Format("Set fileSaveAsDialog = {0}FileDialog(2)", app))
             .Add(New String(ControlChars.Tab, currentIndent) & "With fileSaveAsDialog")
             .Add(New String(ControlChars.Tab, currentIndent + 1) & ".InitialFileName = strFullFileName")

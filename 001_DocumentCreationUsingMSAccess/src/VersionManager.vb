@@ -104,7 +104,7 @@ Public Class VersionManager
 
 					If webMainVersion > compMainVersion Then
 						newerVersion = True
-					ElseIf webMinorVersion > compMinorVersion Then
+					ElseIf webMainVersion = compMainVersion AndAlso webMinorVersion > compMinorVersion Then
 						newerVersion = True
 					End If
 

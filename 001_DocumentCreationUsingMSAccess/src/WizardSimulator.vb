@@ -172,6 +172,13 @@ Friend Class WizardSimulator
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
+            ' A Word started above is closed without saving, so it does not stay in the background.
+            If app IsNot Nothing Then
+                Try
+                    app.GetType.InvokeMember("Quit", System.Reflection.BindingFlags.InvokeMethod, Nothing, app, {0, AccessHelper.MissingValue, AccessHelper.MissingValue})
+                Catch
+                End Try
+            End If
             wizard.Close()
             Exit Sub
         Finally
@@ -479,7 +486,7 @@ Friend Class WizardSimulator
                 If Not wizard.RadioButtonSuffixed.Checked Then
                     value = GetValue("RadioButtonAllowReplacing")
                     If Not String.IsNullOrEmpty(value) Then
-                        wizard.RadioButtonAllowReplacing.Checked = True
+                        wizard.RadioButtonAllowReplacing.Checked = Boolean.Parse(value)
                     End If
                     ' Falls back to the dialog option when neither Suffixed nor AllowReplacing
                     ' ended up checked.

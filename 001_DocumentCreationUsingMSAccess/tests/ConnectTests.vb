@@ -9,13 +9,19 @@ Public Class ConnectTests
     Public Sub LoadInitialisesLicenceUnpacksDemoAndFollowsProjects()
         Dim demo = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "CALVETRO Document Creation Demo")
         If Directory.Exists(demo) Then Directory.Delete(demo, True)
-        ' The add-in deletes the zip from its folder once unpacked, so a fresh copy goes there.
+        ' The add-in deletes the zip from its folder once unpacked, so a fresh copy goes there,
+        ' without the folder entries a zip need not have.
         Dim addInFolder = AppSettings.AppPath()
-        File.Copy(Path.Combine(addInFolder, "demo", "4topsdocumentcreationdemo.zip"), Path.Combine(addInFolder, "4topsdocumentcreationdemo.zip"), True)
+        Dim zip = Path.Combine(addInFolder, "4topsdocumentcreationdemo.zip")
+        File.Copy(Path.Combine(addInFolder, "demo", "4topsdocumentcreationdemo.zip"), zip, True)
+        Using archive = Compression.ZipFile.Open(zip, Compression.ZipArchiveMode.Update)
+            archive.Entries.Where(Function(e) e.Name = "").ToList().ForEach(Sub(e) e.Delete())
+        End Using
         Using host As New AccessTestHost()
             Assert.Empty(host.StartMessages)
             Assert.NotNull(LicenseManager.License)
             Assert.True(File.Exists(Path.Combine(demo, "DocumentCreationDemo.xml")))
+            Assert.True(File.Exists(Path.Combine(demo, "Templates", "readme.txt")))
             ' Opening the database reached the add-in through the VBA project events.
             Assert.True(Connect.RibbonManager.ProjectIsTrusted)
             Dim ribbon = CType(Connect.RibbonManager.Ribbon, AccessTestHost.Ribbon)

@@ -55,14 +55,22 @@ Public Class DestAppTests
     End Sub
 
     <Fact>
-    Public Sub FormCatalogueMarksOnlyTheMultiSelectListBoxAsAList()
+    Public Sub FormCatalogueMarksOnlyTheMultiSelectListBoxAsAListAndTakesColumnCaptions()
         Using host As New AccessTestHost()
             ' frmCustomers has the multi-select list box Interests before the datasheet subform sfrOrders.
             DestApp.Current = DestApp.GetAppByName("Excel")
+            ' A toggle button column of the datasheet subform carries its own caption.
+            host.App.CloseCurrentDatabase()
+            Dim database = XDocument.Load(host.Database)
+            database.Root.Elements("form").Single(Function(f) CStr(f.Attribute("name")) = "frmOrdersSub").Add(XElement.Parse("<control name=""Paid"" type=""122"" caption=""Paid?"" columnOrder=""3"" columnWidth=""600"" />"))
+            database.Save(host.Database)
+            host.App.OpenCurrentDatabase(host.Database)
             Dim elements As New List(Of AccessControl), formControls As New List(Of AccessControl)
-            AccessHelper.GetAccessFormSuitableControls(AccessHelper.GetAccessForm("frmCustomers"), elements, formControls)
+            Dim shown = AccessTestHost.MessagesOf(Sub() AccessHelper.GetAccessFormSuitableControls(AccessHelper.GetAccessForm("frmCustomers"), elements, formControls))
             Dim catalogue = XML2DestApp.CreateXDocument("frmCustomers", "Form", elements)
+            Assert.Empty(shown)
             Assert.Equal({"Interests"}, catalogue.Root.Elements("Control").Where(Function(c) c.Attribute("MultiSelect") IsNot Nothing).Select(Function(c) CStr(c.Attribute("n"))))
+            Assert.EndsWith(";Paid,Paid?,sfrOrders_Paid", catalogue.Root.Elements("Control").Single(Function(c) CStr(c.Attribute("n")) = "sfrOrders").Element("Columns").Value)
         End Using
     End Sub
 

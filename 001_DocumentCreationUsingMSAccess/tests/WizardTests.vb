@@ -1,3 +1,4 @@
+Imports System.Text.RegularExpressions
 Imports Microsoft.Vbe.Interop
 
 ''' <summary>
@@ -69,12 +70,52 @@ Public Class WizardTests
             Dim code = SavedModule(host, "DocumentCreation" & appName)
             Assert.Contains("Public Function CreateLetter_Current(", code)
             Assert.Contains("Public Function CreateLetter_All(", code)
+            ' An empty source makes no document: the recordset is only moved when it has records.
+            Assert.Matches("If \.RecordCount <> 0 Then\r\n\t+\.MoveLast\r\n\t+\.MoveFirst\r\n\t+End If\r\n", code)
             If TypeOf app Is DestAppOutlook Then Assert.Contains(".To = ControlValue(Control:=![Email])", code)
             ' Saving the process module saved the project's changed modules: the line is there after reopening.
             host.App.CloseCurrentDatabase()
             host.App.OpenCurrentDatabase(host.Database)
             Dim attributes = host.App.VBE.ActiveVBProject.VBComponents.Item("DocumentCreationAttributes").CodeModule.ToString()
             Assert.Contains("ite(1) = ""CreateLetter_All"": ite(2) = ""Letter (all records)"": ite(3) = ac" & CType(objectType, DocumentProcessCreatorCore.AccessObjectType).ToString() & ": ite(4) = """ & objectName & """", attributes)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub GeneratedProceduresDeclareEachVariableOnce()
+        Using host As New AccessTestHost()
+            ' A current-record process of a form without its datasheet, whose subform has columns,
+            ' saved through the dialog that opens again when the user keeps an existing file; and
+            ' an Outlook process attaching two Access objects.
+            Dim word = DestApp.GetAppByName("Word")
+            DestApp.Current = word
+            Dim elements As New List(Of AccessControl), formControls As New List(Of AccessControl)
+            AccessHelper.GetAccessFormSuitableControls(AccessHelper.GetAccessForm("frmCustomers"), elements, formControls)
+            Dim letter As New DocumentCreationWizard() With {
+                .DestinationApplication = word, .ProcedureNameSingleRecord = "CreateLetter_Current",
+                .TemplateFile = Path.Combine(host.Folder, "Letter.dotx"), .CurrentProjectPath = host.Folder,
+                .ObjectType = DocumentProcessCreatorCore.AccessObjectType.Form, .ObjectName = "frmCustomers",
+                .Elements = elements, .AllElements = elements, .SaveCreatedDocument = True, .UseSaveAsDialog = True,
+                .AllowReplacingExistingFile = True, .FileName = """Letter""", .SaveAsType = word.SaveAsDocumentTypes.First()}
+            Dim outlook = CType(DestApp.GetAppByName("Outlook"), DestAppOutlook)
+            outlook.Items.Add(New OutlookMail() With {.To = """a@example.com""", .Attachments = New List(Of String) From {"rptOrders", "rptInvoices"}})
+            host.App.RunAnswers("FriendlyNameToProcedureName") = Function(args) "Get" & CStr(args(0))
+            Dim mail As New DocumentCreationWizard() With {
+                .DestinationApplication = outlook, .ProcedureNameAllRecords = "MailCustomers_All",
+                .TemplateFile = Path.Combine(host.Folder, "Mail.html"), .CurrentProjectPath = host.Folder,
+                .ObjectType = DocumentProcessCreatorCore.AccessObjectType.Table, .ObjectName = "Customers",
+                .Elements = AccessHelper.GetFields("Customers"), .AllElements = AccessHelper.GetFields("Customers")}
+            Assert.Empty(AccessTestHost.MessagesOf(Sub()
+                                                       Assert.True(letter.Execute())
+                                                       DestApp.Current = outlook
+                                                       Assert.True(mail.Execute())
+                                                   End Sub))
+            Dim code = SavedModule(host, "DocumentCreationWord") & SavedModule(host, "DocumentCreationOutlook")
+            Assert.Contains("strFile = GetrptInvoices()", code)
+            For Each procedure In code.Split({"Public Function "}, StringSplitOptions.None).Skip(1)
+                Dim declared = Regex.Matches(procedure, "\bDim (\w+) As\b", RegexOptions.IgnoreCase).Cast(Of Match)().Select(Function(m) m.Groups(1).Value.ToLower())
+                Assert.Equal(declared.Distinct(), declared)
+            Next
         End Using
     End Sub
 
@@ -164,6 +205,12 @@ Public Class WizardTests
             Assert.Contains(".Folder = """"""C:\Letters"""" & """"\"""" & ![City]"",", lines)
             Assert.Contains(".FileName = ""ReplaceIllegalCharacters(Nz(![LastName]), """"_"""")"",", lines)
             Assert.Contains("element.Columns.Add(New AccessControl With {.Name = ""Amount"", .Caption = ""Amount"", .Bookmark =""2""})", lines)
+            ' Given as lines, the code is the expected code; an HTML process names its application.
+            wizard.DestinationApplication = New DestAppHTML()
+            generator = New TestGenerator(wizard, New List(Of String) From {"Public Function Q()", "End Function"}, "Q")
+            lines = File.ReadAllLines(Path.Combine(AppSettings.UnitTestFolder(), "Q_test.txt")).Select(Function(l) l.Trim())
+            Assert.Contains(".DestinationApplication = New DestAppHTML,", lines)
+            Assert.Contains("<s>Public Function Q()", lines)
         Finally
             Directory.Delete(AppSettings.UnitTestFolder(), True)
         End Try
@@ -193,7 +240,12 @@ Public Class WizardTests
             File.Delete(contacts)
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelMailSubject.Visible, "subject page")
-            wizard.TextBoxSubject.Text = """Your order"""
+            ' A field inserted over selected text takes the place of that text.
+            wizard.TextBoxSubject.Text = "Your XX order"
+            wizard.TextBoxSubject.Select(5, 2)
+            wizard.ListBoxSubjectData.SelectedItem = "[FirstName]"
+            wizard.ButtonSubjectInsert.PerformClick()
+            Assert.Equal("""Your "" & Nz(![FirstName]) & "" order""", wizard.TextBoxSubject.Text)
             wizard.ButtonNext.PerformClick()
             Assert.True(wizard.PanelTemplate.Visible, "template page")
 
@@ -210,7 +262,7 @@ Public Class WizardTests
             Dim code = SavedModule(host, "DocumentCreationOutlook")
             Assert.Contains(".To = Nz(![Email]) & ""; "" & Nz(![Email])", code)
             Assert.Contains(".CC = ""zoe@example.com""", code)
-            Assert.Contains(".Subject = ""Your order""", code)
+            Assert.Contains(".Subject = ""Your "" & Nz(![FirstName]) & "" order""", code)
             Assert.Contains(".Attachments.Add """ & template & """", code)
             End Using
         End Using
