@@ -249,12 +249,12 @@ namespace ExcelTemplateDesigner
 
                 foreach (var col in columns)
                 {
-                    // Entries without a comma are ignored. An entry with fewer than three
-                    // non-empty parts throws IndexOutOfRange out of this method.
+                    // Entries without a comma are ignored. The name comes first, the bookmark
+                    // last and between them the caption, which may be empty or hold commas.
                     if (col.Contains(","))
                     {
-                        var parts = col.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
-                        var column = new SourceControl { Name = parts[0], Caption = parts[1], Bookmark = parts[2] };
+                        var parts = col.Split(',');
+                        var column = new SourceControl { Name = parts[0], Caption = string.Join(",", parts, 1, parts.Length - 2), Bookmark = parts[parts.Length - 1] };
                         ctl.Columns.Add(column);
                         // Columns are also kept in the global lists, so the same column seen twice
                         // is recorded twice.

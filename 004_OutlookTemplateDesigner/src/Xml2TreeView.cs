@@ -196,7 +196,7 @@ namespace OutlookTemplateDesigner
                     {
                         imageKey = cType;
                     }
-                    if (Images != null && !string.IsNullOrEmpty(cType) && Images.ContainsKey(imageKey))
+                    if (Images != null && !string.IsNullOrEmpty(imageKey) && Images.ContainsKey(imageKey))
                     {
                         node.ImageKey = imageKey;
                         node.SelectedImageKey = imageKey;
@@ -249,16 +249,16 @@ namespace OutlookTemplateDesigner
                 string[] aryColumns = strXml.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
                 foreach (string column in aryColumns)
                 {
-                    // Parts without a comma are skipped. A part with fewer than three non-empty
-                    // fields throws IndexOutOfRange, which propagates to PerformXmlElement.
+                    // Parts without a comma are skipped. The name comes first, the bookmark last
+                    // and between them the caption, which may be empty or hold commas.
                     if (column.Contains(","))
                     {
-                        string[] columnItems = column.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
+                        string[] columnItems = column.Split(',');
                         SourceControl cCol = new SourceControl()
                         {
                             Name = columnItems[0],
-                            Caption = columnItems[1],
-                            Bookmark = columnItems[2]
+                            Caption = string.Join(",", columnItems, 1, columnItems.Length - 2),
+                            Bookmark = columnItems[columnItems.Length - 1]
                         };
                         ctl.Columns.Add(cCol);
                         Program.ColumnBookmarks.Add(cCol.Bookmark);

@@ -87,7 +87,7 @@ namespace PowerPointTemplateDesigner
                     else
                         imageKey = iconKey;
                     // An image key missing from the list leaves the tree's default image.
-                    if (Images != null && !string.IsNullOrEmpty(iconKey) && Images.ContainsKey(imageKey))
+                    if (Images != null && !string.IsNullOrEmpty(imageKey) && Images.ContainsKey(imageKey))
                     {
                         node.ImageKey = imageKey;
                         node.SelectedImageKey = imageKey;
@@ -127,12 +127,11 @@ namespace PowerPointTemplateDesigner
                 {
                     if (col.Contains(","))
                     {
-                        // Each entry must be "name,caption,bookmark". Empty parts are removed, so
-                        // "a,,c" has only two parts and throws. The exception ends this element,
-                        // but columns already added stay. Example: "Id,No,bm1;Qty,Amount,bm2"
-                        // gives two columns.
-                        string[] info = col.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
-                        SourceControl subCtl = new SourceControl { Name = info[0], Caption = info[1], Bookmark = info[2] };
+                        // Each entry is "name,caption,bookmark": the name first, the bookmark last
+                        // and between them the caption, which may be empty or hold commas.
+                        // Example: "Id,No,bm1;Qty,Amount,bm2" gives two columns.
+                        string[] info = col.Split(',');
+                        SourceControl subCtl = new SourceControl { Name = info[0], Caption = string.Join(",", info, 1, info.Length - 2), Bookmark = info[info.Length - 1] };
                         ctl.Columns.Add(subCtl);
                     }
                 }

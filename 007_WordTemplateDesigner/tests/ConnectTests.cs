@@ -98,6 +98,14 @@ namespace WordTemplateDesigner.Tests
 			Assert.True(list.IsMultiSelectListBox);
 			Assert.Equal("Picture", list.Tag);
 			Assert.Contains("sfrOrders", Connect.TableBookmarks);
+
+			// A column without a caption is still a column of its table.
+			_addIn.AddParameter("XML", Catalogue.Replace("sfrOrdersAmount]]", "sfrOrdersAmount;Paid,,sfrOrdersPaid]]"));
+			_addIn.ShowTaskPane();
+			table = (SourceControl)Node("sfrOrders").Tag;
+			Assert.Equal(new[] { "OrderDate", "Amount", "Paid" }, table.Columns.Select(c => c.Name));
+			Assert.Equal(new[] { "Order date", "Amount", "" }, table.Columns.Select(c => c.Caption));
+			Assert.Equal("sfrOrdersPaid", table.Columns[2].Bookmark);
 		}
 
 		[Fact]
