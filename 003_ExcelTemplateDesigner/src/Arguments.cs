@@ -17,9 +17,10 @@ namespace ExcelTemplateDesigner
 		{
 			Parameters = new StringDictionary();
 			// Split with count 3 yields 1 part for a bare value ("value1"), 2 for a bare switch
-			// ("-param5" gives "", "param5") and 3 for switch=value ("/param4=happy" gives "",
-			// "param4", "happy").
-			Regex Spliter = new Regex(@"^-{1,2}|^/|=",
+			// ("-param5" gives "", "param5") and 3 for switch=value or switch:value
+			// ("/param4=happy" gives "", "param4", "happy"). The = or : counts only after a
+			// switch, so a separate value such as C:\a=b.txt stays whole.
+			Regex Spliter = new Regex(@"^-{1,2}|^/|(?<=^(?:-{1,2}|/)[^=:]*)[=:]",
 				RegexOptions.IgnoreCase | RegexOptions.Compiled);
 
 			// Drops one optional quote at each end, e.g. 'nice' becomes nice; the lazy group keeps

@@ -250,6 +250,8 @@ namespace ExcelTemplateDesigner
 		{
 
 			if (e.Exception.GetType().FullName == "System.Runtime.InteropServices.InvalidComObjectException") return;
+			if (IsTraceMode())
+				WriteTraceText(TraceTdaLogFile, "TDA: " + e.Exception.ToString(), false);
 		}
 
 		void WorkbookBeforeSave(Workbook Wb, bool SaveAsUI, ref bool Cancel)
@@ -375,8 +377,8 @@ namespace ExcelTemplateDesigner
 				WriteTraceText(TraceTdaLogFile, "TDA: DocumentBeforeClose:" + Wb.FullName + ";" + Wb.Names.Count, false);
 
 			// A saved existing template still reports its bindings on close, even if no save
-			// happened in this session.
-			if (Wb.Saved && _isNewTemplate == false)
+			// happened in this session; another workbook closed meanwhile reports nothing.
+			if (Wb.Saved && _isNewTemplate == false && Wb.FullName == _sourceDocumentFile)
 			{
 				//we want to have a value in output
 				FillOutput(Wb);

@@ -19,7 +19,8 @@ namespace ExcelTemplateDesigner
 			{
 				return;
 			}
-			if (workbook.Application.ActiveSheet == null)
+			// A chart sheet is no worksheet: Worksheet then stays null too.
+			if (!(workbook.Application.ActiveSheet is exc.Worksheet))
 			{
 				return;
 			}

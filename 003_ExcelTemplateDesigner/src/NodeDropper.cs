@@ -134,9 +134,13 @@ namespace ExcelTemplateDesigner
 				return;
 			}
 			List<SourceControl> selectedFields = PickSelectedFields(sourceControl.Columns);
+			// A cancelled dialog, or one with no field picked, adds nothing.
+			if (selectedFields.Count == 0)
+			{
+				return;
+			}
 			exc.Range activeCell = Connect.ExcelHelper.ActiveCell();
-			// Widens the target to one row spanning every picked field; a cancelled dialog gives
-			// zero fields.
+			// Widens the target to one row spanning every picked field.
 			activeCell = activeCell.Resize[1, selectedFields.Count];
 			exc.Name innerNamedRange = document.Names.Add(Name: customBookmarkName, RefersTo: activeCell);
 			innerNamedRange.RefersToRange.BorderAround(exc.XlLineStyle.xlContinuous, exc.XlBorderWeight.xlThin, exc.XlColorIndex.xlColorIndexAutomatic);

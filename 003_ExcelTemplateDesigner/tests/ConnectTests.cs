@@ -111,6 +111,8 @@ namespace ExcelTemplateDesigner.Tests
 		[Fact]
 		public void TableAsksForColumnsAndWritesANamedBorderedHeaderRow()
 		{
+			// Cancelling the columns adds nothing, so the table can be dropped afterwards.
+			Assert.Empty(Drop("sfrOrders", 4, 2, dialog => dialog.Close()));
 			Assert.Empty(Drop("sfrOrders", 4, 2, dialog => ((DialogFields)dialog).ButtonOK.PerformClick()));
 			Excel.Range header = Book.Names.Item("sfrOrders", Type.Missing, Type.Missing).RefersToRange;
 			Assert.Equal("$B$4:$C$4", header.Address);
@@ -158,8 +160,11 @@ namespace ExcelTemplateDesigner.Tests
 			Book.SaveAs(template);
 			_excel.Quit();
 
+			// Another saved workbook, closed after the template, leaves the template's result.
+			string other = Path.Combine(_folder, "Other.xltx");
+			File.Copy(template, other);
 			var excel = new Excel.Application();
-			excel.Workbooks.Open(template);
+			Excel.Workbook book = excel.Workbooks.Open(template);
 			object progId = "ExcelTemplateDesigner.Connect";
 			COMAddIn addIn = excel.COMAddIns.Item(ref progId);
 			addIn.Connect = true;
@@ -169,7 +174,8 @@ namespace ExcelTemplateDesigner.Tests
 			designer.AddParameter("XML", Catalogue);
 			designer.AddParameter("HasLicenseKey", "1");
 			designer.ShowTaskPane();
-			excel.ActiveWorkbook.Saved = true;
+			book.Saved = true;
+			excel.Workbooks.Open(other);
 			excel.Quit();
 			Assert.Equal(new[] { template, "FirstName" }, File.ReadAllLines(resultFile));
 		}

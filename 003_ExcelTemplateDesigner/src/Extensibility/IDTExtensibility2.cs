@@ -107,11 +107,12 @@ namespace Microsoft.Office.Core
         void CTPFactoryAvailable([System.Runtime.InteropServices.InAttribute()] [System.Runtime.InteropServices.MarshalAsAttribute(System.Runtime.InteropServices.UnmanagedType.Interface)] Microsoft.Office.Core.ICTPFactory CTPFactoryInst);
     }
     /// <summary>
-    /// Only the members used here are declared; DispIds pick the members, so each must match the
-    /// host.
+    /// Only the members used here are declared, so the calls go through IDispatch: DispIds pick
+    /// the members, and each must match the host.
     /// </summary>
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("000C033A-0000-0000-C000-000000000046")]
+    [System.Runtime.InteropServices.InterfaceTypeAttribute(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)]
     [System.Reflection.DefaultMemberAttribute("Description")]
     public interface COMAddIn : _IMsoDispObj
     {
