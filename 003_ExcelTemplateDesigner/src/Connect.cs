@@ -87,7 +87,7 @@ namespace ExcelTemplateDesigner
 
 		public void RaiseEvent()
 		{
-			TestEvent(this, EventArgs.Empty);
+			TestEvent?.Invoke(this, EventArgs.Empty);
 		}
 
 		public static OfficeBase office = new OfficeBase();
@@ -129,6 +129,7 @@ namespace ExcelTemplateDesigner
 
 		public void OnDisconnection(ext_DisconnectMode RemoveMode, ref Array custom)
 		{
+			System.Windows.Forms.Application.ThreadException -= MyThreadExceptionHandler;
 			string tempFile = Arguments[Arguments.CommandLineArgument.TempFile.ToString()];
 			if (_output != null)
 			{

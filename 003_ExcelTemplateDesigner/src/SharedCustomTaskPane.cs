@@ -87,9 +87,10 @@ namespace ExcelTemplateDesigner
 		{
 			try
 			{
-				// Hiding is done first and on its own so a failure here still lets the controls
-				// below be disposed.
+				// The pane is hidden and deleted from the host first, on its own, so a failure
+				// here still lets the controls below be disposed.
 				_taskPane.Visible = false;
+				_taskPane.Delete();
 			}
 			catch { }
 			try

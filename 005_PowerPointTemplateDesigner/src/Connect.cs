@@ -62,7 +62,7 @@ namespace PowerPointTemplateDesigner
 
         public void RaiseEvent()
         {
-            TestEvent(this, EventArgs.Empty);
+            TestEvent?.Invoke(this, EventArgs.Empty);
         }
 
         public IntPtr ApplicationHwnd()
@@ -119,6 +119,7 @@ namespace PowerPointTemplateDesigner
         /// <param term='custom'>Array of parameters that are host application specific.</param>
         public void OnDisconnection(ext_DisconnectMode RemoveMode, ref Array custom)
         {
+            System.Windows.Forms.Application.ThreadException -= MyThreadExceptionHandler;
             // The file named by the TempFile argument is the hand-off file. Line one holds the
             // document path and each later line holds one field. When nothing was gathered and
             // nothing saved, a zero-length file is written instead.

@@ -89,14 +89,14 @@ namespace PowerPointTemplateDesigner
 								break;
 							}
 						}
+						TextRange caretParagraph = paragraph;
 						if (paragraph != null)
 						{
 							int lineNr = 0;
 							// Walks the lines of the found paragraph until the next line would
-							// start at or after the caret; Lines(n) is 1-based, so lineNr ends on
-							// the line holding the selection, or 0 when the first line already
-							// does.
-							for (; lineNr < paragraph.Lines().Count && paragraph.Lines(lineNr + 1).Start < selectedText.Start; lineNr++)
+							// start after the caret; Lines(n) is 1-based, so lineNr ends on the
+							// line holding the selection.
+							for (; lineNr < paragraph.Lines().Count && paragraph.Lines(lineNr + 1).Start <= selectedText.Start; lineNr++)
 							{
 								// empty for/while loop to determine the line of the paragraph that holds the selection
 							}
@@ -127,13 +127,13 @@ namespace PowerPointTemplateDesigner
 							foreach (TextRange selectionParagraph in selectedText.Parent.TextRange.Paragraphs)
 							{
 								currNumber++;
-								if (selectionParagraph.Start + selectionParagraph.Length > selectedText.Start
-								    || selectionParagraph.Start + selectionParagraph.Length > selectedText.Parent.TextRange.Length)
+								if (maxNumber == 0 && (selectionParagraph.Start + selectionParagraph.Length > selectedText.Start
+								    || selectionParagraph.Start + selectionParagraph.Length > selectedText.Parent.TextRange.Length))
 								{
 									maxNumber = currNumber;
 									paragraph = selectionParagraph;
 								}
-								if (currNumber > maxNumber && selectionParagraph.ParagraphFormat.Bullet.Type == PpBulletType.ppBulletNone)
+								if (maxNumber > 0 && currNumber > maxNumber && selectionParagraph.ParagraphFormat.Bullet.Type == PpBulletType.ppBulletNone)
 								{
 									currNumber--;
 									break;
@@ -141,10 +141,16 @@ namespace PowerPointTemplateDesigner
 							}
 
 							// Paragraphs is 1-based, so currNumber is the index of the paragraph
-							// the new line is inserted after; the leading newline makes the
-							// placeholder its own paragraph.
-							TextRange newText = selectedText.Parent.TextRange.Paragraphs[currNumber].InsertAfter(System.Environment.NewLine + bookmark);
+							// the new line is inserted after, as a paragraph of its own.
+							TextRange newText = InsertParagraphAfter(selectedText.Parent.TextRange.Paragraphs[currNumber], bookmark);
 							newText.ParagraphFormat.Bullet.Type = oldBulletType;
+						}
+						else
+						{
+							// A line of plain text keeps its text; the entry becomes the next
+							// paragraph, with the default bullet.
+							TextRange newText = InsertParagraphAfter(caretParagraph, bookmark);
+							newText.ParagraphFormat.Bullet.Type = _defaultBulletType;
 						}
 					}
 				}
@@ -199,8 +205,8 @@ namespace PowerPointTemplateDesigner
 						textBox.TextFrame.TextRange.Text = bookmark;
 						// The textbox width is set from the measured text so the placeholder fits
 						// on one line.
-						var textSize = TextRenderer.MeasureText(bookmark, new System.Drawing.Font(textBox.TextFrame.TextRange.Font.Name, textBox.TextFrame.TextRange.Font.Size));
-						textBox.Width = textSize.Width;
+						using (var font = new System.Drawing.Font(textBox.TextFrame.TextRange.Font.Name, textBox.TextFrame.TextRange.Font.Size))
+							textBox.Width = TextRenderer.MeasureText(bookmark, font).Width;
 					}
 					else
 					{
@@ -209,6 +215,15 @@ namespace PowerPointTemplateDesigner
 
 				}
 			}
+		}
+
+		/// <summary>
+		/// Adds the text as the paragraph after the given one, which ends with its paragraph mark
+		/// ("\r") unless it is the last of the text.
+		/// </summary>
+		private static TextRange InsertParagraphAfter(TextRange paragraph, string text)
+		{
+			return paragraph.Text.EndsWith("\r") ? paragraph.InsertAfter(text + "\r") : paragraph.InsertAfter("\r" + text);
 		}
 
 		/// <summary>
@@ -234,8 +249,11 @@ namespace PowerPointTemplateDesigner
 			else if (!string.IsNullOrEmpty(bookmark) && sourceControl.Columns.Count > 0)
 			{
 				List<SourceControl> selectedFields = PickSelectedFields(sourceControl.Columns);
+				// A cancelled dialog, or one with no field picked, adds nothing.
+				if (selectedFields.Count == 0)
+					return;
 				// Two rows: captions in the first, the bracketed bookmark in the first cell of the
-				// second as the data row placeholder. A cancelled dialog yields zero columns.
+				// second as the data row placeholder.
 				Shape tableShape = slide.Shapes.AddTable(2, selectedFields.Count,
 					pointOnSlide.X, pointOnSlide.Y, selectedFields.Count * 120, 50);
 				tableShape.Name = bookmark;

@@ -104,11 +104,12 @@ namespace PowerPointTemplateDesigner
 
         public void Dispose()
         {
-            // Hiding can throw once Office has torn the pane down; the failure is ignored so the
-            // control is still freed.
+            // The pane is hidden and deleted from Office; either can throw once Office has torn
+            // it down, and the failure is ignored so the control is still freed.
             try
             {
                 _taskPane.Visible = false;
+                _taskPane.Delete();
             }
             catch {}
 

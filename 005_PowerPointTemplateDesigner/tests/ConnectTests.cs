@@ -85,6 +85,14 @@ namespace PowerPointTemplateDesigner.Tests
 
 		static void OK(Form dialog) => ((DialogFields)dialog).ButtonOK.PerformClick();
 
+		/// <summary>Chooses the shape in the host window's shape list, which puts the insertion point at the end of its text.</summary>
+		void ChooseShape(int index)
+		{
+			_powerPoint.Visible = true;
+			Descendants(Application.OpenForms.OfType<HostWindow>().Single()).OfType<SplitContainer>().Single().Panel2.Controls.OfType<ListBox>().Single().SelectedIndex = index - 1;
+		}
+		static IEnumerable<Control> Descendants(Control c) => c.Controls.Cast<Control>().SelectMany(x => new[] { x }.Concat(Descendants(x)));
+
 		[Fact]
 		public void PaneShowsTheFieldsAndWithoutASlideADropIsRefused()
 		{
@@ -107,12 +115,38 @@ namespace PowerPointTemplateDesigner.Tests
 			Assert.Empty(Drop("Photo"));
 			Assert.Equal("Photo", Shape(4).AlternativeText);
 			Assert.Equal(80, Shape(4).Width);
+			// Cancelling the columns adds nothing, so the table can be dropped afterwards.
+			Assert.Empty(Drop("sfrOrders", dialog => dialog.Close()));
 			Assert.Empty(Drop("sfrOrders", OK));
 			Assert.Equal("sfrOrders", Shape(5).Name);
 			Assert.Equal("Order date", Shape(5).Table.Cell(1, 1).Shape.TextFrame.TextRange.Text);
 			Assert.Equal("[sfrOrders]", Shape(5).Table.Cell(2, 1).Shape.TextFrame.TextRange.Text);
 			Assert.Equal("OrderDate,Amount", Shape(5).Tags["Columns"]);
 			Assert.Contains("Adding the same table multiple times in the same document is not supported", Drop("sfrOrders", OK).Single());
+		}
+
+		[Fact]
+		public void ListDroppedIntoABulletedListUnderAHeadingBecomesItsNextEntry()
+		{
+			Presentation.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutBlank);
+			Drop("FirstName");
+			var text = Shape(1).TextFrame.TextRange;
+			text.Text = "Interests\rBooks\rMusic";
+			text.Paragraphs[2].ParagraphFormat.Bullet.Type = PowerPoint.PpBulletType.ppBulletUnnumbered;
+			text.Paragraphs[3].ParagraphFormat.Bullet.Type = PowerPoint.PpBulletType.ppBulletUnnumbered;
+			ChooseShape(1);
+			Assert.Empty(Drop("Interests"));
+			text = Shape(1).TextFrame.TextRange;
+			Assert.Equal("Interests\rBooks\rMusic\r[Interests]", text.Text);
+			Assert.Equal(PowerPoint.PpBulletType.ppBulletUnnumbered, text.Paragraphs[4].ParagraphFormat.Bullet.Type);
+		}
+
+		[Fact]
+		public void ArgumentsKeepASeparateValueThatHoldsAnEqualsSign()
+		{
+			var arguments = new Arguments(new[] { "-XML", "<Form n=\"f\"/>", "-HasLicenseKey" });
+			Assert.Equal("<Form n=\"f\"/>", arguments["XML"]);
+			Assert.Equal("true", arguments["HasLicenseKey"]);
 		}
 
 		[Fact]

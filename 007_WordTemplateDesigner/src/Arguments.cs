@@ -29,8 +29,9 @@ namespace WordTemplateDesigner
             Parameters = new StringDictionary();
             // Splits at a leading "-", "--" or "/" and at "=", into at most three parts, e.g.
             // "-TempFile=a.txt" gives ["", "TempFile", "a.txt"] and "-NewTemplate" gives ["",
-            // "NewTemplate"].
-            var splitter = new Regex(@"^-{1,2}|^/|=", RegexOptions.IgnoreCase | RegexOptions.Compiled);
+            // "NewTemplate"]. The = counts only after a switch, so a separate value such as
+            // "a=b" stays whole.
+            var splitter = new Regex(@"^-{1,2}|^/|(?<=^(?:-{1,2}|/)[^=]*)=", RegexOptions.IgnoreCase | RegexOptions.Compiled);
             // Strips one optional quote at each end, e.g. "\"a b\"" becomes a b.
             var remover = new Regex(@"^['""]?(.*?)['""]?$", RegexOptions.IgnoreCase | RegexOptions.Compiled);
 
