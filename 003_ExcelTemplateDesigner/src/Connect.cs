@@ -64,7 +64,8 @@ namespace ExcelTemplateDesigner
 			bool ret = false;
 			try
 			{
-				ret = !string.IsNullOrEmpty(TraceTdaLogFile);
+				// On while the trace file exists, so creating or deleting it switches tracing.
+				ret = File.Exists(TraceTdaLogFile);
 			}
 			catch { }
 			return ret;

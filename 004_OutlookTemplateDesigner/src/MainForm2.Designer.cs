@@ -638,7 +638,7 @@ namespace OutlookTemplateDesigner
       // 
       this.controlFontInfo.BackColor = System.Drawing.Color.Transparent;
       this.controlFontInfo.FontName = "Times New Roman";
-      this.controlFontInfo.FontSize = "Times New Roman";
+      this.controlFontInfo.FontSize = "12";
       this.controlFontInfo.Location = new System.Drawing.Point(0, 2);
       this.controlFontInfo.Margin = new System.Windows.Forms.Padding(0, 2, 3, 0);
       this.controlFontInfo.Name = "controlFontInfo";

@@ -451,7 +451,11 @@ namespace OutlookTemplateDesigner
       }
       else
       {
-        throw new FileNotFoundException(string.Format("File '{0}' not found!", filename));
+        // Reported, and the editor starts empty under that name, so the rest of the start runs
+        // and a save writes the file.
+        MessageBox.Show(this, string.Format("File '{0}' not found!", filename), ProductName, MessageBoxButtons.OK, MessageBoxIcon.Error);
+        HtmlEditor.FileName = filename;
+        HtmlEditor.SetSourceHTMLDocument(string.Empty);
       }
     }
 
@@ -468,7 +472,7 @@ namespace OutlookTemplateDesigner
     /// <summary>
     /// Reads exactly size bytes from the start of the host's mapping, so size must not exceed it.
     /// OpenExisting throws FileNotFoundException when no mapping has that name; the constructor
-    /// reports it and continues.
+    /// reports it.
     /// </summary>
     private void LoadXML(string memoryFileName, long size)
     {
@@ -703,12 +707,14 @@ namespace OutlookTemplateDesigner
     {
       var g = Graphics.FromHwnd(IntPtr.Zero);
       // Without gdi32 the factor is the screen's DPI over 96, as LOGPIXELSY gives it below.
-      if (!Win32.IsWindows) return g.DpiY / 96.0F;
+      if (!Win32.IsWindows) using (g) return g.DpiY / 96.0F;
       IntPtr desktop = g.GetHdc();
 
       int LogicalScreenHeight = GetDeviceCaps(desktop, Convert.ToInt32(DeviceCap.VERTRES));
       int PhysicalScreenHeight = GetDeviceCaps(desktop, Convert.ToInt32(DeviceCap.DESKTOPVERTRES));
       int LogicalScreenHeight1 = GetDeviceCaps(desktop, Convert.ToInt32(DeviceCap.LOGPIXELSY));
+      g.ReleaseHdc(desktop);
+      g.Dispose();
 
       float screenScalingFactor = (float)PhysicalScreenHeight / (float)LogicalScreenHeight;
 
@@ -730,6 +736,8 @@ namespace OutlookTemplateDesigner
     /// </summary>
     private void toolStripDropDownButtonStyle_DropDownOpening(object sender, EventArgs e)
     {
+      // The fonts of the previous opening are released once the new ones are set.
+      var previousFonts = _styleFontsSet ? new[] { toolStripMenuItemNormal.Font, toolStripMenuItemH1.Font, toolStripMenuItemH2.Font, toolStripMenuItemH3.Font, toolStripMenuItemH4.Font } : new Font[0];
       var foreColor = HtmlEditor.GetFontColor();
       var font = new Font(controlFontInfo.FontNameSelector.SelectedItem.ToString(), 12.0F);
 
@@ -743,7 +751,11 @@ namespace OutlookTemplateDesigner
       toolStripMenuItemH3.ForeColor = foreColor;
       toolStripMenuItemH4.Font = new Font(font.Name, 12.0F, FontStyle.Bold);
       toolStripMenuItemH4.ForeColor = foreColor;
+      foreach (var previousFont in previousFonts) previousFont.Dispose();
+      _styleFontsSet = true;
     }
+
+    private bool _styleFontsSet;
 
     private void Heading_Click(object sender, EventArgs e)
     {

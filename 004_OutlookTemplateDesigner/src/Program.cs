@@ -47,8 +47,8 @@ namespace OutlookTemplateDesigner
 
             try
             {
-                // Returns true whenever the trace path is not empty.
-                ret = !string.IsNullOrEmpty(TraceTdaLogFile);
+                // On while the trace file exists, so creating or deleting it switches tracing.
+                ret = File.Exists(TraceTdaLogFile);
             } catch { }
 
             return ret;

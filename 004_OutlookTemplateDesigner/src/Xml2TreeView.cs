@@ -121,14 +121,15 @@ namespace OutlookTemplateDesigner
                     if (element.Attribute("Width") != null)
                     {
                         float d;
-                        // A value that fails to parse leaves d at 0, so the size becomes 0.
-                        float.TryParse(element.Attribute("Width").Value, out d);
+                        // Read as XML writes numbers, whatever the culture; a value that fails to parse
+                        // leaves d at 0, so the size becomes 0.
+                        float.TryParse(element.Attribute("Width").Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out d);
                         ctl.Width = PointToPixelX(d);
                     }
                     if (element.Attribute("Height") != null)
                     {
                         float d;
-                        float.TryParse(element.Attribute("Height").Value, out d);
+                        float.TryParse(element.Attribute("Height").Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out d);
                         ctl.Height = PointToPixelY(d);
                     }
 

@@ -121,11 +121,21 @@ namespace OutlookTemplateDesigner.Tests
 		[Fact]
 		public void MissingTemplateIsReportedAndClosingWritesAnEmptyResult()
 		{
-			Start(Path.Combine(Folder, "gone.html"), "", "", false, 0);
+			string template = Path.Combine(Folder, "gone.html");
+			Start(template, "", "", false, 0);
 			Assert.Contains("gone.html' not found!", Messages.Single());
 			Show();
 			Form.Close();
 			Assert.Equal("", File.ReadAllText(ResultFile));
+
+			// The rest of the start still runs: the editor takes drops and saves under that name.
+			Start(template, "", "", false, 0);
+			Show();
+			Drop("FirstName");
+			Click("toolStripButtonSave");
+			Form.Close();
+			Assert.Contains("[FirstName]", File.ReadAllText(template));
+			Assert.Equal(new[] { template, "FirstName" }, File.ReadAllLines(ResultFile));
 		}
 
 		[Fact]

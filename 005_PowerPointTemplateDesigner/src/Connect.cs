@@ -21,15 +21,15 @@ namespace PowerPointTemplateDesigner
     public partial class Connect : IDTExtensibility2, ICustomTaskPaneConsumer
     {
         /// <summary>
-        /// Trace mode is on whenever the trace log path is non-empty. Any exception while reading
-        /// the path counts as off.
+        /// Trace mode is on while the trace log file exists, so creating or deleting it switches
+        /// tracing. Any exception while checking counts as off.
         /// </summary>
         public static bool IsTraceMode()
         {
             bool isTraceMode = false;
             try
             {
-                isTraceMode = !string.IsNullOrEmpty(TraceTdaLogFile);
+                isTraceMode = File.Exists(TraceTdaLogFile);
             }
             catch
             {
@@ -209,8 +209,8 @@ namespace PowerPointTemplateDesigner
         /// </summary>
         internal static HashSet<string> TableBookmarks = new HashSet<string>();
         /// <summary>
-        /// Trace log under the user's roaming application data folder. IsTraceMode treats any
-        /// non-empty path here as trace mode on.
+        /// Trace log under the user's roaming application data folder. IsTraceMode is on while
+        /// this file exists.
         /// </summary>
         public static string TraceTdaLogFile = Path.Combine(Path.Combine(
             Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData),

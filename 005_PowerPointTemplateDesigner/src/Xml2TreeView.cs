@@ -41,9 +41,9 @@ namespace PowerPointTemplateDesigner
                     if (element.Attribute("Tag") != null)
                         ctl.Tag = element.Attribute("Tag").Value;
                     if (element.Attribute("Width") != null)
-                        Single.TryParse(element.Attribute("Width").Value, out ctl.Width);
+                        Single.TryParse(element.Attribute("Width").Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out ctl.Width);
                     if (element.Attribute("Height") != null)
-                        Single.TryParse(element.Attribute("Height").Value, out ctl.Height);
+                        Single.TryParse(element.Attribute("Height").Value, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, out ctl.Height);
                     Connect.RootBookmarks.Add(NodeDropper.StartBookmark + ctl.Bookmark + NodeDropper.EndBookmark);
                     // Subforms are shown and typed as tables. Their columns are parsed only when a
                     // Columns element exists.

@@ -142,6 +142,25 @@ namespace PowerPointTemplateDesigner.Tests
 		}
 
 		[Fact]
+		public void PictureSizeOfTheCatalogueIsReadAlikeInEveryCulture()
+		{
+			var culture = System.Threading.Thread.CurrentThread.CurrentCulture;
+			System.Threading.Thread.CurrentThread.CurrentCulture = new System.Globalization.CultureInfo("de-DE");
+			try
+			{
+				_addIn.AddParameter("XML", Catalogue.Replace("Width=\"80\"", "Width=\"80.5\""));
+				_addIn.ShowTaskPane();
+				Presentation.Slides.Add(1, PowerPoint.PpSlideLayout.ppLayoutBlank);
+				Assert.Empty(Drop("Photo"));
+				Assert.Equal(80.5f, Shape(1).Width);
+			}
+			finally
+			{
+				System.Threading.Thread.CurrentThread.CurrentCulture = culture;
+			}
+		}
+
+		[Fact]
 		public void ArgumentsKeepASeparateValueThatHoldsAnEqualsSign()
 		{
 			var arguments = new Arguments(new[] { "-XML", "<Form n=\"f\"/>", "-HasLicenseKey" });

@@ -49,7 +49,8 @@ namespace WordTemplateDesigner
 
 		public static bool IsTraceMode()
 		{
-			return !string.IsNullOrEmpty(TraceTdaLogFile);
+			// On while the trace file exists, so creating or deleting it switches tracing.
+			return File.Exists(TraceTdaLogFile);
 		}
 
 		public static void WriteTraceText(string fileName, string text, bool addTime = false)
