@@ -498,13 +498,7 @@ Friend Class AccessHelper
                         Catch
                         Finally
                             ' Also when the control's name is not a field of the recordset.
-                            If Not prs Is Nothing Then
-                                Try
-                                    prs.GetType().InvokeMember("Close", BindingFlags.InvokeMethod, Nothing, prs, Nothing)
-                                Catch
-                                End Try
-                            End If
-                            Helper.MarshalReleaseComObject(prs)
+                            CloseRecordset(prs)
                             Helper.MarshalReleaseComObject(pdb)
                         End Try
                 End Select
@@ -754,13 +748,7 @@ Friend Class AccessHelper
                                                         If Not control Is Nothing Then Helper.MarshalReleaseComObject(control)
                                                         If Not prop Is Nothing Then Helper.MarshalReleaseComObject(prop)
                                                         ' GetFormRecordset hands the recordset to its caller to close.
-                                                        If Not rsSub Is Nothing Then
-                                                            Try
-                                                                rsSub.close()
-                                                            Catch
-                                                            End Try
-                                                            Helper.MarshalReleaseComObject(rsSub)
-                                                        End If
+                                                        CloseRecordset(rsSub)
                                                     End Try
                                                 Case Else
                                                     subFormCount += 1
@@ -878,13 +866,7 @@ Friend Class AccessHelper
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
         Finally
             ' Closed here because GetFormRecordset hands the recordset to its caller.
-            If Not rs Is Nothing Then
-                Try
-                    rs.close()
-                Catch
-                End Try
-                Helper.MarshalReleaseComObject(rs)
-            End If
+            CloseRecordset(rs)
             If Not frm Is Nothing Then Helper.MarshalReleaseComObject(frm)
             If Not frms Is Nothing Then Helper.MarshalReleaseComObject(frms)
             If Not subAccessForm Is Nothing Then Helper.MarshalReleaseComObject(subAccessForm)
@@ -930,6 +912,19 @@ Friend Class AccessHelper
         End Try
         Return rs
     End Function
+
+    ''' <summary>
+    ''' Closes and releases a recordset handed over to its user, such as GetFormRecordset's; a
+    ''' close that fails is ignored, and Nothing is passed over.
+    ''' </summary>
+    Private Shared Sub CloseRecordset(rs As Object)
+        If rs Is Nothing Then Return
+        Try
+            rs.close()
+        Catch
+        End Try
+        Helper.MarshalReleaseComObject(rs)
+    End Sub
 
     ''' <summary>
     ''' Returns the DAO field type of the field bound to the control. It returns 0 when the control
