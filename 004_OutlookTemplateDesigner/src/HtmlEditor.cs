@@ -25,7 +25,7 @@ namespace OutlookTemplateDesigner
     internal static HtmlEditor Current;
 
     readonly Common.SubWebBrowser _browser = new Common.SubWebBrowser { Dock = DockStyle.Fill };
-    MainForm2 _mainForm;
+    MainForm _mainForm;
     string _fileName;
     string _savedHtml;
 
@@ -40,7 +40,7 @@ namespace OutlookTemplateDesigner
       _savedHtml = DocumentHtml();
     }
 
-    internal MainForm2 MainForm
+    internal MainForm MainForm
     {
       get { return _mainForm; }
       set

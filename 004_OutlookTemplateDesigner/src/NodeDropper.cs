@@ -131,7 +131,7 @@ namespace OutlookTemplateDesigner
                 {
                     if (_sourceControl.ControlType == NamedItems.XMLNodes.Table.ToString())
                     {
-                        WordTableDrop(_sourceControl, editor);
+                        TableDrop(_sourceControl, editor);
                         return;
                     }
 
@@ -172,35 +172,35 @@ namespace OutlookTemplateDesigner
             }
         }
 
-        private void WordTableDrop(SourceControl sourceControl, HtmlEditor editor)
+        private void TableDrop(SourceControl sourceControl, HtmlEditor editor)
         {
             try
             {
-                string bk = sourceControl.Bookmark;
+                string bookmark = sourceControl.Bookmark;
 
                 // A table's bookmark becomes its element id. A second copy would share that id,
                 // and getElementById would return only one of them.
-                if (editor.GetElementById(bk)!=null) {
+                if (editor.GetElementById(bookmark)!=null) {
                     MessageBox.Show("Adding the same table multiple times in the same document is not supported", AppSettings.AppProduct, MessageBoxButtons.OK);
                     return;
                 }
 
-                if (!string.IsNullOrEmpty(bk) && sourceControl.Columns.Count > 0)
+                if (!string.IsNullOrEmpty(bookmark) && sourceControl.Columns.Count > 0)
                 {
                     var selectedFields = PickSelectedFields(sourceControl.Columns);
                     // If the dialog is cancelled or no fields are picked, the list is empty and no
                     // table is created.
                     if (selectedFields.Count!=0)
                     {
-                        string columnText = "id=\"" + bk + "\" cellSpacing=1 cellPadding=1 width=75% border=1";
+                        string tableAttributes = "id=\"" + bookmark + "\" cellSpacing=1 cellPadding=1 width=75% border=1";
                         // The table gets two rows, with the header captions in row 0, and one
                         // column for each picked field.
-                        editor.CreateTable(2, selectedFields.Count, columnText, null, null, true);
+                        editor.CreateTable(2, selectedFields.Count, tableAttributes, null, null, true);
 
-                        var wordTable = (IHTMLTable)editor.GetElementById(bk);
-                        if (wordTable != null)
+                        var table = (IHTMLTable)editor.GetElementById(bookmark);
+                        if (table != null)
                         {
-                            FillTable(wordTable, selectedFields);
+                            FillTable(table, selectedFields);
                         }
                     }
                 }

@@ -33,48 +33,48 @@ namespace OutlookTemplateDesigner
                 // names in header-cell order, for example "T1,Name,Price".
                 foreach (string bookmark in Program.TableBookmarks)
                 {
-                    IHTMLTable wordTable = null;
+                    IHTMLTable table = null;
 
                     try
                     {
                         // If the bookmark is absent or does not belong to a table element, the
                         // result is null and the table is skipped.
-                        wordTable = (IHTMLTable)document.getElementById(bookmark);
+                        table = (IHTMLTable)document.getElementById(bookmark);
                     }
                     catch
                     {
                     }
 
-                    if (wordTable != null)
+                    if (table != null)
                     {
                         var sourceTable = Program.Tables.Where(x => x.Bookmark == bookmark).FirstOrDefault();
 
                         if (sourceTable != null)
                         {
                             var columnBookmarks = sourceTable.Columns.Select(x => x.Bookmark).ToList();
-                            string tableBookmarks = bookmark;
+                            string tableLine = bookmark;
 
-                            foreach (HTMLTableCell cell in wordTable.rows.item(0).cells)
+                            foreach (HTMLTableCell cell in table.rows.item(0).cells)
                             {
                                 string cellBookmark = (string)((DispHTMLTableCell)cell).getAttribute("id", 0);
                                 // Only header cells whose id belongs to this table's columns are
                                 // counted.
                                 if (cellBookmark != null && columnBookmarks.Contains(cellBookmark))
                                 {
-                                    string controlBookmark = Program.ColumnControls.Where(x => x.Bookmark == cellBookmark).FirstOrDefault().Name;
-                                    if (controlBookmark != null)
+                                    string columnName = Program.ColumnControls.Where(x => x.Bookmark == cellBookmark).FirstOrDefault().Name;
+                                    if (columnName != null)
                                     {
-                                        tableBookmarks += "," + controlBookmark;
+                                        tableLine += "," + columnName;
                                     }
                                 }
                             }
-                            if (!string.IsNullOrEmpty(tableBookmarks))
+                            if (!string.IsNullOrEmpty(tableLine))
                             {
-                                _output.Add(tableBookmarks);
+                                _output.Add(tableLine);
                             }
                             if (Program.IsTraceMode())
                             {
-                                Program.WriteTraceText(Program.TraceTdaLogFile, "Table to Output: " + tableBookmarks, false);
+                                Program.WriteTraceText(Program.TraceTdaLogFile, "Table to Output: " + tableLine, false);
                             }
                         }
 

@@ -95,7 +95,7 @@ namespace OutlookTemplateDesigner
             // The handler is registered before Application.Run, so exceptions raised by the main
             // form reach it.
             ExceptionManager.UnhandledExceptionManager.AddHandler();
-            Application.Run(new MainForm2(args));
+            Application.Run(new MainForm(args));
         }
     }
 

@@ -26,7 +26,7 @@ namespace OutlookTemplateDesigner.Tests
 
 		internal readonly string Folder = Path.Combine(Path.GetTempPath(), "otd-" + Guid.NewGuid().ToString("N"));
 		internal string ResultFile => Path.Combine(Folder, "result.tmp");
-		internal MainForm2 Form;
+		internal MainForm Form;
 		internal readonly List<string> Messages = new List<string>();
 		internal Action<Form> Dialog;
 		readonly Timer _timer = new Timer { Interval = 50 };
@@ -78,19 +78,19 @@ namespace OutlookTemplateDesigner.Tests
 		/// The eight-field start: existing template, default template, result file, based-on
 		/// file, map name, map size, hide, caller.
 		/// </summary>
-		internal MainForm2 Start(string existing, string defaultTemplate, string basedOn, bool hide, int caller, string catalogue = Catalogue)
+		internal MainForm Start(string existing, string defaultTemplate, string basedOn, bool hide, int caller, string catalogue = Catalogue)
 		{
 			string mapName = "otd" + Guid.NewGuid().ToString("N");
 			byte[] bytes = Encoding.UTF8.GetBytes(catalogue);
 			using (var map = MemoryMappedFile.CreateNew(mapName, bytes.Length))
 			{
 				using (var stream = map.CreateViewStream()) stream.Write(bytes, 0, bytes.Length);
-				Form = new MainForm2(new[] { string.Join(";", existing, defaultTemplate, ResultFile, basedOn, mapName, bytes.Length, hide ? "1" : "", caller) });
+				Form = new MainForm(new[] { string.Join(";", existing, defaultTemplate, ResultFile, basedOn, mapName, bytes.Length, hide ? "1" : "", caller) });
 			}
 			return Form;
 		}
 
-		internal T Field<T>(string name) => (T)typeof(MainForm2).GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(Form);
+		internal T Field<T>(string name) => (T)typeof(MainForm).GetField(name, BindingFlags.Instance | BindingFlags.NonPublic).GetValue(Form);
 
 		internal UserControlObjectTree Tree => Field<UserControlObjectTree>("ObjectTree");
 

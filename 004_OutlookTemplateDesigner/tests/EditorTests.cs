@@ -19,7 +19,7 @@ namespace OutlookTemplateDesigner.Tests
 		public EditorTests()
 		{
 			_file = Write("page.html", "<html><body><p>Hello world</p><p>Second line</p></body></html>");
-			Form = new MainForm2(new[] { _file });
+			Form = new MainForm(new[] { _file });
 			Show();
 		}
 

@@ -13,9 +13,9 @@ namespace OutlookTemplateDesigner.Common
 
         public override bool PreProcessMessage(ref System.Windows.Forms.Message msg)
         {
-            // 0x100 is WM_KEYDOWN and 116 is the F5 key code. Returning false keeps the key from
+            // 0x100 is WM_KEYDOWN. Returning false keeps the key from
             // the browser's own processing.
-            if (msg.Msg == 0x100 && (int)msg.WParam == 116) return false;
+            if (msg.Msg == 0x100 && (int)msg.WParam == (int)Keys.F5) return false;
             return base.PreProcessMessage(ref msg);
         }
     }

@@ -15,7 +15,7 @@ using mshtml;
 
 namespace OutlookTemplateDesigner
 {
-  public partial class MainForm2 : Form
+  public partial class MainForm : Form
   {
     [DllImport("gdi32.dll")]
     private static extern int GetDeviceCaps(
@@ -67,7 +67,7 @@ namespace OutlookTemplateDesigner
 
     Dictionary<string, string> _emailSignatures = new Dictionary<string, string>();
 
-    public MainForm2(string[] args)
+    public MainForm(string[] args)
     {
       InitializeComponent();
 

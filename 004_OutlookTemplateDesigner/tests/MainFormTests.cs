@@ -8,19 +8,19 @@ namespace OutlookTemplateDesigner.Tests
 	/// <summary>
 	/// The program's starts and its field jobs: tree, drops, source view, save and result file.
 	/// </summary>
-	public class MainForm2Tests : Designer
+	public class MainFormTests : Designer
 	{
 		[Fact]
 		public void NoArgumentIsAnEmptyEditorAndOneFileIsEditedWithoutTreeOrResult()
 		{
-			Form = new MainForm2(new string[0]);
+			Form = new MainForm(new string[0]);
 			Assert.True(Field<SplitContainer>("splitContainer").Panel2Collapsed);
 			Assert.Equal("", Body.Trim());
 			Assert.Null(Form.Output);
 			Form.Dispose();
 
 			string file = Write("page.html", "<html><body><p>Hello</p></body></html>");
-			Form = new MainForm2(new[] { file });
+			Form = new MainForm(new[] { file });
 			Show();
 			Assert.True(Field<SplitContainer>("splitContainer").Panel2Collapsed);
 			Assert.Equal("<p>Hello</p>", Body);

@@ -1,6 +1,6 @@
 namespace OutlookTemplateDesigner
 {
-  partial class MainForm2
+  partial class MainForm
   {
     private System.ComponentModel.IContainer components = null;
 
@@ -18,27 +18,27 @@ namespace OutlookTemplateDesigner
     private void InitializeComponent()
     {
       this.components = new System.ComponentModel.Container();
-      System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(MainForm2));
+      System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(MainForm));
       this.toolTip = new System.Windows.Forms.ToolTip(this.components);
       this.tableLayoutPanel = new System.Windows.Forms.TableLayoutPanel();
-      this.devider0 = new System.Windows.Forms.Label();
-      this.devider_s0 = new System.Windows.Forms.Label();
-      this.devider1 = new System.Windows.Forms.Label();
-      this.devider_s1 = new System.Windows.Forms.Label();
-      this.devider2 = new System.Windows.Forms.Label();
-      this.devider_s2 = new System.Windows.Forms.Label();
-      this.devider3 = new System.Windows.Forms.Label();
-      this.devider_s3 = new System.Windows.Forms.Label();
-      this.devider4 = new System.Windows.Forms.Label();
-      this.devider_s4 = new System.Windows.Forms.Label();
-      this.devider5 = new System.Windows.Forms.Label();
-      this.devider_s5 = new System.Windows.Forms.Label();
-      this.devider6 = new System.Windows.Forms.Label();
-      this.devider_s6 = new System.Windows.Forms.Label();
-      this.devider7 = new System.Windows.Forms.Label();
-      this.devider_s7 = new System.Windows.Forms.Label();
-      this.devider8 = new System.Windows.Forms.Label();
-      this.devider_s8 = new System.Windows.Forms.Label();
+      this.divider0 = new System.Windows.Forms.Label();
+      this.divider_s0 = new System.Windows.Forms.Label();
+      this.divider1 = new System.Windows.Forms.Label();
+      this.divider_s1 = new System.Windows.Forms.Label();
+      this.divider2 = new System.Windows.Forms.Label();
+      this.divider_s2 = new System.Windows.Forms.Label();
+      this.divider3 = new System.Windows.Forms.Label();
+      this.divider_s3 = new System.Windows.Forms.Label();
+      this.divider4 = new System.Windows.Forms.Label();
+      this.divider_s4 = new System.Windows.Forms.Label();
+      this.divider5 = new System.Windows.Forms.Label();
+      this.divider_s5 = new System.Windows.Forms.Label();
+      this.divider6 = new System.Windows.Forms.Label();
+      this.divider_s6 = new System.Windows.Forms.Label();
+      this.divider7 = new System.Windows.Forms.Label();
+      this.divider_s7 = new System.Windows.Forms.Label();
+      this.divider8 = new System.Windows.Forms.Label();
+      this.divider_s8 = new System.Windows.Forms.Label();
       this.labelView = new System.Windows.Forms.Label();
       this.labelEditing = new System.Windows.Forms.Label();
       this.labelStyles = new System.Windows.Forms.Label();
@@ -184,24 +184,24 @@ namespace OutlookTemplateDesigner
       this.tableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 2F));
       this.tableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 58F));
       this.tableLayoutPanel.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Absolute, 57F));
-      this.tableLayoutPanel.Controls.Add(this.devider0, 1, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s0, 1, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider1, 3, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s1, 3, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider2, 5, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s2, 5, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider3, 7, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s3, 7, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider4, 9, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s4, 9, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider5, 11, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s5, 11, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider6, 13, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s6, 13, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider7, 15, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s7, 15, 1);
-      this.tableLayoutPanel.Controls.Add(this.devider8, 17, 0);
-      this.tableLayoutPanel.Controls.Add(this.devider_s8, 17, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider0, 1, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s0, 1, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider1, 3, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s1, 3, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider2, 5, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s2, 5, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider3, 7, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s3, 7, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider4, 9, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s4, 9, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider5, 11, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s5, 11, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider6, 13, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s6, 13, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider7, 15, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s7, 15, 1);
+      this.tableLayoutPanel.Controls.Add(this.divider8, 17, 0);
+      this.tableLayoutPanel.Controls.Add(this.divider_s8, 17, 1);
       this.tableLayoutPanel.Controls.Add(this.labelView, 16, 1);
       this.tableLayoutPanel.Controls.Add(this.labelEditing, 14, 1);
       this.tableLayoutPanel.Controls.Add(this.labelStyles, 12, 1);
@@ -228,203 +228,203 @@ namespace OutlookTemplateDesigner
       this.tableLayoutPanel.Size = new System.Drawing.Size(1037, 106);
       this.tableLayoutPanel.TabIndex = 4;
       // 
-      // devider0
+      // divider0
       // 
-      this.devider0.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider0.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider0.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider0.Location = new System.Drawing.Point(33, 0);
-      this.devider0.Name = "devider0";
-      this.devider0.Size = new System.Drawing.Size(1, 89);
-      this.devider0.TabIndex = 14;
-      this.devider0.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider0.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider0.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider0.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider0.Location = new System.Drawing.Point(33, 0);
+      this.divider0.Name = "divider0";
+      this.divider0.Size = new System.Drawing.Size(1, 89);
+      this.divider0.TabIndex = 14;
+      this.divider0.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s0
+      // divider_s0
       // 
-      this.devider_s0.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s0.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s0.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s0.Location = new System.Drawing.Point(33, 89);
-      this.devider_s0.Name = "devider_s0";
-      this.devider_s0.Size = new System.Drawing.Size(1, 17);
-      this.devider_s0.TabIndex = 14;
-      this.devider_s0.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s0.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s0.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s0.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s0.Location = new System.Drawing.Point(33, 89);
+      this.divider_s0.Name = "divider_s0";
+      this.divider_s0.Size = new System.Drawing.Size(1, 17);
+      this.divider_s0.TabIndex = 14;
+      this.divider_s0.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider1
+      // divider1
       // 
-      this.devider1.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider1.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider1.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider1.Location = new System.Drawing.Point(121, 0);
-      this.devider1.Name = "devider1";
-      this.devider1.Size = new System.Drawing.Size(1, 89);
-      this.devider1.TabIndex = 15;
-      this.devider1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider1.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider1.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider1.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider1.Location = new System.Drawing.Point(121, 0);
+      this.divider1.Name = "divider1";
+      this.divider1.Size = new System.Drawing.Size(1, 89);
+      this.divider1.TabIndex = 15;
+      this.divider1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s1
+      // divider_s1
       // 
-      this.devider_s1.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s1.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s1.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s1.Location = new System.Drawing.Point(121, 89);
-      this.devider_s1.Name = "devider_s1";
-      this.devider_s1.Size = new System.Drawing.Size(1, 17);
-      this.devider_s1.TabIndex = 14;
-      this.devider_s1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s1.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s1.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s1.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s1.Location = new System.Drawing.Point(121, 89);
+      this.divider_s1.Name = "divider_s1";
+      this.divider_s1.Size = new System.Drawing.Size(1, 17);
+      this.divider_s1.TabIndex = 14;
+      this.divider_s1.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider2
+      // divider2
       // 
-      this.devider2.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider2.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider2.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider2.Location = new System.Drawing.Point(413, 0);
-      this.devider2.Name = "devider2";
-      this.devider2.Size = new System.Drawing.Size(1, 89);
-      this.devider2.TabIndex = 9;
-      this.devider2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider2.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider2.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider2.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider2.Location = new System.Drawing.Point(413, 0);
+      this.divider2.Name = "divider2";
+      this.divider2.Size = new System.Drawing.Size(1, 89);
+      this.divider2.TabIndex = 9;
+      this.divider2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s2
+      // divider_s2
       // 
-      this.devider_s2.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s2.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s2.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s2.Location = new System.Drawing.Point(413, 89);
-      this.devider_s2.Name = "devider_s2";
-      this.devider_s2.Size = new System.Drawing.Size(1, 17);
-      this.devider_s2.TabIndex = 14;
-      this.devider_s2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s2.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s2.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s2.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s2.Location = new System.Drawing.Point(413, 89);
+      this.divider_s2.Name = "divider_s2";
+      this.divider_s2.Size = new System.Drawing.Size(1, 17);
+      this.divider_s2.TabIndex = 14;
+      this.divider_s2.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider3
+      // divider3
       // 
-      this.devider3.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider3.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider3.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider3.Location = new System.Drawing.Point(546, 0);
-      this.devider3.Name = "devider3";
-      this.devider3.Size = new System.Drawing.Size(1, 89);
-      this.devider3.TabIndex = 11;
-      this.devider3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider3.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider3.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider3.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider3.Location = new System.Drawing.Point(546, 0);
+      this.divider3.Name = "divider3";
+      this.divider3.Size = new System.Drawing.Size(1, 89);
+      this.divider3.TabIndex = 11;
+      this.divider3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s3
+      // divider_s3
       // 
-      this.devider_s3.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s3.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s3.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s3.Location = new System.Drawing.Point(546, 89);
-      this.devider_s3.Name = "devider_s3";
-      this.devider_s3.Size = new System.Drawing.Size(1, 17);
-      this.devider_s3.TabIndex = 14;
-      this.devider_s3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s3.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s3.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s3.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s3.Location = new System.Drawing.Point(546, 89);
+      this.divider_s3.Name = "divider_s3";
+      this.divider_s3.Size = new System.Drawing.Size(1, 17);
+      this.divider_s3.TabIndex = 14;
+      this.divider_s3.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider4
+      // divider4
       // 
-      this.devider4.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider4.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider4.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider4.Location = new System.Drawing.Point(792, 0);
-      this.devider4.Name = "devider4";
-      this.devider4.Size = new System.Drawing.Size(1, 89);
-      this.devider4.TabIndex = 17;
-      this.devider4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider4.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider4.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider4.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider4.Location = new System.Drawing.Point(792, 0);
+      this.divider4.Name = "divider4";
+      this.divider4.Size = new System.Drawing.Size(1, 89);
+      this.divider4.TabIndex = 17;
+      this.divider4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s4
+      // divider_s4
       // 
-      this.devider_s4.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s4.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s4.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s4.Location = new System.Drawing.Point(792, 89);
-      this.devider_s4.Name = "devider_s4";
-      this.devider_s4.Size = new System.Drawing.Size(1, 17);
-      this.devider_s4.TabIndex = 14;
-      this.devider_s4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s4.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s4.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s4.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s4.Location = new System.Drawing.Point(792, 89);
+      this.divider_s4.Name = "divider_s4";
+      this.divider_s4.Size = new System.Drawing.Size(1, 17);
+      this.divider_s4.TabIndex = 14;
+      this.divider_s4.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider5
+      // divider5
       // 
-      this.devider5.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider5.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider5.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider5.Location = new System.Drawing.Point(899, 0);
-      this.devider5.Name = "devider5";
-      this.devider5.Size = new System.Drawing.Size(1, 89);
-      this.devider5.TabIndex = 20;
-      this.devider5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider5.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider5.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider5.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider5.Location = new System.Drawing.Point(899, 0);
+      this.divider5.Name = "divider5";
+      this.divider5.Size = new System.Drawing.Size(1, 89);
+      this.divider5.TabIndex = 20;
+      this.divider5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s5
+      // divider_s5
       // 
-      this.devider_s5.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s5.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s5.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s5.Location = new System.Drawing.Point(899, 89);
-      this.devider_s5.Name = "devider_s5";
-      this.devider_s5.Size = new System.Drawing.Size(1, 17);
-      this.devider_s5.TabIndex = 20;
-      this.devider_s5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s5.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s5.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s5.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s5.Location = new System.Drawing.Point(899, 89);
+      this.divider_s5.Name = "divider_s5";
+      this.divider_s5.Size = new System.Drawing.Size(1, 17);
+      this.divider_s5.TabIndex = 20;
+      this.divider_s5.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider6
+      // divider6
       // 
-      this.devider6.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider6.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider6.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider6.Location = new System.Drawing.Point(963, 0);
-      this.devider6.Name = "devider6";
-      this.devider6.Size = new System.Drawing.Size(1, 89);
-      this.devider6.TabIndex = 20;
-      this.devider6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider6.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider6.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider6.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider6.Location = new System.Drawing.Point(963, 0);
+      this.divider6.Name = "divider6";
+      this.divider6.Size = new System.Drawing.Size(1, 89);
+      this.divider6.TabIndex = 20;
+      this.divider6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s6
+      // divider_s6
       // 
-      this.devider_s6.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s6.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s6.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s6.Location = new System.Drawing.Point(963, 89);
-      this.devider_s6.Name = "devider_s6";
-      this.devider_s6.Size = new System.Drawing.Size(1, 17);
-      this.devider_s6.TabIndex = 20;
-      this.devider_s6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s6.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s6.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s6.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s6.Location = new System.Drawing.Point(963, 89);
+      this.divider_s6.Name = "divider_s6";
+      this.divider_s6.Size = new System.Drawing.Size(1, 17);
+      this.divider_s6.TabIndex = 20;
+      this.divider_s6.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider7
+      // divider7
       // 
-      this.devider7.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider7.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider7.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider7.Location = new System.Drawing.Point(1055, 0);
-      this.devider7.Name = "devider7";
-      this.devider7.Size = new System.Drawing.Size(1, 89);
-      this.devider7.TabIndex = 20;
-      this.devider7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider7.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider7.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider7.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider7.Location = new System.Drawing.Point(1055, 0);
+      this.divider7.Name = "divider7";
+      this.divider7.Size = new System.Drawing.Size(1, 89);
+      this.divider7.TabIndex = 20;
+      this.divider7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s7
+      // divider_s7
       // 
-      this.devider_s7.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s7.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s7.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s7.Location = new System.Drawing.Point(1055, 89);
-      this.devider_s7.Name = "devider_s7";
-      this.devider_s7.Size = new System.Drawing.Size(1, 17);
-      this.devider_s7.TabIndex = 20;
-      this.devider_s7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s7.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s7.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s7.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s7.Location = new System.Drawing.Point(1055, 89);
+      this.divider_s7.Name = "divider_s7";
+      this.divider_s7.Size = new System.Drawing.Size(1, 17);
+      this.divider_s7.TabIndex = 20;
+      this.divider_s7.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider8
+      // divider8
       // 
-      this.devider8.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider8.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider8.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider8.Location = new System.Drawing.Point(1115, 0);
-      this.devider8.Name = "devider8";
-      this.devider8.Size = new System.Drawing.Size(1, 89);
-      this.devider8.TabIndex = 20;
-      this.devider8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider8.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider8.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider8.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider8.Location = new System.Drawing.Point(1115, 0);
+      this.divider8.Name = "divider8";
+      this.divider8.Size = new System.Drawing.Size(1, 89);
+      this.divider8.TabIndex = 20;
+      this.divider8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
-      // devider_s8
+      // divider_s8
       // 
-      this.devider_s8.BackColor = System.Drawing.SystemColors.ActiveBorder;
-      this.devider_s8.Dock = System.Windows.Forms.DockStyle.Left;
-      this.devider_s8.Font = new System.Drawing.Font("Segoe UI", 9F);
-      this.devider_s8.Location = new System.Drawing.Point(1115, 89);
-      this.devider_s8.Name = "devider_s8";
-      this.devider_s8.Size = new System.Drawing.Size(1, 17);
-      this.devider_s8.TabIndex = 20;
-      this.devider_s8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
+      this.divider_s8.BackColor = System.Drawing.SystemColors.ActiveBorder;
+      this.divider_s8.Dock = System.Windows.Forms.DockStyle.Left;
+      this.divider_s8.Font = new System.Drawing.Font("Segoe UI", 9F);
+      this.divider_s8.Location = new System.Drawing.Point(1115, 89);
+      this.divider_s8.Name = "divider_s8";
+      this.divider_s8.Size = new System.Drawing.Size(1, 17);
+      this.divider_s8.TabIndex = 20;
+      this.divider_s8.TextAlign = System.Drawing.ContentAlignment.MiddleCenter;
       // 
       // labelView
       // 
@@ -1628,7 +1628,7 @@ namespace OutlookTemplateDesigner
       this.ObjectTree.Size = new System.Drawing.Size(293, 389);
       this.ObjectTree.TabIndex = 0;
       // 
-      // MainForm2
+      // MainForm
       // 
       this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
       this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
@@ -1638,7 +1638,7 @@ namespace OutlookTemplateDesigner
       this.Icon = ((System.Drawing.Icon)(resources.GetObject("$this.Icon")));
       this.KeyPreview = true;
       this.Margin = new System.Windows.Forms.Padding(2);
-      this.Name = "MainForm2";
+      this.Name = "MainForm";
       this.Text = "HTML Editor";
       this.FormClosing += new System.Windows.Forms.FormClosingEventHandler(this.MainForm_FormClosing);
       this.FormClosed += new System.Windows.Forms.FormClosedEventHandler(this.MainForm_FormClosed);
@@ -1773,24 +1773,24 @@ namespace OutlookTemplateDesigner
     private System.Windows.Forms.ToolStripMenuItem toolStripMenuItemHyperlink;
     private System.Windows.Forms.ToolStripMenuItem toolStripMenuItemLocal;
     private System.Windows.Forms.ToolStripMenuItem toolStripMenuItemToBookmark;
-    private System.Windows.Forms.Label devider0;
-    private System.Windows.Forms.Label devider1;
-    private System.Windows.Forms.Label devider2;
-    private System.Windows.Forms.Label devider3;
-    private System.Windows.Forms.Label devider4;
-    private System.Windows.Forms.Label devider5;
-    private System.Windows.Forms.Label devider6;
-    private System.Windows.Forms.Label devider7;
-    private System.Windows.Forms.Label devider8;
-    private System.Windows.Forms.Label devider_s0;
-    private System.Windows.Forms.Label devider_s1;
-    private System.Windows.Forms.Label devider_s2;
-    private System.Windows.Forms.Label devider_s3;
-    private System.Windows.Forms.Label devider_s4;
-    private System.Windows.Forms.Label devider_s5;
-    private System.Windows.Forms.Label devider_s6;
-    private System.Windows.Forms.Label devider_s7;
-    private System.Windows.Forms.Label devider_s8;
+    private System.Windows.Forms.Label divider0;
+    private System.Windows.Forms.Label divider1;
+    private System.Windows.Forms.Label divider2;
+    private System.Windows.Forms.Label divider3;
+    private System.Windows.Forms.Label divider4;
+    private System.Windows.Forms.Label divider5;
+    private System.Windows.Forms.Label divider6;
+    private System.Windows.Forms.Label divider7;
+    private System.Windows.Forms.Label divider8;
+    private System.Windows.Forms.Label divider_s0;
+    private System.Windows.Forms.Label divider_s1;
+    private System.Windows.Forms.Label divider_s2;
+    private System.Windows.Forms.Label divider_s3;
+    private System.Windows.Forms.Label divider_s4;
+    private System.Windows.Forms.Label divider_s5;
+    private System.Windows.Forms.Label divider_s6;
+    private System.Windows.Forms.Label divider_s7;
+    private System.Windows.Forms.Label divider_s8;
     private System.Windows.Forms.ToolStrip toolStripQuick;
     private System.Windows.Forms.ToolStripButton toolStripButtonUndo;
     private System.Windows.Forms.ToolStripButton toolStripButtonRedo;
