@@ -70,10 +70,10 @@ namespace SetupCustomAction
             }
 
             // These folders are created even when the archive holds no entries for them.
-            List<string> includedEntries = new List<string>{ "Templates", "Other"};
-            foreach (string extractedFilename in includedEntries)
+            List<string> demoSubfolders = new List<string>{ "Templates", "Other"};
+            foreach (string subfolder in demoSubfolders)
             {
-                Directory.CreateDirectory(Path.Combine(demoFolder, extractedFilename));
+                Directory.CreateDirectory(Path.Combine(demoFolder, subfolder));
             }
 
             ExtractFilesFromZip(zipPath, demoFolder);
@@ -131,18 +131,18 @@ namespace SetupCustomAction
                 frameworkDirectoryPath + @"\Framework64\" + version + @"\regasm.exe"
             };
 
-            string app_folder = Context.Parameters["TargetDir"].Trim();
-            string dll_path = Path.Combine(app_folder, "CALVETRODocumentCreationUsingMSAccess.dll");
-            string wordDLLPath = Path.Combine(app_folder, "WordTemplateDesigner.dll");
-            string excelDLLPath = Path.Combine(app_folder, "ExcelTemplateDesigner.dll");
-            string powerPointDLLPath = Path.Combine(app_folder, "PowerPointTemplateDesigner.dll");
+            string appFolder = Context.Parameters["TargetDir"].Trim();
+            string accessDLLPath = Path.Combine(appFolder, "CALVETRODocumentCreationUsingMSAccess.dll");
+            string wordDLLPath = Path.Combine(appFolder, "WordTemplateDesigner.dll");
+            string excelDLLPath = Path.Combine(appFolder, "ExcelTemplateDesigner.dll");
+            string powerPointDLLPath = Path.Combine(appFolder, "PowerPointTemplateDesigner.dll");
 
             foreach (string regasmPath in regasmPaths)
             {
                 if (File.Exists(regasmPath))
                 {
                     // Each registration runs to completion before the next one starts.
-                    RunProcess(regasmPath, dll_path, parameters);
+                    RunProcess(regasmPath, accessDLLPath, parameters);
                     RunProcess(regasmPath, wordDLLPath, parameters);
                     RunProcess(regasmPath, excelDLLPath, parameters);
                     RunProcess(regasmPath, powerPointDLLPath, parameters);
@@ -150,7 +150,7 @@ namespace SetupCustomAction
             }
         }
 
-        private void RunProcess(string path, string dll_path, string parameters)
+        private void RunProcess(string path, string dllPath, string parameters)
         {
             using (Process process = new Process()
             {
@@ -161,7 +161,7 @@ namespace SetupCustomAction
                     UseShellExecute = false,
                     FileName = path,
                     Verb = "runas",
-                    Arguments = $"\"{dll_path}\" {parameters}"
+                    Arguments = $"\"{dllPath}\" {parameters}"
                 }
             })
             {
