@@ -122,10 +122,9 @@ namespace ExcelTemplateDesigner
 			// Each connection starts with no parameters: 001 hands them on afresh, and AddParameter
 			// refuses a name it already holds.
 			Arguments = new Arguments();
-			COMAddIn aCOMAddinInstance = AddInInst as COMAddIn;
 			// Exposes this instance through COMAddIn.Object so automation clients can call members
 			// such as AddParameter.
-			aCOMAddinInstance.Object = this;
+			(AddInInst as COMAddIn).Object = this;
 		}
 
 		public void OnDisconnection(ext_DisconnectMode RemoveMode, ref Array custom)
@@ -394,7 +393,7 @@ namespace ExcelTemplateDesigner
 
 		internal void ExcelExitEditMode()
 		{
-			if (!isExcelInteractive())
+			if (!IsExcelInteractive())
 			{
 				try
 				{
@@ -405,7 +404,7 @@ namespace ExcelTemplateDesigner
 					SendKeys.SendWait("{ENTER}");
 
 
-					((dynamic)((dynamic)office.GetExcel()).ActiveSheet).Cells[1, 1].Select();
+					((dynamic)office.GetExcel().ActiveSheet).Cells[1, 1].Select();
 				}
 				catch (Exception)
 				{
@@ -413,7 +412,7 @@ namespace ExcelTemplateDesigner
 			}
 		}
 
-		bool isExcelInteractive()
+		bool IsExcelInteractive()
 		{
 			try
 			{
@@ -430,14 +429,12 @@ namespace ExcelTemplateDesigner
 
 		public virtual void CTPFactoryAvailable(ICTPFactory CTPFactoryInst)
 		{
-			ICTPFactory inst = CTPFactoryInst;
-
 			if (IsTraceMode())
 				WriteTraceText(TraceTdaLogFile, "TDA CTPFactoryAvailable: Before CreateTaskPane()", false);
 
 			// The pane collection needs this factory, so the pane can only be created here, not in
 			// OnConnection.
-			CustomTaskPaneCollection = new SharedCustomTaskPaneCollection(inst);
+			CustomTaskPaneCollection = new SharedCustomTaskPaneCollection(CTPFactoryInst);
 			CreateTaskPane();
 		}
 

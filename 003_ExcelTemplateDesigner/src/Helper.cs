@@ -11,8 +11,7 @@ namespace ExcelTemplateDesigner
 		{
 			// Inserts a space at each lower-to-upper boundary, so "DisplayValue" becomes "Display
 			// Value"; runs of capitals such as "XMLNodes" are not split.
-			string result = System.Text.RegularExpressions.Regex.Replace(text, "([a-z])([A-Z])", "$1 $2");
-			return result;
+			return System.Text.RegularExpressions.Regex.Replace(text, "([a-z])([A-Z])", "$1 $2");
 		}
 
 		internal static string GetAttributeValue(XElement element, string attributeName)

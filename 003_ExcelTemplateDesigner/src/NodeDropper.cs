@@ -113,16 +113,16 @@ namespace ExcelTemplateDesigner
 		private void ExcelTableDrop(SourceControl sourceControl, exc.Workbook document)
 		{
 			string customBookmarkName = sourceControl.Bookmark;
-			exc.Name refersTo = null;
+			exc.Name existingName = null;
 			try
 			{
-				refersTo = document.Names.Item(customBookmarkName);
+				existingName = document.Names.Item(customBookmarkName);
 			}
 			catch
 			{
 				//this just means there was no named range
 			}
-			if (refersTo != null)
+			if (existingName != null)
 			{
 				MessageBox.Show("Adding the same table multiple times in the same document is not supported");
 				return;

@@ -58,7 +58,6 @@ namespace ExcelTemplateDesigner
 
             TreeNode node = null;
             var elementType = string.Empty;
-            string elementCaption;
 
             // store element values before the element pointer is changed...
             string elementName = element.Attribute(XAttributeName).Value;
@@ -86,8 +85,7 @@ namespace ExcelTemplateDesigner
                 }
                 if (element.Attribute("Caption") != null)
                 {
-                    elementCaption = element.Attribute("Caption").Value;
-                    ctl.Caption = elementCaption;
+                    ctl.Caption = element.Attribute("Caption").Value;
                 }
 
 
@@ -169,28 +167,28 @@ namespace ExcelTemplateDesigner
             {
                 // Count+1 before Add gives a fresh key for each node, e.g. after 3 elements the
                 // next key is "k4".
-                string KeyIndex = "k" + (xElements.Count+1).ToString();
-                xElements.Add(KeyIndex, element);
-                node = nodes.Add(KeyIndex, elementName);
-                string elementIconType = "empty";
+                string nodeKey = "k" + (xElements.Count+1).ToString();
+                xElements.Add(nodeKey, element);
+                node = nodes.Add(nodeKey, elementName);
+                string imageKey = "empty";
 
                 if (element.Attribute("Icon") != null)
                 {
-                    elementIconType = element.Attribute("Icon").Value;
+                    imageKey = element.Attribute("Icon").Value;
                 }
                 else
                 {
-                    elementIconType = elementType;
+                    imageKey = elementType;
                 }
 
                 // The icon from the Icon attribute is used only if the image list has it; an
                 // unknown key leaves the node with the tree's default image.
                 if ((Images != null) &&
                     (!string.IsNullOrEmpty(elementType)) && // Key cannot be blank
-                    Images.ContainsKey(elementIconType)) // Try to find icon and set up node
+                    Images.ContainsKey(imageKey)) // Try to find icon and set up node
                 {
-                    node.ImageKey = elementIconType;
-                    node.SelectedImageKey = elementIconType;
+                    node.ImageKey = imageKey;
+                    node.SelectedImageKey = imageKey;
                 }
 
                 // Assign columns to node (for lists and tables)
