@@ -237,10 +237,6 @@ namespace PowerPointTemplateDesigner
         private UserControlObjectTree _myControl = null;
         private SharedCustomTaskPane _myPane = null;
         /// <summary>
-        /// Runs ShowTaskPane on the thread that created the control. Invoke blocks until it has
-        /// finished.
-        /// </summary>
-        /// <summary>
         /// Called by 001 after AddParameter: reads the licence and new-template flags, notes the
         /// source presentation, hooks the save and close events once, and shows the pane with the
         /// catalogue's fields.
@@ -266,10 +262,13 @@ namespace PowerPointTemplateDesigner
 
         private bool _eventsHooked;
 
+        /// <summary>
+        /// Runs ShowTaskPane on the thread that created the control. Invoke blocks until it has
+        /// finished.
+        /// </summary>
         private void InvokeShowTaskPane()
         {
-            MyControlDelegate d = new MyControlDelegate(ShowTaskPane);
-            _myControl.Invoke(d);
+            _myControl.Invoke(new MyControlDelegate(ShowTaskPane));
         }
 
         internal static bool HasLicenseKey;
@@ -361,8 +360,7 @@ namespace PowerPointTemplateDesigner
         /// </summary>
         public void CreateTaskPane()
         {
-            var pane = _myPane;
-            if (pane != null)
+            if (_myPane != null)
                 return;
 
             if (_myControl == null)
@@ -454,9 +452,9 @@ namespace PowerPointTemplateDesigner
 
                     if (name != null && TableBookmarks.Contains(name))
                     {
-                        var bookmarkText = name + "," + shp.Tags["Columns"];
-                        if (!string.IsNullOrEmpty(bookmarkText))
-                            _output.Add(bookmarkText);
+                        var line = name + "," + shp.Tags["Columns"];
+                        if (!string.IsNullOrEmpty(line))
+                            _output.Add(line);
                     }
                     else if (shp.HasTable == MsoTriState.msoTrue)
                     {
@@ -465,14 +463,14 @@ namespace PowerPointTemplateDesigner
                         {
                             for (int c = 1; c <= shp.Table.Columns.Count; c++)
                             {
-                                var bookmarkText = shp.Table.Cell(r, c).Shape.TextFrame.TextRange.Text;
-                                if (!string.IsNullOrEmpty(bookmarkText))
+                                var cellText = shp.Table.Cell(r, c).Shape.TextFrame.TextRange.Text;
+                                if (!string.IsNullOrEmpty(cellText))
                                 {
                                     foreach (string bm in RootBookmarks)
                                     {
                                         // Every field found in a cell is added, so one cell can
                                         // yield several fields.
-                                        if (bookmarkText.IndexOf(bm, StringComparison.OrdinalIgnoreCase) != -1)
+                                        if (cellText.IndexOf(bm, StringComparison.OrdinalIgnoreCase) != -1)
                                         {
                                             _output.Add(bm.TrimStart('[').TrimEnd(']'));
                                         }
@@ -535,13 +533,11 @@ namespace PowerPointTemplateDesigner
         }
         public virtual void CTPFactoryAvailable(ICTPFactory CTPFactoryInst)
         {
-            var factory = CTPFactoryInst;
-
             if (IsTraceMode())
                 WriteTraceText(TraceTdaLogFile, @"TDA CTPFactoryAvailable: Before CreateTaskPane()");
 
             // The collection must exist before CreateTaskPane, which adds the pane through it.
-            CustomTaskPaneCollection = new SharedCustomTaskPaneCollection(factory);
+            CustomTaskPaneCollection = new SharedCustomTaskPaneCollection(CTPFactoryInst);
             CreateTaskPane();
         }
 

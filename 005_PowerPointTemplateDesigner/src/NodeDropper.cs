@@ -25,9 +25,9 @@ namespace PowerPointTemplateDesigner
 		internal void NodeDrop(TreeNode node, Presentation document, UserControlObjectTree.POINT pointOnSlide)
 		{
 			var powerPointHelper = new PowerPointHelper(document);
-			Slide slideIndex = powerPointHelper.ActiveSlide();
+			Slide slide = powerPointHelper.ActiveSlide();
 
-			if (slideIndex == null)
+			if (slide == null)
 			{
 				MessageBox.Show(@"No slide selected!", AppSettings.AppTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return;
@@ -58,7 +58,7 @@ namespace PowerPointTemplateDesigner
 					string bookmark = StartBookmark + _sourceControl.Bookmark + EndBookmark;
 					if (selectedText == null)
 					{
-						Shape textBox = slideIndex.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, pointOnSlide.X, pointOnSlide.Y, 120, 24);
+						Shape textBox = slide.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, pointOnSlide.X, pointOnSlide.Y, 120, 24);
 						textBox.TextFrame.TextRange.Text = bookmark;
 						textBox.TextFrame.WordWrap = MsoTriState.msoFalse;
 						textBox.TextFrame.AutoSize = PpAutoSize.ppAutoSizeShapeToFitText;
@@ -160,7 +160,7 @@ namespace PowerPointTemplateDesigner
 					string dummyPicture = System.IO.Path.Combine(AppSettings.AppPath, _dummyFiles["picture"]);
 					if (System.IO.File.Exists(dummyPicture))
 					{
-						Shape newItem = slideIndex.Shapes.AddPicture(dummyPicture, MsoTriState.msoFalse,
+						Shape newItem = slide.Shapes.AddPicture(dummyPicture, MsoTriState.msoFalse,
 							MsoTriState.msoTrue, pointOnSlide.X, pointOnSlide.Y, _sourceControl.Width, _sourceControl.Height);
 						newItem.AlternativeText = _sourceControl.Bookmark;
 					}
@@ -174,7 +174,7 @@ namespace PowerPointTemplateDesigner
 					// nothing.
 					if (System.IO.File.Exists(dummyPicture))
 					{
-						Shape newItem = slideIndex.Shapes.AddPicture(dummyPicture, MsoTriState.msoFalse,
+						Shape newItem = slide.Shapes.AddPicture(dummyPicture, MsoTriState.msoFalse,
 							MsoTriState.msoTrue, pointOnSlide.X, pointOnSlide.Y, -1, -1);
 						newItem.AlternativeText = _sourceControl.Bookmark;
 					}
@@ -184,7 +184,7 @@ namespace PowerPointTemplateDesigner
 					// A table cannot go inside a text range, so it is only placed when nothing is
 					// selected.
 					if (selectedText == null)
-						PowerPointTableDrop(_sourceControl, slideIndex, pointOnSlide);
+						PowerPointTableDrop(_sourceControl, slide, pointOnSlide);
 					else
 						MessageBox.Show("Insert table outside of text range!");
 				}
@@ -197,11 +197,11 @@ namespace PowerPointTemplateDesigner
 					}
 
 					if (isCheckbox)
-						bookmark += new string('☒', 1) + new string(' ', 1) + _sourceControl.Name;
+						bookmark += "☒ " + _sourceControl.Name;
 
 					if (selectedText == null)
 					{
-						Shape textBox = slideIndex.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, pointOnSlide.X, pointOnSlide.Y, 120, 24);
+						Shape textBox = slide.Shapes.AddTextbox(MsoTextOrientation.msoTextOrientationHorizontal, pointOnSlide.X, pointOnSlide.Y, 120, 24);
 						textBox.TextFrame.TextRange.Text = bookmark;
 						// The textbox width is set from the measured text so the placeholder fits
 						// on one line.
@@ -232,9 +232,8 @@ namespace PowerPointTemplateDesigner
 		/// </summary>
 		private bool ShapeExists(Slide slide, string bookmarkName)
 		{
-			foreach (object shapeUntry in slide.Shapes)
+			foreach (Shape shape in slide.Shapes)
 			{
-				Shape shape = (Shape) shapeUntry;
 				if (shape.Name.ToLower() == bookmarkName.ToLower())
 					return true;
 			}
