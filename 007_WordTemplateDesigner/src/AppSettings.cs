@@ -30,8 +30,7 @@ namespace WordTemplateDesigner
 					// If the assembly has no product attribute, indexing the empty array throws
 					// and the constant fallback below is returned instead.
 					object[] attributes = Assembly.GetExecutingAssembly().GetCustomAttributes(typeof(AssemblyProductAttribute), false);
-					AssemblyProductAttribute asspr = (AssemblyProductAttribute)attributes[0];
-					return asspr.Product;
+					return ((AssemblyProductAttribute)attributes[0]).Product;
 				}
 				catch
 				{
@@ -48,8 +47,7 @@ namespace WordTemplateDesigner
 				try
 				{
 					object[] attributes = Assembly.GetExecutingAssembly().GetCustomAttributes(typeof(AssemblyTitleAttribute), false);
-					AssemblyTitleAttribute asspr = (AssemblyTitleAttribute)attributes[0];
-					return asspr.Title;
+					return ((AssemblyTitleAttribute)attributes[0]).Title;
 				}
 				catch
 				{

@@ -32,7 +32,7 @@ namespace WordTemplateDesigner
 				_images.Images.Add(key, new Bitmap(16, 16));
 			}
 			Tree.ImageList = _images;
-			// The tree keeps the mouse while the button is down, so the release over the workbook
+			// The tree keeps the mouse while the button is down, so the release over the document
 			// comes back to it; the document is not a drop target.
 			Tree.ItemDrag += (sender, e) => _dragged = (TreeNode)e.Item;
 			Tree.MouseUp += Tree_MouseUp;
