@@ -198,41 +198,41 @@ Friend Class AccessHelper
                 Dim objParams As Object() = {tableName, 2, 512, noParams}
                 Dim rs As Object = db.GetType().InvokeMember("OpenRecordset", BindingFlags.InvokeMethod, Nothing, db, objParams)
                 If rs IsNot Nothing Then
-                    Dim cnts As Object = rs.GetType().InvokeMember("Fields", BindingFlags.GetProperty, Nothing, rs, Nothing)
-                    If cnts IsNot Nothing Then
+                    Dim tableFields As Object = rs.GetType().InvokeMember("Fields", BindingFlags.GetProperty, Nothing, rs, Nothing)
+                    If tableFields IsNot Nothing Then
                         ' Count minus one. An empty field list gives -1, and the loop does not
                         ' run.
-                        Dim itmCnt As Integer = cnts.GetType().InvokeMember("Count", BindingFlags.GetProperty, Nothing, cnts, Nothing) - 1
-                        For icol As Integer = 0 To itmCnt
-                            Dim objParamscnt As Object() = {icol}
-                            Dim itm As Object = cnts.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, cnts, objParamscnt)
+                        Dim lastFieldIndex As Integer = tableFields.GetType().InvokeMember("Count", BindingFlags.GetProperty, Nothing, tableFields, Nothing) - 1
+                        For icol As Integer = 0 To lastFieldIndex
+                            Dim fieldIndexArgs As Object() = {icol}
+                            Dim itm As Object = tableFields.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, tableFields, fieldIndexArgs)
                             If itm IsNot Nothing Then
-                                Dim cnf As New AccessControl
+                                Dim fieldControl As New AccessControl
                                 Dim nm As String = itm.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, itm, Nothing)
-                                cnf.Name = nm
+                                fieldControl.Name = nm
                                 Dim [Type] As Integer = itm.GetType().InvokeMember("Type", BindingFlags.GetProperty, Nothing, itm, Nothing)
                                 If [Type] = 1 Then ' Boolean
-                                    cnf.ControlType = AccessControl.AccessControlType.CheckBox
+                                    fieldControl.ControlType = AccessControl.AccessControlType.CheckBox
                                 Else
-                                    cnf.ControlType = AccessControl.AccessControlType.TextBox
+                                    fieldControl.ControlType = AccessControl.AccessControlType.TextBox
                                 End If
-                                cnf.DataType = [Type]
-                                cnf.FieldAttributes = itm.GetType().InvokeMember("Attributes", BindingFlags.GetProperty, Nothing, itm, Nothing)
+                                fieldControl.DataType = [Type]
+                                fieldControl.FieldAttributes = itm.GetType().InvokeMember("Attributes", BindingFlags.GetProperty, Nothing, itm, Nothing)
                                 Dim label As String = nm
                                 Dim properties As Object = itm.GetType().InvokeMember("Properties", BindingFlags.GetProperty, Nothing, itm, Nothing)
                                 If properties IsNot Nothing Then
                                     Try
-                                        Dim objParamsa As Object() = {"Caption"}
-                                        Dim prpFirst As Object = properties.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, properties, objParamsa)
-                                        If prpFirst IsNot Nothing Then
-                                            label = prpFirst.GetType().InvokeMember("Value", BindingFlags.GetProperty, Nothing, prpFirst, Nothing)
+                                        Dim captionArgs As Object() = {"Caption"}
+                                        Dim captionProperty As Object = properties.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, properties, captionArgs)
+                                        If captionProperty IsNot Nothing Then
+                                            label = captionProperty.GetType().InvokeMember("Value", BindingFlags.GetProperty, Nothing, captionProperty, Nothing)
                                         End If
                                     Catch
                                         label = nm
                                     End Try
                                 End If
-                                cnf.Caption = label
-                                col.Add(cnf)
+                                fieldControl.Caption = label
+                                col.Add(fieldControl)
                             End If
                         Next
                     End If
@@ -457,34 +457,34 @@ Friend Class AccessHelper
         End Select
         'then by labels in report
         If String.IsNullOrEmpty(ret) Then
-            Dim parc As Object = ctl.GetType().InvokeMember("Parent", BindingFlags.GetProperty, Nothing, ctl, Nothing)
-            If parc IsNot Nothing Then
-                Dim parnm As String = parc.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, parc, Nothing)
-                Select Case TypeName(parc)
+            Dim parentObject As Object = ctl.GetType().InvokeMember("Parent", BindingFlags.GetProperty, Nothing, ctl, Nothing)
+            If parentObject IsNot Nothing Then
+                Dim parentName As String = parentObject.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, parentObject, Nothing)
+                Select Case TypeName(parentObject)
                     ' Matches the type names used for tables (prefix "T_") and queries, the same
                     ' patterns as in GetAccessObjectType.
-                    Case "T_" & parnm, "_" & parnm, parnm
+                    Case "T_" & parentName, "_" & parentName, parentName
                         Dim pdb As Object = Nothing
                         Dim prs As Object = Nothing
                         Try
                             pdb = Application.GetType().InvokeMember("CurrentDb", BindingFlags.GetProperty, Nothing, Application, Nothing)
                             If Not pdb Is Nothing Then
-                                Dim objparamc As Object() = {parnm, MissingValue, MissingValue, MissingValue}
-                                prs = pdb.GetType().InvokeMember("OpenRecordset", BindingFlags.InvokeMethod, Nothing, pdb, objparamc)
+                                Dim openRecordsetArgs As Object() = {parentName, MissingValue, MissingValue, MissingValue}
+                                prs = pdb.GetType().InvokeMember("OpenRecordset", BindingFlags.InvokeMethod, Nothing, pdb, openRecordsetArgs)
                                 If Not prs Is Nothing Then
                                     Dim fls As Object = prs.GetType().InvokeMember("Fields", BindingFlags.GetProperty, Nothing, prs, Nothing)
                                     If Not fls Is Nothing Then
                                         ' The control's name is used as the field name in the
                                         ' parent's recordset.
-                                        Dim objparamcl As String() = {lbl}
-                                        Dim fl As Object = fls.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, fls, objparamcl)
+                                        Dim fieldNameArgs As String() = {lbl}
+                                        Dim fl As Object = fls.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, fls, fieldNameArgs)
                                         If Not fl Is Nothing Then
                                             Dim props As Object = fl.GetType().InvokeMember("Properties", BindingFlags.GetProperty, Nothing, fl, Nothing)
                                             If Not props Is Nothing Then
                                                 Try
-                                                    Dim objParamsa As Object() = {"Caption"}
-                                                    Dim prpFirst As Object = props.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, props, objParamsa)
-                                                    If prpFirst IsNot Nothing Then ret = prpFirst.GetType().InvokeMember("Value", BindingFlags.GetProperty, Nothing, prpFirst, Nothing)
+                                                    Dim captionArgs As Object() = {"Caption"}
+                                                    Dim captionProperty As Object = props.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, props, captionArgs)
+                                                    If captionProperty IsNot Nothing Then ret = captionProperty.GetType().InvokeMember("Value", BindingFlags.GetProperty, Nothing, captionProperty, Nothing)
                                                 Catch
                                                     ' A field without a Caption property falls back to
                                                     ' the control name.
@@ -591,12 +591,12 @@ Friend Class AccessHelper
     Friend Shared Function IsSavedObject(robjObject As Object) As Boolean
         IsSavedObject = False
         Try
-            Dim fobj As Access.AcObjectType = GetAccessObjectType(robjObject)
+            Dim objectType As Access.AcObjectType = GetAccessObjectType(robjObject)
             Dim formName As String = robjObject.name
             If String.IsNullOrEmpty(formName) Then Exit Function
             ' acSysCmdGetObjectState is a bit mask: 1 open, 2 dirty, 4 new (never saved). An object
             ' with the new bit counts as unsaved, and any error leaves the result False.
-            IsSavedObject = Not ((CShort(Application.SysCmd(Access.AcSysCmdAction.acSysCmdGetObjectState, fobj, formName)) And 4) = 4)
+            IsSavedObject = Not ((CShort(Application.SysCmd(Access.AcSysCmdAction.acSysCmdGetObjectState, objectType, formName)) And 4) = 4)
         Catch ex As Exception
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")
         End Try
@@ -787,10 +787,10 @@ Friend Class AccessHelper
                                                 cm = frm.GetType().InvokeMember("Controls", BindingFlags.GetProperty, Nothing, frm, Nothing)
                                                 If Not cm Is Nothing Then
                                                     For i1 As Integer = 0 To cm.GetType().InvokeMember("Count", BindingFlags.GetProperty, Nothing, cm, Nothing) - 1
-                                                        Dim obparams As Object() = {i1}
+                                                        Dim itemArgs As Object() = {i1}
                                                         alt = Nothing
                                                         Try
-                                                            alt = cm.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, cm, obparams)
+                                                            alt = cm.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, cm, itemArgs)
                                                         Catch
                                                         End Try
                                                         If Not alt Is Nothing Then
@@ -933,7 +933,7 @@ Friend Class AccessHelper
     ''' </summary>
     Private Shared Function GetFormControlDataType(control As Access.Control, rs As Object, ByRef attributes As Integer) As Integer
         Dim flds As Object = Nothing
-        Dim cnl As Object = Nothing
+        Dim boundField As Object = Nothing
         Try
             Dim props As System.Reflection.PropertyInfo() = control.GetType().GetProperties()
             ' Not every control type has a ControlSource (labels and lines do not), so its
@@ -947,9 +947,9 @@ Friend Class AccessHelper
                         flds = rs.GetType().InvokeMember("Fields", BindingFlags.GetProperty, Nothing, rs, Nothing)
                         Dim objParams As Object() = {control.ControlSource}
                         Try
-                            cnl = flds.GetType().InvokeMember("Item", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.GetProperty, Nothing, flds, objParams)
-                            GetFormControlDataType = cnl.GetType().InvokeMember("Type", BindingFlags.GetProperty, Nothing, cnl, Nothing)
-                            attributes = cnl.GetType().InvokeMember("Attributes", BindingFlags.GetProperty, Nothing, cnl, Nothing)
+                            boundField = flds.GetType().InvokeMember("Item", BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.GetProperty, Nothing, flds, objParams)
+                            GetFormControlDataType = boundField.GetType().InvokeMember("Type", BindingFlags.GetProperty, Nothing, boundField, Nothing)
+                            attributes = boundField.GetType().InvokeMember("Attributes", BindingFlags.GetProperty, Nothing, boundField, Nothing)
                         Catch
                         End Try
                     End If
@@ -958,7 +958,7 @@ Friend Class AccessHelper
         Catch ex As Exception
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", control.Name & "; " & control.controltype.ToString)
         Finally
-            If Not cnl Is Nothing Then Helper.MarshalReleaseComObject(cnl)
+            If Not boundField Is Nothing Then Helper.MarshalReleaseComObject(boundField)
             If Not flds Is Nothing Then Helper.MarshalReleaseComObject(flds)
         End Try
     End Function
@@ -1019,21 +1019,21 @@ Friend Class AccessHelper
         ModuleProcedures = New List(Of String)
         Dim vbeActive As vbe.VBE = Nothing
         Dim activePrj As vbe.VBProject = Nothing
-        Dim cmponent As vbe.VBComponent = Nothing
+        Dim component As vbe.VBComponent = Nothing
         Try
             If Application Is Nothing Then Exit Function
             vbeActive = Application.VBE
             If vbeActive.ActiveVBProject Is Nothing Then Exit Function
             activePrj = vbeActive.ActiveVBProject
             Try
-                cmponent = activePrj.VBComponents.Item(moduleName)
+                component = activePrj.VBComponents.Item(moduleName)
             Catch
             End Try
-            If Not cmponent Is Nothing Then
-                ModuleProcedures.AddRange(ModuleProcedures(cmponent, onlyPublic))
+            If Not component Is Nothing Then
+                ModuleProcedures.AddRange(ModuleProcedures(component, onlyPublic))
             End If
         Finally
-            If Not cmponent Is Nothing Then Helper.MarshalReleaseComObject(cmponent)
+            If Not component Is Nothing Then Helper.MarshalReleaseComObject(component)
             If Not activePrj Is Nothing Then Helper.MarshalReleaseComObject(activePrj)
             If Not vbeActive Is Nothing Then Helper.MarshalReleaseComObject(vbeActive)
         End Try
@@ -1307,9 +1307,9 @@ Friend Class AccessHelper
                     Dim itmCnt As Integer = allObjects.GetType().InvokeMember("Count", BindingFlags.GetProperty, Nothing, allObjects, Nothing)
                     If itmCnt > 0 Then
                         For icol As Integer = 0 To itmCnt - 1
-                            Dim objParamsa As Object() = {icol}
+                            Dim itemArgs As Object() = {icol}
                             Try
-                                itm = allObjects.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, allObjects, objParamsa)
+                                itm = allObjects.GetType().InvokeMember("Item", BindingFlags.GetProperty, Nothing, allObjects, itemArgs)
                             Catch
                             End Try
                             If itm IsNot Nothing Then

@@ -110,15 +110,15 @@ Class AllDocumentsProcessCreator
             End If
 
             If Me.DocumentCreationWizard.SaveCreatedDocument Then
-                Dim prc As DocumentSaveAs = New DocumentSaveAs With {
+                Dim saveCodeCreator As DocumentSaveAs = New DocumentSaveAs With {
                     .DocumentCreationWizard = Me.DocumentCreationWizard,
                     .CurrentIndent = indent
                 }
                 If TypeOf Me.DocumentCreationWizard.DestinationApplication Is DestAppHTML Then
                     ' The page keeps the template's extension rather than a save type's.
-                    prc.Extension = Path.GetExtension(DocumentCreationWizard.TemplateFile)
+                    saveCodeCreator.Extension = Path.GetExtension(DocumentCreationWizard.TemplateFile)
                 End If
-                code.AddRange(prc.CreateCode(Me))
+                code.AddRange(saveCodeCreator.CreateCode(Me))
                 If Me.DocumentCreationWizard.UseDatasheet AndAlso Not AtMostOnce Then
                     If TypeOf Me.DocumentCreationWizard.DestinationApplication Is DestAppOutlook Then
                         ' The literal indents 3 and 4 match the nesting here: With rs, then Do

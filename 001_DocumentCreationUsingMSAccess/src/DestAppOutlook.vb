@@ -229,15 +229,15 @@ Friend Class DestAppOutlook
                         ' exception from a slot is ignored and the next slot is tried.
                         Dim Count As Integer = 1
                         Do
-                            Dim emailattdress As String = Nothing
+                            Dim emailAddress As String = Nothing
                             Try
-                                emailattdress = contact.GetType().InvokeMember(String.Format("Email{0}Address", Count.ToString()), BindingFlags.GetProperty, Nothing, contact, Nothing)
+                                emailAddress = contact.GetType().InvokeMember(String.Format("Email{0}Address", Count.ToString()), BindingFlags.GetProperty, Nothing, contact, Nothing)
                                 ' An Exchange-style address ends the scan for this contact and is
                                 ' not added, and any remaining slots are skipped.
-                                If emailattdress.IndexOf("=Exchange Administrative", StringComparison.OrdinalIgnoreCase) <> -1 Then Exit Do
+                                If emailAddress.IndexOf("=Exchange Administrative", StringComparison.OrdinalIgnoreCase) <> -1 Then Exit Do
                             Catch
                             End Try
-                            If Not String.IsNullOrEmpty(emailattdress) Then result.Add(emailattdress)
+                            If Not String.IsNullOrEmpty(emailAddress) Then result.Add(emailAddress)
                             Count += 1
                         Loop While Count <= 3
                         Helper.MarshalReleaseComObject(contact)

@@ -2,7 +2,7 @@ Partial Class DocumentCreationProcessWizard
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents PanelSpecifyFolder As Panel
-    Friend WithEvents LabelInfoPageCpecifyFolder As Label
+    Friend WithEvents LabelInfoPageSpecifyFolder As Label
     Friend WithEvents ButtonSelectFolder As Button
     Friend WithEvents TextBoxCodeSpecifyFolder As TextBox
     Friend WithEvents LabelCodeSpecifyFolder As Label
@@ -39,7 +39,7 @@ Partial Class DocumentCreationProcessWizard
     Friend WithEvents TextBoxSuffix As TextBox
     Friend WithEvents LabelBasedOnExplanation As Label
     Friend WithEvents CheckBoxMacroEnabled As CheckBox
-    Friend WithEvents LabelTemplateNameExplantory As Label
+    Friend WithEvents LabelTemplateNameExplanatory As Label
     Friend WithEvents ButtonTemplateFolder As Button
     Friend WithEvents LabelTemplateFolder As Label
     Friend WithEvents LabelTemplateName As Label
@@ -48,7 +48,7 @@ Partial Class DocumentCreationProcessWizard
     Friend WithEvents LabelAskUser As Label
     Friend WithEvents RadioButtonAllowReplacing As RadioButton
     Friend WithEvents RadioButtonSuffixed As RadioButton
-    Friend WithEvents RadioButtonUseSavaAsDialog As RadioButton
+    Friend WithEvents RadioButtonUseSaveAsDialog As RadioButton
     Friend WithEvents CheckBoxSelected As CheckBox
     Friend WithEvents PanelMailRecipients As Panel
     Friend WithEvents LabelCC As Label

@@ -505,7 +505,6 @@ Partial Public Class DocumentCreationProcessWizard
           ' 2) belongings to pText are sorted by index
           result = String.Empty
           Dim currentPos As Integer = 0
-          Dim RText As New List(Of String)
           For Each t In pText
             ' Overlapping matches cannot be stitched together, so the trimmed sentence is returned
             ' without quoting.

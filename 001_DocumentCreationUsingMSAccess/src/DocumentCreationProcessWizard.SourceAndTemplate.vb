@@ -273,7 +273,7 @@ Partial Public Class DocumentCreationProcessWizard
             .AddSuffix = RadioButtonSuffixed.Checked,
             .Suffix = TextBoxSuffix.Text.Trim(),
             .AllowReplacingExistingFile = RadioButtonAllowReplacing.Checked,
-            .UseSaveAsDialogIfFileAlreadyExists = RadioButtonUseSavaAsDialog.Checked,
+            .UseSaveAsDialogIfFileAlreadyExists = RadioButtonUseSaveAsDialog.Checked,
             .Folder = If(CheckBoxSpecifyFolder.Checked, TextBoxCodeSpecifyFolder.Text.Trim(), Nothing),
             .FileName = If(CheckBoxSpecifyFile.Checked, TextBoxCodeSpecifyFilename.Text.Trim(), Nothing),
             .CloseDocumentAfterSaving = CheckBoxCloseDocuments.Checked,

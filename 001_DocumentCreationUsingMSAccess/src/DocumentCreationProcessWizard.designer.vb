@@ -25,19 +25,19 @@ Partial Class DocumentCreationProcessWizard
         Me.ButtonEditTemplate = New System.Windows.Forms.Button()
         Me.ComboBoxBasedOn = New System.Windows.Forms.ComboBox()
         Me.ButtonSelectTemplate = New System.Windows.Forms.Button()
-        Me.LabelTemlateBasedOn = New System.Windows.Forms.Label()
+        Me.LabelTemplateBasedOn = New System.Windows.Forms.Label()
         Me.ButtonPreview = New System.Windows.Forms.Button()
         Me.LabelInfo = New System.Windows.Forms.Label()
         Me.PanelTemplate = New System.Windows.Forms.Panel()
         Me.TextBoxTemplateFolder = New System.Windows.Forms.TextBox()
         Me.LabelBasedOnExplanation = New System.Windows.Forms.Label()
         Me.CheckBoxMacroEnabled = New System.Windows.Forms.CheckBox()
-        Me.LabelTemplateNameExplantory = New System.Windows.Forms.Label()
+        Me.LabelTemplateNameExplanatory = New System.Windows.Forms.Label()
         Me.ButtonTemplateFolder = New System.Windows.Forms.Button()
         Me.LabelTemplateFolder = New System.Windows.Forms.Label()
         Me.LabelTemplateName = New System.Windows.Forms.Label()
         Me.TextBoxTemplateName = New System.Windows.Forms.TextBox()
-        Me.LabelDevider = New System.Windows.Forms.Label()
+        Me.LabelDivider = New System.Windows.Forms.Label()
         Me.PanelSingleOrMultiple = New System.Windows.Forms.Panel()
         Me.CheckBoxSelected = New System.Windows.Forms.CheckBox()
         Me.CheckBoxAll = New System.Windows.Forms.CheckBox()
@@ -71,7 +71,7 @@ Partial Class DocumentCreationProcessWizard
         Me.LabelInfoPageSelectedRecords = New System.Windows.Forms.Label()
         Me.LabelProcedureNameSelectedRecords = New System.Windows.Forms.Label()
         Me.LabelFriendlyNameSelectedRecords = New System.Windows.Forms.Label()
-        Me.LabelDeviderTop = New System.Windows.Forms.Label()
+        Me.LabelDividerTop = New System.Windows.Forms.Label()
         Me.PanelSaveAsChoice = New System.Windows.Forms.Panel()
         Me.CheckBoxRecordDocuments = New System.Windows.Forms.CheckBox()
         Me.CheckBoxSpecifyType = New System.Windows.Forms.CheckBox()
@@ -83,7 +83,7 @@ Partial Class DocumentCreationProcessWizard
         Me.CheckBoxSaveDocuments = New System.Windows.Forms.CheckBox()
         Me.LabelInfoPageSaveAsChoice = New System.Windows.Forms.Label()
         Me.PanelSaveAsNoAutomaticOverwriting = New System.Windows.Forms.Panel()
-        Me.RadioButtonUseSavaAsDialog = New System.Windows.Forms.RadioButton()
+        Me.RadioButtonUseSaveAsDialog = New System.Windows.Forms.RadioButton()
         Me.LabelAskUser = New System.Windows.Forms.Label()
         Me.RadioButtonAllowReplacing = New System.Windows.Forms.RadioButton()
         Me.RadioButtonSuffixed = New System.Windows.Forms.RadioButton()
@@ -97,7 +97,7 @@ Partial Class DocumentCreationProcessWizard
         Me.LabelDataToFolder = New System.Windows.Forms.Label()
         Me.ButtonSelectFolder = New System.Windows.Forms.Button()
         Me.TextBoxCodeSpecifyFolder = New System.Windows.Forms.TextBox()
-        Me.LabelInfoPageCpecifyFolder = New System.Windows.Forms.Label()
+        Me.LabelInfoPageSpecifyFolder = New System.Windows.Forms.Label()
         Me.PanelSpecifyFilename = New System.Windows.Forms.Panel()
         Me.ButtonAppendDataToFilename = New System.Windows.Forms.Button()
         Me.ListBoxDataToFilename = New System.Windows.Forms.ListBox()
@@ -376,14 +376,14 @@ Partial Class DocumentCreationProcessWizard
         Me.ButtonSelectTemplate.Text = "..."
         Me.ButtonSelectTemplate.UseVisualStyleBackColor = True
         '
-        'LabelTemlateBasedOn
+        'LabelTemplateBasedOn
         '
-        Me.LabelTemlateBasedOn.AutoSize = True
-        Me.LabelTemlateBasedOn.Location = New System.Drawing.Point(12, 151)
-        Me.LabelTemlateBasedOn.Name = "LabelTemlateBasedOn"
-        Me.LabelTemlateBasedOn.Size = New System.Drawing.Size(101, 20)
-        Me.LabelTemlateBasedOn.TabIndex = 3
-        Me.LabelTemlateBasedOn.Text = "&Based on file"
+        Me.LabelTemplateBasedOn.AutoSize = True
+        Me.LabelTemplateBasedOn.Location = New System.Drawing.Point(12, 151)
+        Me.LabelTemplateBasedOn.Name = "LabelTemplateBasedOn"
+        Me.LabelTemplateBasedOn.Size = New System.Drawing.Size(101, 20)
+        Me.LabelTemplateBasedOn.TabIndex = 3
+        Me.LabelTemplateBasedOn.Text = "&Based on file"
         '
         'ButtonPreview
         '
@@ -409,7 +409,7 @@ Partial Class DocumentCreationProcessWizard
         Me.PanelTemplate.Controls.Add(Me.TextBoxTemplateFolder)
         Me.PanelTemplate.Controls.Add(Me.LabelBasedOnExplanation)
         Me.PanelTemplate.Controls.Add(Me.CheckBoxMacroEnabled)
-        Me.PanelTemplate.Controls.Add(Me.LabelTemplateNameExplantory)
+        Me.PanelTemplate.Controls.Add(Me.LabelTemplateNameExplanatory)
         Me.PanelTemplate.Controls.Add(Me.ButtonTemplateFolder)
         Me.PanelTemplate.Controls.Add(Me.LabelTemplateFolder)
         Me.PanelTemplate.Controls.Add(Me.LabelTemplateName)
@@ -420,7 +420,7 @@ Partial Class DocumentCreationProcessWizard
         Me.PanelTemplate.Controls.Add(Me.ComboBoxBasedOn)
         Me.PanelTemplate.Controls.Add(Me.ButtonEditTemplate)
         Me.PanelTemplate.Controls.Add(Me.LabelInfoTemplate)
-        Me.PanelTemplate.Controls.Add(Me.LabelTemlateBasedOn)
+        Me.PanelTemplate.Controls.Add(Me.LabelTemplateBasedOn)
         Me.PanelTemplate.Location = New System.Drawing.Point(12, 12)
         Me.PanelTemplate.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.PanelTemplate.Name = "PanelTemplate"
@@ -458,14 +458,14 @@ Partial Class DocumentCreationProcessWizard
         Me.CheckBoxMacroEnabled.UseVisualStyleBackColor = True
         Me.CheckBoxMacroEnabled.Visible = False
         '
-        'LabelTemplateNameExplantory
+        'LabelTemplateNameExplanatory
         '
-        Me.LabelTemplateNameExplantory.ForeColor = System.Drawing.SystemColors.ControlText
-        Me.LabelTemplateNameExplantory.Location = New System.Drawing.Point(12, 108)
-        Me.LabelTemplateNameExplantory.Name = "LabelTemplateNameExplantory"
-        Me.LabelTemplateNameExplantory.Size = New System.Drawing.Size(501, 21)
-        Me.LabelTemplateNameExplantory.TabIndex = 2
-        Me.LabelTemplateNameExplantory.Text = "Give a descriptive name, e.g. 'Invitation to new years event'"
+        Me.LabelTemplateNameExplanatory.ForeColor = System.Drawing.SystemColors.ControlText
+        Me.LabelTemplateNameExplanatory.Location = New System.Drawing.Point(12, 108)
+        Me.LabelTemplateNameExplanatory.Name = "LabelTemplateNameExplanatory"
+        Me.LabelTemplateNameExplanatory.Size = New System.Drawing.Size(501, 21)
+        Me.LabelTemplateNameExplanatory.TabIndex = 2
+        Me.LabelTemplateNameExplanatory.Text = "Give a descriptive name, e.g. 'Invitation to new years event'"
         '
         'ButtonTemplateFolder
         '
@@ -504,13 +504,13 @@ Partial Class DocumentCreationProcessWizard
         Me.TextBoxTemplateName.Size = New System.Drawing.Size(328, 26)
         Me.TextBoxTemplateName.TabIndex = 1
         '
-        'LabelDevider
+        'LabelDivider
         '
-        Me.LabelDevider.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.LabelDevider.Location = New System.Drawing.Point(0, 425)
-        Me.LabelDevider.Name = "LabelDevider"
-        Me.LabelDevider.Size = New System.Drawing.Size(555, 2)
-        Me.LabelDevider.TabIndex = 6
+        Me.LabelDivider.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.LabelDivider.Location = New System.Drawing.Point(0, 425)
+        Me.LabelDivider.Name = "LabelDivider"
+        Me.LabelDivider.Size = New System.Drawing.Size(555, 2)
+        Me.LabelDivider.TabIndex = 6
         '
         'PanelSingleOrMultiple
         '
@@ -838,13 +838,13 @@ Partial Class DocumentCreationProcessWizard
         Me.LabelFriendlyNameSelectedRecords.TabIndex = 3
         Me.LabelFriendlyNameSelectedRecords.Text = "Friendly name"
         '
-        'LabelDeviderTop
+        'LabelDividerTop
         '
-        Me.LabelDeviderTop.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
-        Me.LabelDeviderTop.Location = New System.Drawing.Point(0, 62)
-        Me.LabelDeviderTop.Name = "LabelDeviderTop"
-        Me.LabelDeviderTop.Size = New System.Drawing.Size(555, 2)
-        Me.LabelDeviderTop.TabIndex = 11
+        Me.LabelDividerTop.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D
+        Me.LabelDividerTop.Location = New System.Drawing.Point(0, 62)
+        Me.LabelDividerTop.Name = "LabelDividerTop"
+        Me.LabelDividerTop.Size = New System.Drawing.Size(555, 2)
+        Me.LabelDividerTop.TabIndex = 11
         '
         'PanelSaveAsChoice
         '
@@ -968,7 +968,7 @@ Partial Class DocumentCreationProcessWizard
         '
         'PanelSaveAsNoAutomaticOverwriting
         '
-        Me.PanelSaveAsNoAutomaticOverwriting.Controls.Add(Me.RadioButtonUseSavaAsDialog)
+        Me.PanelSaveAsNoAutomaticOverwriting.Controls.Add(Me.RadioButtonUseSaveAsDialog)
         Me.PanelSaveAsNoAutomaticOverwriting.Controls.Add(Me.LabelAskUser)
         Me.PanelSaveAsNoAutomaticOverwriting.Controls.Add(Me.RadioButtonAllowReplacing)
         Me.PanelSaveAsNoAutomaticOverwriting.Controls.Add(Me.RadioButtonSuffixed)
@@ -981,17 +981,17 @@ Partial Class DocumentCreationProcessWizard
         Me.PanelSaveAsNoAutomaticOverwriting.Size = New System.Drawing.Size(528, 408)
         Me.PanelSaveAsNoAutomaticOverwriting.TabIndex = 13
         '
-        'RadioButtonUseSavaAsDialog
+        'RadioButtonUseSaveAsDialog
         '
-        Me.RadioButtonUseSavaAsDialog.AutoSize = True
-        Me.RadioButtonUseSavaAsDialog.Location = New System.Drawing.Point(12, 260)
-        Me.RadioButtonUseSavaAsDialog.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
-        Me.RadioButtonUseSavaAsDialog.Name = "RadioButtonUseSavaAsDialog"
-        Me.RadioButtonUseSavaAsDialog.Size = New System.Drawing.Size(172, 24)
-        Me.RadioButtonUseSavaAsDialog.TabIndex = 5
-        Me.RadioButtonUseSavaAsDialog.TabStop = True
-        Me.RadioButtonUseSavaAsDialog.Text = "Use Save As dialog"
-        Me.RadioButtonUseSavaAsDialog.UseVisualStyleBackColor = True
+        Me.RadioButtonUseSaveAsDialog.AutoSize = True
+        Me.RadioButtonUseSaveAsDialog.Location = New System.Drawing.Point(12, 260)
+        Me.RadioButtonUseSaveAsDialog.Margin = New System.Windows.Forms.Padding(3, 2, 3, 2)
+        Me.RadioButtonUseSaveAsDialog.Name = "RadioButtonUseSaveAsDialog"
+        Me.RadioButtonUseSaveAsDialog.Size = New System.Drawing.Size(172, 24)
+        Me.RadioButtonUseSaveAsDialog.TabIndex = 5
+        Me.RadioButtonUseSaveAsDialog.TabStop = True
+        Me.RadioButtonUseSaveAsDialog.Text = "Use Save As dialog"
+        Me.RadioButtonUseSaveAsDialog.UseVisualStyleBackColor = True
         '
         'LabelAskUser
         '
@@ -1058,7 +1058,7 @@ Partial Class DocumentCreationProcessWizard
         Me.PanelSpecifyFolder.Controls.Add(Me.LabelDataToFolder)
         Me.PanelSpecifyFolder.Controls.Add(Me.ButtonSelectFolder)
         Me.PanelSpecifyFolder.Controls.Add(Me.TextBoxCodeSpecifyFolder)
-        Me.PanelSpecifyFolder.Controls.Add(Me.LabelInfoPageCpecifyFolder)
+        Me.PanelSpecifyFolder.Controls.Add(Me.LabelInfoPageSpecifyFolder)
         Me.PanelSpecifyFolder.Location = New System.Drawing.Point(12, 12)
         Me.PanelSpecifyFolder.Margin = New System.Windows.Forms.Padding(4, 5, 4, 5)
         Me.PanelSpecifyFolder.Name = "PanelSpecifyFolder"
@@ -1123,13 +1123,13 @@ Partial Class DocumentCreationProcessWizard
         Me.TextBoxCodeSpecifyFolder.Size = New System.Drawing.Size(500, 93)
         Me.TextBoxCodeSpecifyFolder.TabIndex = 2
         '
-        'LabelInfoPageCpecifyFolder
+        'LabelInfoPageSpecifyFolder
         '
-        Me.LabelInfoPageCpecifyFolder.Location = New System.Drawing.Point(10, 0)
-        Me.LabelInfoPageCpecifyFolder.Name = "LabelInfoPageCpecifyFolder"
-        Me.LabelInfoPageCpecifyFolder.Size = New System.Drawing.Size(500, 42)
-        Me.LabelInfoPageCpecifyFolder.TabIndex = 8
-        Me.LabelInfoPageCpecifyFolder.Text = "Specify the folder where you want the new document to be stored"
+        Me.LabelInfoPageSpecifyFolder.Location = New System.Drawing.Point(10, 0)
+        Me.LabelInfoPageSpecifyFolder.Name = "LabelInfoPageSpecifyFolder"
+        Me.LabelInfoPageSpecifyFolder.Size = New System.Drawing.Size(500, 42)
+        Me.LabelInfoPageSpecifyFolder.TabIndex = 8
+        Me.LabelInfoPageSpecifyFolder.Text = "Specify the folder where you want the new document to be stored"
         '
         'PanelSpecifyFilename
         '
@@ -1650,7 +1650,7 @@ Partial Class DocumentCreationProcessWizard
         Me.AutoScaleDimensions = New System.Drawing.SizeF(9.0!, 20.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(554, 494)
-        Me.Controls.Add(Me.LabelDeviderTop)
+        Me.Controls.Add(Me.LabelDividerTop)
         Me.Controls.Add(Me.PanelMailRecipients)
         Me.Controls.Add(Me.PanelMailAttachments)
         Me.Controls.Add(Me.PanelSingleRecord)
@@ -1667,7 +1667,7 @@ Partial Class DocumentCreationProcessWizard
         Me.Controls.Add(Me.PanelSpecifyType)
         Me.Controls.Add(Me.PanelCode)
         Me.Controls.Add(Me.PanelSource)
-        Me.Controls.Add(Me.LabelDevider)
+        Me.Controls.Add(Me.LabelDivider)
         Me.Controls.Add(Me.ButtonPrevious)
         Me.Controls.Add(Me.ButtonNext)
         Me.Controls.Add(Me.ButtonCancel)

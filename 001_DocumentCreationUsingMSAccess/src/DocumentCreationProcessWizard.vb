@@ -29,11 +29,11 @@ Partial Public Class DocumentCreationProcessWizard
     Friend WithEvents ButtonEditTemplate As Button
     Friend WithEvents ComboBoxBasedOn As ComboBox
     Friend WithEvents ButtonSelectTemplate As Button
-    Friend WithEvents LabelTemlateBasedOn As Label
+    Friend WithEvents LabelTemplateBasedOn As Label
     Friend WithEvents ButtonPreview As Button
     Friend WithEvents LabelInfo As Label
     Friend WithEvents PanelTemplate As Panel
-    Friend WithEvents LabelDevider As Label
+    Friend WithEvents LabelDivider As Label
     Friend WithEvents CheckBoxUseDatasheet As CheckBox
     Friend WithEvents PanelSingleOrMultiple As Panel
     Friend WithEvents CheckBoxSingle As CheckBox
@@ -58,7 +58,7 @@ Partial Public Class DocumentCreationProcessWizard
     Friend WithEvents TextBoxProcedureNameSelectedRecords As TextBox
     Friend WithEvents LabelInfoPageSelectedRecords As Label
     Friend WithEvents CheckBoxStartFromButton As CheckBox
-    Friend WithEvents LabelDeviderTop As Label
+    Friend WithEvents LabelDividerTop As Label
     Friend WithEvents PanelSaveAsChoice As Panel
     Friend WithEvents CheckBoxCloseDocuments As CheckBox
     Friend WithEvents CheckBoxSpecifyFile As CheckBox

@@ -383,12 +383,12 @@ End Function
             ' DocumentCreationHelpers module; if that is missing, Item throws and the outer
             ' handler reports it.
             If Not Me.DocumentCreationWizard.OverwriteExistingFile AndAlso Me.DocumentCreationWizard.AddSuffix Then
-                Dim cpntHelper = AccessHelper.Application.VBE.ActiveVBProject.VBComponents.Item("DocumentCreationHelpers")
+                Dim helpersComponent = AccessHelper.Application.VBE.ActiveVBProject.VBComponents.Item("DocumentCreationHelpers")
                 Dim newFormat = String.Format("Public Function MakeFileNameWithSuffix(FullFileName As String, Optional Format As String = ""{0}"") As String", Me.DocumentCreationWizard.Suffix)
-                line = cpntHelper.CodeModule.ProcBodyLine("MakeFileNameWithSuffix", vbext_ProcKind.vbext_pk_Proc)
-                Dim curr = cpntHelper.CodeModule.Lines(line, 1).Trim
+                line = helpersComponent.CodeModule.ProcBodyLine("MakeFileNameWithSuffix", vbext_ProcKind.vbext_pk_Proc)
+                Dim curr = helpersComponent.CodeModule.Lines(line, 1).Trim
                 If Not newFormat.Equals(curr) Then
-                    cpntHelper.CodeModule.ReplaceLine(line, newFormat)
+                    helpersComponent.CodeModule.ReplaceLine(line, newFormat)
                 End If
             End If
             ' Each new procedure is inserted right after the declarations, so the newest appears

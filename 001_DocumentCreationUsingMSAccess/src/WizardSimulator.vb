@@ -491,7 +491,7 @@ Friend Class WizardSimulator
                     ' Falls back to the dialog option when neither Suffixed nor AllowReplacing
                     ' ended up checked.
                     If Not wizard.RadioButtonAllowReplacing.Checked Then
-                        wizard.RadioButtonUseSavaAsDialog.Checked = True
+                        wizard.RadioButtonUseSaveAsDialog.Checked = True
                     End If
                 End If
             End If
