@@ -211,7 +211,7 @@ Friend Class AccessHelper
                                 Dim nm As String = itm.GetType().InvokeMember("Name", BindingFlags.GetProperty, Nothing, itm, Nothing)
                                 fieldControl.Name = nm
                                 Dim [Type] As Integer = itm.GetType().InvokeMember("Type", BindingFlags.GetProperty, Nothing, itm, Nothing)
-                                If [Type] = 1 Then ' Boolean
+                                If [Type] = DaoDataType.dbBoolean Then
                                     fieldControl.ControlType = AccessControl.AccessControlType.CheckBox
                                 Else
                                     fieldControl.ControlType = AccessControl.AccessControlType.TextBox
@@ -1108,24 +1108,24 @@ Friend Class AccessHelper
     ''' <summary>
     ''' Forwards at most six arguments; any beyond the sixth are dropped.
     ''' </summary>
-    Friend Shared Function Run(procedureName As String, ParamArray argumenents() As Object) As Object
+    Friend Shared Function Run(procedureName As String, ParamArray arguments() As Object) As Object
         Run = Nothing
         Try
-            Select Case argumenents.Length
+            Select Case arguments.Length
                 Case 0
                     Run = Application.Run(procedureName)
                 Case 1
-                    Run = Application.Run(procedureName, argumenents(0))
+                    Run = Application.Run(procedureName, arguments(0))
                 Case 2
-                    Run = Application.Run(procedureName, argumenents(0), argumenents(1))
+                    Run = Application.Run(procedureName, arguments(0), arguments(1))
                 Case 3
-                    Run = Application.Run(procedureName, argumenents(0), argumenents(1), argumenents(2))
+                    Run = Application.Run(procedureName, arguments(0), arguments(1), arguments(2))
                 Case 4
-                    Run = Application.Run(procedureName, argumenents(0), argumenents(1), argumenents(2), argumenents(3))
+                    Run = Application.Run(procedureName, arguments(0), arguments(1), arguments(2), arguments(3))
                 Case 5
-                    Run = Application.Run(procedureName, argumenents(0), argumenents(1), argumenents(2), argumenents(3), argumenents(4))
+                    Run = Application.Run(procedureName, arguments(0), arguments(1), arguments(2), arguments(3), arguments(4))
                 Case Else
-                    Run = Application.Run(procedureName, argumenents(0), argumenents(1), argumenents(2), argumenents(3), argumenents(4), argumenents(5))
+                    Run = Application.Run(procedureName, arguments(0), arguments(1), arguments(2), arguments(3), arguments(4), arguments(5))
             End Select
         Catch ex As Exception
             Helper.ReportError(ex, "There was an error in {0}. This may be due to a programming bug.", "", "The action you requested was not performed.", "")

@@ -224,7 +224,7 @@ Friend Class DestApp
                 'this will add a parameter which the Template Settings UserForm in the add-in will check
                 'and display if TempFile exists and is not equal to vbNullString.
                 .AddParameter("TempFile", temporaryFile)
-                'this parameter makes the add-in create a new template instead of openning an existing one.
+                'this parameter makes the add-in create a new template instead of opening an existing one.
                 If createTemplate Then .AddParameter("NewTemplate", "1")
                 'this parameter contains all field information
                 .AddParameter("XML", xml.ToString)

@@ -238,7 +238,7 @@ Friend Class DestAppPowerPoint
             Optional visible As Boolean = True,
             Optional caller As Integer = 0) As Boolean
         Try
-            ' Start the hosting application, open the documnent
+            ' Start the hosting application, open the document
             ' An unregistered ProgID makes CreateObject throw. That case ends in the Catch below,
             ' not in the Nothing check.
             Application = CreateObject("PowerPoint.Application")
@@ -363,7 +363,7 @@ Friend Class DestAppPowerPoint
             Else
                 ' Use basedOnFile otherwise
                 hidden = True
-                ' powerpoint filters werden schon über Documentsfilter abgehandelt
+                ' PowerPoint filters are already handled by DocumentsFilter
                 Dim FileDialogDocument As String = Nothing
                 ' A based-on file is used only if it exists. An empty or missing path falls
                 ' through to a blank presentation.

@@ -96,7 +96,7 @@ Partial Public Class DocumentCreationProcessWizard
     Try
       ctl = _elements.Where(Function(x) x.FullName = ctlFullName).FirstOrDefault
       If ctl IsNot Nothing Then
-        If (ctl.DataType = 8) AndAlso (Not String.IsNullOrEmpty(_prefs.DateFormatInFilePath)) Then
+        If (ctl.DataType = AccessHelper.DaoDataType.dbDate) AndAlso (Not String.IsNullOrEmpty(_prefs.DateFormatInFilePath)) Then
           result = $", Format:=""{_prefs.DateFormatInFilePath}"""
         End If
       End If

@@ -17,7 +17,7 @@ Friend Class ProgressCoder
 		Dim mgr As New ModuleInsertionManager
 		foundProgress = mgr.TestProgress
 
-		' test if all needed modules are availble
+		' test if all needed modules are available
 		If Not foundProgress Then UseProgressAllowed = False
 	End Sub
 
